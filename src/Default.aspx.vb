@@ -1,4 +1,4 @@
-Imports Seldeto
+Imports Kimmo
 
 Public Class [Default]
     Inherits System.Web.UI.Page
@@ -34,23 +34,23 @@ Public Class [Default]
             clsFineUI.ParentPath = "/thereporter"
         End If
 
-        Dim strDB_LocalFile = Seldeto.WebSite.DomainDatabasePath() & "TheReporter.sdf"
+        Dim strDB_LocalFile = Kimmo.WebSite.DomainDatabasePath() & "TheReporter.sdf"
         Dim UserName As String = "demo_user"
         Dim Password As String = "YOUR_PASSWORD"
 
-        Seldeto.SQLCompact.UseDataFolder = True
-        Seldeto.SQLCompact.OpenConnection(strDB_LocalFile, UserName, Password, False, False)
+        Kimmo.SQLCompact.UseDataFolder = True
+        Kimmo.SQLCompact.OpenConnection(strDB_LocalFile, UserName, Password, False, False)
 
         ' Saved only after the open call, so later pages read the same login and a connected flag
         ' of "1".
-        Seldeto.clsDL.SaveSetting("username", UserName)
-        Seldeto.clsDL.SaveSetting("password", Password)
-        Seldeto.clsDL.SaveSetting("blnConnected", "1")
+        Kimmo.clsDL.SaveSetting("username", UserName)
+        Kimmo.clsDL.SaveSetting("password", Password)
+        Kimmo.clsDL.SaveSetting("blnConnected", "1")
 
         ' Short dates become two-digit day, two-digit month, then four-digit year.
-        Seldeto.clsDL.RegionalSettingsUpdateShortDate("dd/MM/yyyy")
+        Kimmo.clsDL.RegionalSettingsUpdateShortDate("dd/MM/yyyy")
 
-        Seldeto.WebSite.GotoPage("frmToday.aspx")
+        Kimmo.WebSite.GotoPage("frmToday.aspx")
 
     End Sub
 

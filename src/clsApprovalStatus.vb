@@ -41,14 +41,14 @@ Public Class clsApprovalStatus
 
             ' Val keeps only the leading number, so "12x" deletes ID 12 and text with no leading
             ' digits targets ID 0.
-            Seldeto.SQLCompact.RunQuery("delete from Approval_Status where ID = " & Val(UID), True)
+            Kimmo.SQLCompact.RunQuery("delete from Approval_Status where ID = " & Val(UID), True)
 
         Next i
 
     End Sub
 
     Shared Sub DeleteByID(StrID As String)
-        Seldeto.SQLCompact.RunQuery("delete from Approval_Status where ID = " & Val(StrID), True)
+        Kimmo.SQLCompact.RunQuery("delete from Approval_Status where ID = " & Val(StrID), True)
     End Sub
 
     Shared Sub DeleteForFile(StrID As String)
@@ -56,7 +56,7 @@ Public Class clsApprovalStatus
         ' This will delete the list of items if the SourceFile matches
         ' Saves me writing a loop into delete to delete 1 item.  I already have the delete function
 
-        Seldeto.SQLCompact.RunQuery("delete from [Approval_Status] where SourceFile = '" & Replace(StrID, "'", "''") & "';", True)
+        Kimmo.SQLCompact.RunQuery("delete from [Approval_Status] where SourceFile = '" & Replace(StrID, "'", "''") & "';", True)
 
     End Sub
 
@@ -65,7 +65,7 @@ Public Class clsApprovalStatus
         Dim ds As New DataSet
         Dim iCount As Integer
 
-        ds = Seldeto.SQLCompact.OpenDataSet("select count(ID) as Records from [Approval_Status]")
+        ds = Kimmo.SQLCompact.OpenDataSet("select count(ID) as Records from [Approval_Status]")
         ' count(ID) skips rows whose ID is NULL, and it always returns one row, even on an empty
         ' table.
         iCount = CInt(ds.Tables(0).Rows(0)("Records"))
@@ -76,7 +76,7 @@ Public Class clsApprovalStatus
 
     Public Shared Function Exists(ByVal sID As String) As Boolean
 
-        Return Seldeto.SQLCompact.RecordExists("Approval_Status", "ID", sID, "Long")
+        Return Kimmo.SQLCompact.RecordExists("Approval_Status", "ID", sID, "Long")
 
     End Function
 
@@ -86,7 +86,7 @@ Public Class clsApprovalStatus
         Dim ds As New DataSet
         Dim dr As DataRow
 
-        ds = Seldeto.SQLCompact.RecordSeek("Approval_Status", "ID", sID, "*", "Long")
+        ds = Kimmo.SQLCompact.RecordSeek("Approval_Status", "ID", sID, "*", "Long")
         ' Rows(0) throws when no record matches, so call Exists first if the ID may be absent.
         dr = ds.Tables(0).Rows(0)
         ID = Val(dr("ID").ToString)
@@ -97,26 +97,26 @@ Public Class clsApprovalStatus
 
     End Sub
     Shared Function IDByID(ByVal ID As Long) As String
-        Return Seldeto.SQLCompact.RecordReadToMv("Approval_Status", "ID", ID.ToString, "ID", ";", "Long")
+        Return Kimmo.SQLCompact.RecordReadToMv("Approval_Status", "ID", ID.ToString, "ID", ";", "Long")
     End Function
 
     Shared Function IDByDescription(ByVal Description As String) As String
-        Return Seldeto.SQLCompact.RecordReadToMv("Approval_Status", "Description", Description.ToString, "ID", ";", "String")
+        Return Kimmo.SQLCompact.RecordReadToMv("Approval_Status", "Description", Description.ToString, "ID", ";", "String")
     End Function
 
     Shared Function IDByID(ByVal ID As String) As String
-        Return Seldeto.SQLCompact.RecordReadToMv("Approval_Status", "ID", ID, "ID", ";", "Long")
+        Return Kimmo.SQLCompact.RecordReadToMv("Approval_Status", "ID", ID, "ID", ";", "Long")
     End Function
     Shared Function DescriptionByID(ByVal ID As String) As String
-        Return Seldeto.SQLCompact.RecordReadToMv("Approval_Status", "ID", ID, "Description", ";", "Long")
+        Return Kimmo.SQLCompact.RecordReadToMv("Approval_Status", "ID", ID, "Description", ";", "Long")
     End Function
 
     Shared Function IDList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-        Return Seldeto.SQLCompact.TableDistinctList("Approval_Status", "ID", "{0}", bAddNone, bIsDate, FldDelim)
+        Return Kimmo.SQLCompact.TableDistinctList("Approval_Status", "ID", "{0}", bAddNone, bIsDate, FldDelim)
     End Function
 
     Shared Function DescriptionList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-        Return Seldeto.SQLCompact.TableDistinctList("Approval_Status", "Description", "{0}", bAddNone, bIsDate, FldDelim)
+        Return Kimmo.SQLCompact.TableDistinctList("Approval_Status", "Description", "{0}", bAddNone, bIsDate, FldDelim)
     End Function
 
     Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As String)
@@ -133,7 +133,7 @@ Public Class clsApprovalStatus
 
         ' Rows tagged with this SourceFile are removed before any line is read. The quote is
         ' doubled so names that contain an apostrophe still match.
-        Seldeto.SQLCompact.RunQuery("delete from [Approval_Status] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
+        Kimmo.SQLCompact.RunQuery("delete from [Approval_Status] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
 
         ' Read
         aLines = Split(FileData, vbCrLf)
@@ -152,9 +152,9 @@ Public Class clsApprovalStatus
                 ' The ID is read again as max+1 for every line, so each insert sees the one before
                 ' it. With a current max of 7, three lines get IDs 8, 9 and 10; the first field of
                 ' the line is not used as the key.
-                lID = Val(Seldeto.SQLCompact.TableMaxValue("Approval_Status", "ID", "") + 1)
+                lID = Val(Kimmo.SQLCompact.TableMaxValue("Approval_Status", "ID", "") + 1)
                 sSQL = "INSERT INTO Approval_Status (ID,Description) VALUES (@ID,@Description)"
-                cmd = Seldeto.SQLCompact.OpenCommand(sSQL)
+                cmd = Kimmo.SQLCompact.OpenCommand(sSQL)
                 With cmd
                     .Parameters.Clear()
                     .Parameters.AddWithValue("@ID", lID)
@@ -162,7 +162,7 @@ Public Class clsApprovalStatus
                     .ExecuteNonQuery()
                     ' The shared connection is closed after every row, not once at the end of the
                     ' import.
-                    Seldeto.SQLCompact.Connection.Close()
+                    Kimmo.SQLCompact.Connection.Close()
                 End With
             End If
         Next i
@@ -177,7 +177,7 @@ Public Class clsApprovalStatus
         ' An ID of -1 means "assign one": it takes the next max+1 and is always inserted. A
         ' freshly constructed object keeps ID 0 and inserts with ID 0.
         If ID = -1 Then
-            ID = Seldeto.SQLCompact.TableMaxValue("Approval_Status", "ID", "") + 1
+            ID = Kimmo.SQLCompact.TableMaxValue("Approval_Status", "ID", "") + 1
             IsNew = True
         End If
 
@@ -188,13 +188,13 @@ Public Class clsApprovalStatus
             sSQL = "UPDATE Approval_Status SET ID = @ID, Description = @Description WHERE ID = @ID"
         End If
 
-        cmd = Seldeto.SQLCompact.OpenCommand(sSQL)
+        cmd = Kimmo.SQLCompact.OpenCommand(sSQL)
         With cmd
             .Parameters.Clear()
             .Parameters.AddWithValue("@ID", Val(ID))
             .Parameters.AddWithValue("@Description", Description)
             .ExecuteNonQuery()
-            Seldeto.SQLCompact.Connection.Close()
+            Kimmo.SQLCompact.Connection.Close()
         End With
 
         cmd.Dispose()
@@ -203,52 +203,52 @@ Public Class clsApprovalStatus
 
     Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid, ByVal SearchField As String, ByVal SearchFor As String)
 
-        Seldeto.clsFineUI.Grid.Clear(grdViews, "", "")
+        Kimmo.clsFineUI.Grid.Clear(grdViews, "", "")
 
-        Seldeto.clsFineUI.Grid.TableName = "Approval_Status"
-        Seldeto.clsFineUI.Grid.DataKeyNames = "ID"
-        Seldeto.clsFineUI.Grid.PageSize = 21
-        Seldeto.clsFineUI.Grid.AllowPaging = True
-        Seldeto.clsFineUI.Grid.AllowSorting = True
-        Seldeto.clsFineUI.Grid.LoadMask = False
-        Seldeto.clsFineUI.Grid.Title = "Approval Status"
-        Seldeto.clsFineUI.Grid.ShowBorder = False
-        Seldeto.clsFineUI.Grid.ShowHeader = False
-        Seldeto.clsFineUI.Grid.EnableRowNumber = False
-        Seldeto.clsFineUI.Grid.AutoHeight = True
-        Seldeto.clsFineUI.Grid.AutoPostBack = False
-        Seldeto.clsFineUI.Grid.EnableCheckBoxSelect = True
-        Seldeto.clsFineUI.Grid.AutoWidth = True
-        Seldeto.clsFineUI.Grid.EnableAlternateRowColor = True
-        Seldeto.clsFineUI.Grid.EnableCollapse = True
-        Seldeto.clsFineUI.Grid.EnableMouseOverColor = True
-        Seldeto.clsFineUI.Grid.EnableMultiSelect = True
-        Seldeto.clsFineUI.Grid.EnableViewState = False
-        Seldeto.clsFineUI.Grid.EnableAjax = True
-        Seldeto.clsFineUI.Grid.ColumnLines = True
-        Seldeto.clsFineUI.Grid.ToolTipField = "Description"
-        Seldeto.clsFineUI.Grid.IsDatabasePaging = False
-        Seldeto.clsFineUI.Grid.ShowGridHeader = True
-        Seldeto.clsFineUI.Grid.EnableHeaderMenu = True
-        Seldeto.clsFineUI.Grid.EnableColumnHide = True
+        Kimmo.clsFineUI.Grid.TableName = "Approval_Status"
+        Kimmo.clsFineUI.Grid.DataKeyNames = "ID"
+        Kimmo.clsFineUI.Grid.PageSize = 21
+        Kimmo.clsFineUI.Grid.AllowPaging = True
+        Kimmo.clsFineUI.Grid.AllowSorting = True
+        Kimmo.clsFineUI.Grid.LoadMask = False
+        Kimmo.clsFineUI.Grid.Title = "Approval Status"
+        Kimmo.clsFineUI.Grid.ShowBorder = False
+        Kimmo.clsFineUI.Grid.ShowHeader = False
+        Kimmo.clsFineUI.Grid.EnableRowNumber = False
+        Kimmo.clsFineUI.Grid.AutoHeight = True
+        Kimmo.clsFineUI.Grid.AutoPostBack = False
+        Kimmo.clsFineUI.Grid.EnableCheckBoxSelect = True
+        Kimmo.clsFineUI.Grid.AutoWidth = True
+        Kimmo.clsFineUI.Grid.EnableAlternateRowColor = True
+        Kimmo.clsFineUI.Grid.EnableCollapse = True
+        Kimmo.clsFineUI.Grid.EnableMouseOverColor = True
+        Kimmo.clsFineUI.Grid.EnableMultiSelect = True
+        Kimmo.clsFineUI.Grid.EnableViewState = False
+        Kimmo.clsFineUI.Grid.EnableAjax = True
+        Kimmo.clsFineUI.Grid.ColumnLines = True
+        Kimmo.clsFineUI.Grid.ToolTipField = "Description"
+        Kimmo.clsFineUI.Grid.IsDatabasePaging = False
+        Kimmo.clsFineUI.Grid.ShowGridHeader = True
+        Kimmo.clsFineUI.Grid.EnableHeaderMenu = True
+        Kimmo.clsFineUI.Grid.EnableColumnHide = True
 
-        Seldeto.clsFineUI.Grid.AddColumn("ID", "ID", "{0}", "", "", False, "50", FineUI.TextAlign.Left, False)
-        Seldeto.clsFineUI.Grid.AddColumn("Description", "Description", "{0}", "", "", True, "90", FineUI.TextAlign.Left, False)
+        Kimmo.clsFineUI.Grid.AddColumn("ID", "ID", "{0}", "", "", False, "50", FineUI.TextAlign.Left, False)
+        Kimmo.clsFineUI.Grid.AddColumn("Description", "Description", "{0}", "", "", True, "90", FineUI.TextAlign.Left, False)
 
-        Seldeto.clsFineUI.Grid.AddEditCloneDelete()
-        Seldeto.clsFineUI.Grid.AddLikeComment()
+        Kimmo.clsFineUI.Grid.AddEditCloneDelete()
+        Kimmo.clsFineUI.Grid.AddLikeComment()
 
         ' The filter applies only when both the field and the text are non-empty. The match is a
         ' substring match on the quoted column.
         If Len(SearchField) > 0 And Len(SearchFor) > 0 Then
-            Seldeto.clsFineUI.Grid.Filter = QuoteIdentifier(SearchField) & " like '%" & Replace(SearchFor, "'", "''") & "%'"
+            Kimmo.clsFineUI.Grid.Filter = QuoteIdentifier(SearchField) & " like '%" & Replace(SearchFor, "'", "''") & "%'"
         End If
 
-        Seldeto.clsFineUI.Grid.OrderBy = "Description"
+        Kimmo.clsFineUI.Grid.OrderBy = "Description"
 
-        Seldeto.clsFineUI.Grid.BuildSelectCommand()
-        Seldeto.clsFineUI.Grid.UseSQLCompact = True
-        Seldeto.clsFineUI.Grid.Update(Nothing)
+        Kimmo.clsFineUI.Grid.BuildSelectCommand()
+        Kimmo.clsFineUI.Grid.UseSQLCompact = True
+        Kimmo.clsFineUI.Grid.Update(Nothing)
 
     End Sub
 

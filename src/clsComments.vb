@@ -26,7 +26,7 @@ Public Class clsComments
     ''' Builds and saves a new comment stamped with the server's local time. ID -1 makes Save take
     ''' the next free ID.
     ''' </summary>
-    Public Shared Sub Comments(ByVal sComment As String, ByVal sParentFile As String, ByVal iParentID As Integer, ByVal sParentName As String, ByVal iUserID As Integer, ByVal sUserName As String)
+    Public Shared Sub Comments(ByVal sComment As String, ByVal sParentFile As String, ByVal iParentID As Integer, ByVal sParentName As String, Optional ByVal iUserID As Integer = 0, Optional ByVal sUserName As String = "")
         Dim clsC As New clsComments
         clsC.IsNew = True
         clsC.ID = -1

@@ -1,7 +1,7 @@
 Imports System.Data.SqlServerCe
 Imports System.Data
 Imports System.ComponentModel
-Imports Seldeto
+Imports Kimmo
 
 ''' <summary>
 ''' This is an executive summary for one reporting date and workstream, stored in Executive_Summary.

@@ -1,6 +1,6 @@
 Imports System.Data.SqlServerCe
 Imports System.Data
-Imports Seldeto
+Imports Kimmo
 
 ''' <summary>
 ''' This is a file type record stored in GIS_FileTypes. A new instance starts with ID 0 and IsNew
@@ -54,7 +54,7 @@ Public Class clsGISFileTypes
 
         Dim ds As New System.Data.DataSet, rowCount As Integer
         ' count(ID) skips rows with a NULL ID. An empty table gives 0.
-        ds = Seldeto.SQLCompact.OpenDataSet("select count(ID) as Records from [GIS_FileTypes]")
+        ds = Kimmo.SQLCompact.OpenDataSet("select count(ID) as Records from [GIS_FileTypes]")
         rowCount = CInt(ds.Tables(0).Rows(0).Item("Records"))
         ds.Dispose()
         Return rowCount

@@ -4,8 +4,8 @@ Option Explicit On
 Imports Microsoft.VisualBasic
 Imports System
 Imports System.Data
-Imports Seldeto
-Imports Seldeto.SQLCompact
+Imports Kimmo
+Imports Kimmo.SQLCompact
 Imports System.Data.SqlServerCe
 
 ''' <summary>

@@ -1,6 +1,6 @@
 Imports System.Data
 Imports System.Data.SqlServerCe
-Imports Seldeto
+Imports Kimmo
 
 ''' <summary>
 ''' One instance holds one row of GIS_Pushpins. Read loads the row, Save or SaveOriginal writes it

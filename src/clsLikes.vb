@@ -48,7 +48,7 @@ Public Class clsLikes
 
 	''' <summary>update list of like records</summary>
 	''' <param name="mList">list of ids; non numerics or spaces are ok</param>
-	Public Shared Sub Likes(mList As String, Delim As String, sParentFile As String, sParentName As String, iUserID As Integer, sUserName As String)
+	Public Shared Sub Likes(mList As String, Delim As String, sParentFile As String, Optional sParentName As String = "", Optional iUserID As Integer = 0, Optional sUserName As String = "")
 		Dim iAge As Integer = 0
 		Dim sUserAge As Integer = 0
 		Dim sOldName As String = ""

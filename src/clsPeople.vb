@@ -2,9 +2,9 @@ Imports System
 Imports System.Web
 Imports System.Web.UI.WebControls
 Imports System.Data
-Imports Seldeto.SQLCompact
-Imports Seldeto.ReportExtensions
-Imports Seldeto.clsFineUI
+Imports Kimmo.SQLCompact
+Imports Kimmo.ReportExtensions
+Imports Kimmo.clsFineUI
 Imports System.Data.SqlServerCe
 
 Imports Microsoft.Reporting.WebForms

@@ -1,5 +1,5 @@
-Imports Seldeto
-Imports Seldeto.SQLCompact
+Imports Kimmo
+Imports Kimmo.SQLCompact
 
 ''' <summary>
 ''' This class holds one Photographs row and has shared helpers to query, list, import and delete

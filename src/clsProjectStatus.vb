@@ -1,6 +1,6 @@
 Imports FineUI
-Imports Seldeto
-Imports Seldeto.SQLCompact
+Imports Kimmo
+Imports Kimmo.SQLCompact
 
 Public Class clsProjectStatus
 
@@ -72,7 +72,7 @@ Public Class clsProjectStatus
     Public Shared Function Count() As Integer
 
         Dim ds As New DataSet
-        ds = Seldeto.SQLCompact.OpenDataSet("select count(ID) as Records from [Project_Status]")
+        ds = Kimmo.SQLCompact.OpenDataSet("select count(ID) as Records from [Project_Status]")
         ' count(ID) skips nulls and always returns exactly one row, even for an empty table.
         Dim nCount As Integer = CInt(ds.Tables(0).Rows(0).Item("Records"))
         ds.Dispose()
@@ -178,7 +178,7 @@ Public Class clsProjectStatus
                     .Parameters.AddWithValue("@ID", i)
                     .Parameters.AddWithValue("@Description", description)
                     .ExecuteNonQuery()
-                    Seldeto.SQLCompact.Connection.Close()
+                    Kimmo.SQLCompact.Connection.Close()
                 End With
             End If
         Next
@@ -208,7 +208,7 @@ Public Class clsProjectStatus
             .Parameters.AddWithValue("@Description", Me.Description)
             .ExecuteNonQuery()
         End With
-        Seldeto.SQLCompact.Connection.Close()
+        Kimmo.SQLCompact.Connection.Close()
         cmd.Dispose()
 
     End Sub

@@ -1,5 +1,5 @@
 Imports System.Text
-Imports Seldeto
+Imports Kimmo
 Imports HorizontalAlignmentValues = DocumentFormat.OpenXml.Spreadsheet.HorizontalAlignmentValues
 Imports VerticalAlignmentValues = DocumentFormat.OpenXml.Spreadsheet.VerticalAlignmentValues
 Imports OrientationValues = DocumentFormat.OpenXml.Spreadsheet.OrientationValues
@@ -13,7 +13,7 @@ Partial Public Class clsProjects
     Public Shared Sub Report_Presentation(ByVal strID As String)
         clsDL.SetParameter("ReportDone", "")
 
-        Dim myX As New Seldeto.MyExcel
+        Dim myX As New Kimmo.MyExcel
         Dim p As clsProjects
         Dim strCat As String
         Dim strTemplate As String
@@ -37,7 +37,7 @@ Partial Public Class clsProjects
 
         myX.Title = "Presentation - " & p.PortfolioName & " " & p.WorkstreamName & " " & p.ProjectName
         myX.SourceTemplate = strTemplate
-        myX.TargetFile = "~/Files/" & Seldeto.Files.File_CleanName(myX.Title) & ".xlsx"
+        myX.TargetFile = "~/Files/" & Kimmo.Files.File_CleanName(myX.Title) & ".xlsx"
 
         myX.OpenWorkBookFromTemplate()
         myX.ActivateWorkSheet("Presentation")
@@ -184,7 +184,7 @@ Partial Public Class clsProjects
     Public Shared Sub Report_WorkstreamSummaryDashboard(ByVal strPortfolio As String, ByVal strWorkstream As String)
         clsDL.SetParameter("ReportDone", "")
 
-        Dim myX As New Seldeto.MyExcel
+        Dim myX As New Kimmo.MyExcel
         Dim dt As DataTable, dr As DataRow
         Dim l As List(Of String)
         Dim strCategory As String
@@ -194,7 +194,7 @@ Partial Public Class clsProjects
 
         myX.Title = strPortfolio & " - " & strWorkstream
         myX.SourceTemplate = "~/Files/WorkstreamSummaryDashboard.xlsx"
-        myX.TargetFile = "~/Files/" & Seldeto.Files.File_CleanName("Workstream Summary Dashboard - " & myX.Title) & ".xlsx"
+        myX.TargetFile = "~/Files/" & Kimmo.Files.File_CleanName("Workstream Summary Dashboard - " & myX.Title) & ".xlsx"
 
         myX.OpenWorkBookFromTemplate()
 
@@ -266,13 +266,13 @@ Partial Public Class clsProjects
     Public Shared Sub Report_ProjectsByCategory(ByVal strPortfolio As String)
         clsDL.SetParameter("ReportDone", "")
 
-        Dim myX As New Seldeto.MyExcel
+        Dim myX As New Kimmo.MyExcel
         Dim dt As DataTable, dr As DataRow
         Dim strTotalProjects As String = ""
 
         myX.Title = strPortfolio
         myX.SourceTemplate = "~/Files/projects_by_category.xlsx"
-        myX.TargetFile = "~/Files/" & Seldeto.Files.File_CleanName("Portfolio Projects By Category - " & myX.Title) & ".xlsx"
+        myX.TargetFile = "~/Files/" & Kimmo.Files.File_CleanName("Portfolio Projects By Category - " & myX.Title) & ".xlsx"
 
         myX.OpenWorkBookFromTemplate()
         myX.Query = "SELECT COUNT(ID) AS Projects FROM Projects WHERE (PortfolioName = '" & Replace(strPortfolio, "'", "''") & "');"
@@ -387,13 +387,13 @@ Partial Public Class clsProjects
     Public Shared Sub Report_ProjectsByImplementationProgress(ByVal strPortfolio As String)
         clsDL.SetParameter("ReportDone", "")
 
-        Dim myX As New Seldeto.MyExcel
+        Dim myX As New Kimmo.MyExcel
         Dim dt As DataTable, dr As DataRow
         Dim strTotalProjects As String = ""
 
         myX.Title = strPortfolio
         myX.SourceTemplate = "~/Files/projects_by_implementation_progress.xlsx"
-        myX.TargetFile = "~/Files/" & Seldeto.Files.File_CleanName("Portfolio Projects By Implementation Progress - " & myX.Title) & ".xlsx"
+        myX.TargetFile = "~/Files/" & Kimmo.Files.File_CleanName("Portfolio Projects By Implementation Progress - " & myX.Title) & ".xlsx"
 
         myX.OpenWorkBookFromTemplate()
         myX.Query = "SELECT COUNT(ID) AS Projects FROM Projects WHERE (PortfolioName = '" & Replace(strPortfolio, "'", "''") & "');"

@@ -1,6 +1,6 @@
 Imports System.Drawing
 Imports DocumentFormat.OpenXml.Drawing.Charts
-Imports Seldeto
+Imports Kimmo
 Imports DocumentFormat.OpenXml.Spreadsheet
 Imports System.Web.HttpContext
 Imports SpreadsheetLight

@@ -3,9 +3,9 @@ Imports System.Data
 Imports System.Web.UI.WebControls
 Imports System.Data.SqlServerCe
 Imports System.IO
-Imports Seldeto
-Imports Seldeto.SQLCompact
-Imports Seldeto.Files
+Imports Kimmo
+Imports Kimmo.SQLCompact
+Imports Kimmo.Files
 
 Imports System.Web.UI.DataVisualization.Charting
 

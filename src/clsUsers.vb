@@ -1,6 +1,6 @@
 Imports System.Data.SqlServerCe
-Imports Seldeto.SQLCompact
-Imports Seldeto.clsFineUI
+Imports Kimmo.SQLCompact
+Imports Kimmo.clsFineUI
 
 Public Class clsUsers
     Public Property ID As Long = 0

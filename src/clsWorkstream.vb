@@ -1,4 +1,4 @@
-Imports Seldeto
+Imports Kimmo
 
 ''' <summary>
 ''' One row of the Workstream table. Instance members read and save a single record, and shared
@@ -245,18 +245,18 @@ Public Class clsWorkstream
     Dim RID As String
     For ri = 0 To Records.Count - 1
       RID = Records(ri).ToString
-      Seldeto.SQLCompact.RunQuery("delete from Workstream where ID = " & Val(RID), True)
+      Kimmo.SQLCompact.RunQuery("delete from Workstream where ID = " & Val(RID), True)
     Next
   End Sub
   Public Shared Sub DeleteByID(ByVal StrID As String)
-    Seldeto.SQLCompact.RunQuery("delete from Workstream where ID = " & Val(StrID), True)
+    Kimmo.SQLCompact.RunQuery("delete from Workstream where ID = " & Val(StrID), True)
   End Sub
   ''' <summary>
   ''' Single quotes are doubled so the file name stays inside the string literal. Every row tagged
   ''' with that file is removed.
   ''' </summary>
   Public Shared Sub DeleteForFile(ByVal StrID As String)
-    Seldeto.SQLCompact.RunQuery("delete from [Workstream] where SourceFile = '" & Replace(StrID, "'", "''") & "';", True)
+    Kimmo.SQLCompact.RunQuery("delete from [Workstream] where SourceFile = '" & Replace(StrID, "'", "''") & "';", True)
   End Sub
 
   ''' <summary>
@@ -264,7 +264,7 @@ Public Class clsWorkstream
   ''' </summary>
   Public Shared Function Count() As Integer
     Dim DTS As New DataSet
-    DTS = Seldeto.SQLCompact.OpenDataSet("select count(ID) as Records from [Workstream]")
+    DTS = Kimmo.SQLCompact.OpenDataSet("select count(ID) as Records from [Workstream]")
     Count = CInt(DTS.Tables(0).Rows(0).Item("Records"))
     DTS.Dispose()
 
@@ -274,7 +274,7 @@ Public Class clsWorkstream
   ''' </summary>
   Public Shared Function Exists(ByVal sID As String) As Boolean
     Try
-      Exists = Seldeto.SQLCompact.RecordExists("Workstream", "ID", sID, "Long")
+      Exists = Kimmo.SQLCompact.RecordExists("Workstream", "ID", sID, "Long")
     Catch ex As Exception
       Exists = False
     End Try
@@ -286,16 +286,16 @@ Public Class clsWorkstream
   ''' throws, it stays empty and marks the report as unfinished.
   ''' </summary>
   Public Shared Sub Report_ExecutiveSummary(ByVal strID As String)
-    Seldeto.clsDL.SetParameter("ReportDone", "")
+    Kimmo.clsDL.SetParameter("ReportDone", "")
     Dim oWorkstream As New clsWorkstream
-    Dim Excel As New Seldeto.MyExcel
+    Dim Excel As New Kimmo.MyExcel
     Dim FN As String = ""
 
     oWorkstream.Read(strID)
     Excel.SourceTemplate = "~/Files/executive_summary.xlsx"
     ' The file name comes only from the portfolio and description, so two workstreams with the
     ' same pair get the same target file.
-    Excel.TargetFile = "~/Files/" & Seldeto.Files.File_CleanName(oWorkstream.PortfolioName & " - " & oWorkstream.Description) & ".xlsx"
+    Excel.TargetFile = "~/Files/" & Kimmo.Files.File_CleanName(oWorkstream.PortfolioName & " - " & oWorkstream.Description) & ".xlsx"
     Excel.OpenWorkBookFromTemplate()
     Excel.Title = oWorkstream.PortfolioName & " - " & oWorkstream.Description
     With Excel
@@ -337,9 +337,9 @@ Public Class clsWorkstream
       .SaveAsImage(True)
       ' PDFFileName is read only after SaveAsImage has run, and it is stored under the setting
       ' "file".
-      Seldeto.clsDL.SaveSetting("file", .PDFFileName)
+      Kimmo.clsDL.SaveSetting("file", .PDFFileName)
     End With
-    Seldeto.clsDL.SetParameter("ReportDone", "1")
+    Kimmo.clsDL.SetParameter("ReportDone", "1")
   End Sub
 
   ''' <summary>
@@ -348,7 +348,7 @@ Public Class clsWorkstream
   ''' </summary>
   Public Sub Read(ByVal sID As String)
     Dim DTS As New DataSet
-    DTS = Seldeto.SQLCompact.RecordSeek("Workstream", "ID", sID, "*", "Long")
+    DTS = Kimmo.SQLCompact.RecordSeek("Workstream", "ID", sID, "*", "Long")
     With DTS.Tables(0).Rows(0)
       ' Calling ToString first turns DBNull into "", and Val turns that into 0, so NULL numeric
       ' columns load as 0.
@@ -389,127 +389,127 @@ Public Class clsWorkstream
   ''' give several IDs.
   ''' </summary>
   Public Shared Function IDByID(ByVal ID As Long) As String
-    IDByID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ID", ID.ToString, "ID", ";", "Long")
+    IDByID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ID", ID.ToString, "ID", ";", "Long")
   End Function
   Public Shared Function IDByDescription(ByVal Description As String) As String
-    IDByDescription = Seldeto.SQLCompact.RecordReadToMv("Workstream", "Description", Description.ToString, "ID", ";", "String")
+    IDByDescription = Kimmo.SQLCompact.RecordReadToMv("Workstream", "Description", Description.ToString, "ID", ";", "String")
   End Function
   Public Shared Function IDByStakeholder(ByVal Stakeholder As String) As String
-    IDByStakeholder = Seldeto.SQLCompact.RecordReadToMv("Workstream", "Stakeholder", Stakeholder.ToString, "ID", ";", "String")
+    IDByStakeholder = Kimmo.SQLCompact.RecordReadToMv("Workstream", "Stakeholder", Stakeholder.ToString, "ID", ";", "String")
   End Function
   Public Shared Function IDByProjectType(ByVal ProjectType As String) As String
-    IDByProjectType = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ProjectType", ProjectType.ToString, "ID", ";", "String")
+    IDByProjectType = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ProjectType", ProjectType.ToString, "ID", ";", "String")
   End Function
   ''' <summary>
   ''' The date is passed as text in the current culture's format.
   ''' </summary>
   Public Shared Function IDByReportingDate(ByVal ReportingDate As Date) As String
-    IDByReportingDate = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ReportingDate", ReportingDate.ToString, "ID", ";", "Date")
+    IDByReportingDate = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ReportingDate", ReportingDate.ToString, "ID", ";", "Date")
   End Function
   Public Shared Function IDByByPersonID(ByVal ByPersonID As Long) As String
-    IDByByPersonID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ByPersonID", ByPersonID.ToString, "ID", ";", "Long")
+    IDByByPersonID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ByPersonID", ByPersonID.ToString, "ID", ";", "Long")
   End Function
   Public Shared Function IDByByPersonName(ByVal ByPersonName As String) As String
-    IDByByPersonName = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ByPersonName", ByPersonName.ToString, "ID", ";", "String")
+    IDByByPersonName = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ByPersonName", ByPersonName.ToString, "ID", ";", "String")
   End Function
   Public Shared Function IDByForPersonID(ByVal ForPersonID As Long) As String
-    IDByForPersonID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ForPersonID", ForPersonID.ToString, "ID", ";", "Long")
+    IDByForPersonID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ForPersonID", ForPersonID.ToString, "ID", ";", "Long")
   End Function
   Public Shared Function IDByForPersonName(ByVal ForPersonName As String) As String
-    IDByForPersonName = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ForPersonName", ForPersonName.ToString, "ID", ";", "String")
+    IDByForPersonName = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ForPersonName", ForPersonName.ToString, "ID", ";", "String")
   End Function
   Public Shared Function IDByTimeSheets(ByVal TimeSheets As String) As String
-    IDByTimeSheets = Seldeto.SQLCompact.RecordReadToMv("Workstream", "TimeSheets", TimeSheets.ToString, "ID", ";", "String")
+    IDByTimeSheets = Kimmo.SQLCompact.RecordReadToMv("Workstream", "TimeSheets", TimeSheets.ToString, "ID", ";", "String")
   End Function
   Public Shared Function IDByExpenditure(ByVal Expenditure As String) As String
-    IDByExpenditure = Seldeto.SQLCompact.RecordReadToMv("Workstream", "Expenditure", Expenditure.ToString, "ID", ";", "String")
+    IDByExpenditure = Kimmo.SQLCompact.RecordReadToMv("Workstream", "Expenditure", Expenditure.ToString, "ID", ";", "String")
   End Function
   ''' <summary>
   ''' This String overload passes the text through unchanged. The Long overload above formats the
   ''' number first.
   ''' </summary>
   Public Shared Function IDByID(ByVal ID As String) As String
-    IDByID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ID", ";", "Long")
+    IDByID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ID", ";", "Long")
   End Function
   Public Shared Function DescriptionByID(ByVal ID As String) As String
-    DescriptionByID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "Description", ";", "Long")
+    DescriptionByID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "Description", ";", "Long")
   End Function
   Public Shared Function StakeholderByID(ByVal ID As String) As String
-    StakeholderByID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "Stakeholder", ";", "Long")
+    StakeholderByID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "Stakeholder", ";", "Long")
   End Function
   Public Shared Function ProjectTypeByID(ByVal ID As String) As String
-    ProjectTypeByID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ProjectType", ";", "Long")
+    ProjectTypeByID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ProjectType", ";", "Long")
   End Function
   Public Shared Function ReportingDateByID(ByVal ID As String) As String
-    ReportingDateByID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ReportingDate", ";", "Long")
+    ReportingDateByID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ReportingDate", ";", "Long")
   End Function
   Public Shared Function ByPersonIDByID(ByVal ID As String) As String
-    ByPersonIDByID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ByPersonID", ";", "Long")
+    ByPersonIDByID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ByPersonID", ";", "Long")
   End Function
   Public Shared Function ByPersonNameByID(ByVal ID As String) As String
-    ByPersonNameByID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ByPersonName", ";", "Long")
+    ByPersonNameByID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ByPersonName", ";", "Long")
   End Function
   Public Shared Function ForPersonIDByID(ByVal ID As String) As String
-    ForPersonIDByID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ForPersonID", ";", "Long")
+    ForPersonIDByID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ForPersonID", ";", "Long")
   End Function
   Public Shared Function ForPersonNameByID(ByVal ID As String) As String
-    ForPersonNameByID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ForPersonName", ";", "Long")
+    ForPersonNameByID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "ForPersonName", ";", "Long")
   End Function
   Public Shared Function TimeSheetsByID(ByVal ID As String) As String
-    TimeSheetsByID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "TimeSheets", ";", "Long")
+    TimeSheetsByID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "TimeSheets", ";", "Long")
   End Function
   Public Shared Function ExpenditureByID(ByVal ID As String) As String
-    ExpenditureByID = Seldeto.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "Expenditure", ";", "Long")
+    ExpenditureByID = Kimmo.SQLCompact.RecordReadToMv("Workstream", "ID", ID, "Expenditure", ";", "Long")
   End Function
   Public Shared Function IDList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    IDList = Seldeto.SQLCompact.TableDistinctList("Workstream", "ID", "{0}", bAddNone, bIsDate, FldDelim)
+    IDList = Kimmo.SQLCompact.TableDistinctList("Workstream", "ID", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   ''' <summary>
   ''' Here the first argument is a full select statement instead of a table name. Quotes in the name
   ''' are doubled.
   ''' </summary>
   Public Shared Function IdOfPortfolioNameList(ByVal PortfolioName As String, Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    IdOfPortfolioNameList = Seldeto.SQLCompact.TableDistinctList("select ID from Workstream where PortfolioName = '" & Replace(PortfolioName, "'", "''") & "';", "ID", "{0}", bAddNone, bIsDate, FldDelim)
+    IdOfPortfolioNameList = Kimmo.SQLCompact.TableDistinctList("select ID from Workstream where PortfolioName = '" & Replace(PortfolioName, "'", "''") & "';", "ID", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function PortfolioNameList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    PortfolioNameList = Seldeto.SQLCompact.TableDistinctList("Workstream", "PortfolioName", "{0}", bAddNone, bIsDate, FldDelim)
+    PortfolioNameList = Kimmo.SQLCompact.TableDistinctList("Workstream", "PortfolioName", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function DescriptionList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    DescriptionList = Seldeto.SQLCompact.TableDistinctList("Workstream", "Description", "{0}", bAddNone, bIsDate, FldDelim)
+    DescriptionList = Kimmo.SQLCompact.TableDistinctList("Workstream", "Description", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function DescriptionListOfPortfolio(ByVal strPortfolio As String, Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
     ' The order by clause sorts the descriptions alphabetically within the portfolio.
-    DescriptionListOfPortfolio = Seldeto.SQLCompact.TableDistinctList("select Description from Workstream where PortfolioName = '" & Replace(strPortfolio, "'", "''") & "' order by Description;", "Description", "{0}", bAddNone, bIsDate, FldDelim)
+    DescriptionListOfPortfolio = Kimmo.SQLCompact.TableDistinctList("select Description from Workstream where PortfolioName = '" & Replace(strPortfolio, "'", "''") & "' order by Description;", "Description", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function StakeholderList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    StakeholderList = Seldeto.SQLCompact.TableDistinctList("Workstream", "Stakeholder", "{0}", bAddNone, bIsDate, FldDelim)
+    StakeholderList = Kimmo.SQLCompact.TableDistinctList("Workstream", "Stakeholder", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function ProjectTypeList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    ProjectTypeList = Seldeto.SQLCompact.TableDistinctList("Workstream", "ProjectType", "{0}", bAddNone, bIsDate, FldDelim)
+    ProjectTypeList = Kimmo.SQLCompact.TableDistinctList("Workstream", "ProjectType", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function ReportingDateList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    ReportingDateList = Seldeto.SQLCompact.TableDistinctList("Workstream", "ReportingDate", "{0}", bAddNone, bIsDate, FldDelim)
+    ReportingDateList = Kimmo.SQLCompact.TableDistinctList("Workstream", "ReportingDate", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function ByPersonIDList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    ByPersonIDList = Seldeto.SQLCompact.TableDistinctList("Workstream", "ByPersonID", "{0}", bAddNone, bIsDate, FldDelim)
+    ByPersonIDList = Kimmo.SQLCompact.TableDistinctList("Workstream", "ByPersonID", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function ByPersonNameList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    ByPersonNameList = Seldeto.SQLCompact.TableDistinctList("Workstream", "ByPersonName", "{0}", bAddNone, bIsDate, FldDelim)
+    ByPersonNameList = Kimmo.SQLCompact.TableDistinctList("Workstream", "ByPersonName", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function ForPersonIDList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    ForPersonIDList = Seldeto.SQLCompact.TableDistinctList("Workstream", "ForPersonID", "{0}", bAddNone, bIsDate, FldDelim)
+    ForPersonIDList = Kimmo.SQLCompact.TableDistinctList("Workstream", "ForPersonID", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function ForPersonNameList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    ForPersonNameList = Seldeto.SQLCompact.TableDistinctList("Workstream", "ForPersonName", "{0}", bAddNone, bIsDate, FldDelim)
+    ForPersonNameList = Kimmo.SQLCompact.TableDistinctList("Workstream", "ForPersonName", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function ForPortfollioNameList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    ForPortfollioNameList = Seldeto.SQLCompact.TableDistinctList("Workstream", "ForPersonName", "{0}", bAddNone, bIsDate, FldDelim)
+    ForPortfollioNameList = Kimmo.SQLCompact.TableDistinctList("Workstream", "ForPersonName", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function TimeSheetsList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    TimeSheetsList = Seldeto.SQLCompact.TableDistinctList("Workstream", "TimeSheets", "{0}", bAddNone, bIsDate, FldDelim)
+    TimeSheetsList = Kimmo.SQLCompact.TableDistinctList("Workstream", "TimeSheets", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Function ExpenditureList(Optional ByVal bAddNone As Boolean = False, Optional ByVal bIsDate As Boolean = False, Optional ByVal FldDelim As String = ";") As List(Of String)
-    ExpenditureList = Seldeto.SQLCompact.TableDistinctList("Workstream", "Expenditure", "{0}", bAddNone, bIsDate, FldDelim)
+    ExpenditureList = Kimmo.SQLCompact.TableDistinctList("Workstream", "Expenditure", "{0}", bAddNone, bIsDate, FldDelim)
   End Function
   Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As String)
     Dim oCMD As New SqlServerCe.SqlCeCommand
@@ -533,7 +533,7 @@ Public Class clsWorkstream
     Dim Expenditure As String
     ' Rows already tagged with this SourceFile are deleted before any line of the new data is
     ' read.
-    Seldeto.SQLCompact.RunQuery("delete from [Workstream] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
+    Kimmo.SQLCompact.RunQuery("delete from [Workstream] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
 
     LineNo = LBound(Lines)
     LineMax = UBound(Lines)
@@ -561,10 +561,10 @@ Public Class clsWorkstream
 
         ' The next ID is looked up again for each line, because every insert raises the table
         ' maximum. For example, with a maximum of 41 the first line gets 42 and the next gets 43.
-        ID = Val(Seldeto.SQLCompact.TableMaxValue("Workstream", "ID", "") + 1)
+        ID = Val(Kimmo.SQLCompact.TableMaxValue("Workstream", "ID", "") + 1)
 
         SQL = "INSERT INTO Workstream (ID,Description,Stakeholder,ProjectType,ReportingDate,ByPersonID,ByPersonName,ForPersonID,ForPersonName,TimeSheets,Expenditure) VALUES (@ID,@Description,@Stakeholder,@ProjectType,@ReportingDate,@ByPersonID,@ByPersonName,@ForPersonID,@ForPersonName,@TimeSheets,@Expenditure)"
-        oCMD = Seldeto.SQLCompact.OpenCommand(SQL)
+        oCMD = Kimmo.SQLCompact.OpenCommand(SQL)
         With oCMD
           .Parameters.Clear()
           .Parameters.AddWithValue("@ID", ID)
@@ -588,7 +588,7 @@ Public Class clsWorkstream
 
           .ExecuteNonQuery()
           ' The shared connection is closed after every row.
-          Seldeto.SQLCompact.Connection.Close()
+          Kimmo.SQLCompact.Connection.Close()
         End With
       End If
     Next
@@ -608,21 +608,21 @@ Public Class clsWorkstream
     ' An ID of -1 asks for a new key, the current maximum plus one, and forces an insert even on a
     ' record that was read from the table.
     If Me.ID = -1 Then
-      Me.ID = Seldeto.SQLCompact.TableMaxValue(Table, PrimaryKey, "") + 1
+      Me.ID = Kimmo.SQLCompact.TableMaxValue(Table, PrimaryKey, "") + 1
       Me.IsNew = True
     End If
     ' "*" is replaced for good by the table's real column list. Later saves on this object reuse
     ' that list instead of asking the table again.
     If Me.FieldsToUpdate = "*" Then
-      Me.FieldsToUpdate = Seldeto.SQLCompact.Table_FieldNames(Table, False, ",")
+      Me.FieldsToUpdate = Kimmo.SQLCompact.Table_FieldNames(Table, False, ",")
     End If
-    Dim ParameterFields As String = Seldeto.clsDL.MvPrefixBy(Me.FieldsToUpdate, "@", ",")
+    Dim ParameterFields As String = Kimmo.clsDL.MvPrefixBy(Me.FieldsToUpdate, "@", ",")
     If Me.IsNew Then
-      sql = Seldeto.clsDL.BuildInsertCommand(Table, Me.FieldsToUpdate, ",")
+      sql = Kimmo.clsDL.BuildInsertCommand(Table, Me.FieldsToUpdate, ",")
     Else
-      sql = Seldeto.clsDL.BuildUpdateCommand(Table, Me.FieldsToUpdate, PrimaryKey, ",")
+      sql = Kimmo.clsDL.BuildUpdateCommand(Table, Me.FieldsToUpdate, PrimaryKey, ",")
     End If
-    oCMD = Seldeto.SQLCompact.OpenCommand(sql)
+    oCMD = Kimmo.SQLCompact.OpenCommand(sql)
 
     FieldValues = Split(Me.FieldsToUpdate, ",")
     LineMax = UBound(FieldValues)
@@ -632,22 +632,22 @@ Public Class clsWorkstream
         FieldName = FieldValues(LineNo).ToString
         ' A field counts as a date field only when MvSearch returns a value above zero for it in
         ' DateFields.
-        iMV = Seldeto.clsDL.MvSearch(Me.DateFields, FieldName, ",")
+        iMV = Kimmo.clsDL.MvSearch(Me.DateFields, FieldName, ",")
         If iMV > 0 Then
           If Len(FieldName) = 0 Then
             .Parameters.AddWithValue("@" & FieldName, DBNull.Value)
           Else
             ' A Nothing ReportingDate fails IsDate and is saved as NULL, not as a default date.
-            .Parameters.AddWithValue("@" & FieldName, IIf(IsDate(Seldeto.clsDL.PropertyGet(Me, FieldName)), CDate(Seldeto.clsDL.PropertyGet(Me, FieldName)), DBNull.Value))
+            .Parameters.AddWithValue("@" & FieldName, IIf(IsDate(Kimmo.clsDL.PropertyGet(Me, FieldName)), CDate(Kimmo.clsDL.PropertyGet(Me, FieldName)), DBNull.Value))
           End If
         Else
           ' Each name in FieldsToUpdate is read from this object through PropertyGet, so every
           ' listed column needs a property of the same name.
-          .Parameters.AddWithValue("@" & FieldName, Seldeto.clsDL.PropertyGet(Me, FieldName))
+          .Parameters.AddWithValue("@" & FieldName, Kimmo.clsDL.PropertyGet(Me, FieldName))
         End If
       Next
       .ExecuteNonQuery()
-      Seldeto.SQLCompact.Connection.Close()
+      Kimmo.SQLCompact.Connection.Close()
     End With
     oCMD.Dispose()
 
@@ -657,52 +657,52 @@ Public Class clsWorkstream
 
     ' Grid settings are held on the shared Grid object, so they are cleared before this table is
     ' set up.
-    Seldeto.clsFineUI.Grid.Clear(grdViews)
-    Seldeto.clsFineUI.Grid.TableName = "Workstream"
-    Seldeto.clsFineUI.Grid.DataKeyNames = "ID"
+    Kimmo.clsFineUI.Grid.Clear(grdViews)
+    Kimmo.clsFineUI.Grid.TableName = "Workstream"
+    Kimmo.clsFineUI.Grid.DataKeyNames = "ID"
     ' IsDatabasePaging is False, so all matching rows are loaded and the grid pages them 21 at a
     ' time.
-    Seldeto.clsFineUI.Grid.PageSize = 21
-    Seldeto.clsFineUI.Grid.AllowPaging = True
-    Seldeto.clsFineUI.Grid.AllowSorting = True
-    Seldeto.clsFineUI.Grid.LoadMask = False
-    Seldeto.clsFineUI.Grid.Title = "Workstream"
-    Seldeto.clsFineUI.Grid.ShowBorder = False
-    Seldeto.clsFineUI.Grid.ShowHeader = False
+    Kimmo.clsFineUI.Grid.PageSize = 21
+    Kimmo.clsFineUI.Grid.AllowPaging = True
+    Kimmo.clsFineUI.Grid.AllowSorting = True
+    Kimmo.clsFineUI.Grid.LoadMask = False
+    Kimmo.clsFineUI.Grid.Title = "Workstream"
+    Kimmo.clsFineUI.Grid.ShowBorder = False
+    Kimmo.clsFineUI.Grid.ShowHeader = False
     'this is the box heading that the grid control can provide
-    Seldeto.clsFineUI.Grid.EnableRowNumber = False
-    Seldeto.clsFineUI.Grid.AutoHeight = True
+    Kimmo.clsFineUI.Grid.EnableRowNumber = False
+    Kimmo.clsFineUI.Grid.AutoHeight = True
     'adjust so there are no scroll bars
-    Seldeto.clsFineUI.Grid.AutoPostBack = False
-    Seldeto.clsFineUI.Grid.EnableCheckBoxSelect = True
-    Seldeto.clsFineUI.Grid.AutoWidth = True
-    Seldeto.clsFineUI.Grid.EnableAlternateRowColor = True
-    Seldeto.clsFineUI.Grid.EnableCollapse = True
-    Seldeto.clsFineUI.Grid.EnableMouseOverColor = True
-    Seldeto.clsFineUI.Grid.EnableMultiSelect = True
-    Seldeto.clsFineUI.Grid.EnableViewState = False
-    Seldeto.clsFineUI.Grid.EnableAjax = True
-    Seldeto.clsFineUI.Grid.ColumnLines = True
-    Seldeto.clsFineUI.Grid.ToolTipField = "Description"
-    Seldeto.clsFineUI.Grid.IsDatabasePaging = False
-    Seldeto.clsFineUI.Grid.ShowGridHeader = True
-    Seldeto.clsFineUI.Grid.EnableHeaderMenu = True
-    Seldeto.clsFineUI.Grid.EnableColumnHide = True
-    Seldeto.clsFineUI.Grid.AddColumn("ID", "ID", "{0}", , "", False, "50")
-    Seldeto.clsFineUI.Grid.AddColumn("PortfolioName", "Portfolio", "{0}", , "", False, "100")
+    Kimmo.clsFineUI.Grid.AutoPostBack = False
+    Kimmo.clsFineUI.Grid.EnableCheckBoxSelect = True
+    Kimmo.clsFineUI.Grid.AutoWidth = True
+    Kimmo.clsFineUI.Grid.EnableAlternateRowColor = True
+    Kimmo.clsFineUI.Grid.EnableCollapse = True
+    Kimmo.clsFineUI.Grid.EnableMouseOverColor = True
+    Kimmo.clsFineUI.Grid.EnableMultiSelect = True
+    Kimmo.clsFineUI.Grid.EnableViewState = False
+    Kimmo.clsFineUI.Grid.EnableAjax = True
+    Kimmo.clsFineUI.Grid.ColumnLines = True
+    Kimmo.clsFineUI.Grid.ToolTipField = "Description"
+    Kimmo.clsFineUI.Grid.IsDatabasePaging = False
+    Kimmo.clsFineUI.Grid.ShowGridHeader = True
+    Kimmo.clsFineUI.Grid.EnableHeaderMenu = True
+    Kimmo.clsFineUI.Grid.EnableColumnHide = True
+    Kimmo.clsFineUI.Grid.AddColumn("ID", "ID", "{0}", , "", False, "50")
+    Kimmo.clsFineUI.Grid.AddColumn("PortfolioName", "Portfolio", "{0}", , "", False, "100")
 
-    Seldeto.clsFineUI.Grid.AddColumn("Description", "Description", "{0}", , "", True, "90")
-    Seldeto.clsFineUI.Grid.AddColumn("Stakeholder", "Stakeholder", "{0}", , "", False, "100")
+    Kimmo.clsFineUI.Grid.AddColumn("Description", "Description", "{0}", , "", True, "90")
+    Kimmo.clsFineUI.Grid.AddColumn("Stakeholder", "Stakeholder", "{0}", , "", False, "100")
 
-    Seldeto.clsFineUI.Grid.AddEditCloneDelete()
-    Seldeto.clsFineUI.Grid.AddLikeComment()
+    Kimmo.clsFineUI.Grid.AddEditCloneDelete()
+    Kimmo.clsFineUI.Grid.AddLikeComment()
     ' A search applies only when both the field and the text are non-empty. Otherwise every row is
     ' shown.
     If Len(SearchField) > 0 And Len(SearchFor) > 0 Then
       Dim FilterField As String = ""
       ' SearchField is matched case-insensitively against the real column names, so only a known
       ' column name reaches the SQL. An unknown field adds no filter.
-      For Each FieldName As String In Split(Seldeto.SQLCompact.Table_FieldNames("Workstream", False, ","), ",")
+      For Each FieldName As String In Split(Kimmo.SQLCompact.Table_FieldNames("Workstream", False, ","), ",")
         If String.Equals(FieldName.Trim, SearchField.Trim, StringComparison.OrdinalIgnoreCase) Then
           FilterField = FieldName.Trim
           Exit For
@@ -710,14 +710,14 @@ Public Class clsWorkstream
       Next
       If Len(FilterField) > 0 Then
         ' This is a substring match. % and _ typed into SearchFor act as wildcards.
-        Seldeto.clsFineUI.Grid.Filter = FilterField & " like '%" & Replace(SearchFor, "'", "''") & "%'"
+        Kimmo.clsFineUI.Grid.Filter = FilterField & " like '%" & Replace(SearchFor, "'", "''") & "%'"
       End If
     End If
     ' Rows are sorted by stakeholder first, then description.
-    Seldeto.clsFineUI.Grid.OrderBy = "Stakeholder,Description"
-    Seldeto.clsFineUI.Grid.BuildSelectCommand()
-    Seldeto.clsFineUI.Grid.UseSQLCompact = True
-    Seldeto.clsFineUI.Grid.Update()
+    Kimmo.clsFineUI.Grid.OrderBy = "Stakeholder,Description"
+    Kimmo.clsFineUI.Grid.BuildSelectCommand()
+    Kimmo.clsFineUI.Grid.UseSQLCompact = True
+    Kimmo.clsFineUI.Grid.Update()
 
   End Sub
 

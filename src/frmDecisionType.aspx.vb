@@ -1,4 +1,4 @@
-Imports Seldeto
+Imports Kimmo
 Imports BingMaps
 Imports System.IO
 Imports FineUI

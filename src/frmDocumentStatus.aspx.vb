@@ -1,6 +1,6 @@
 Imports System.Web.UI
 Imports FineUI
-Imports Seldeto
+Imports Kimmo
 
 Partial Public Class frmDocumentStatus
     Inherits System.Web.UI.Page
@@ -151,7 +151,7 @@ Partial Public Class frmDocumentStatus
         regLeft.Title = "Document Status"
         regLeft.Title = "Document Status"
         frmComment.Hidden = True
-        clsDocumentStatus.ShowGrid(Me.grdViews)
+        clsDocumentStatus.ShowGrid(Me.grdViews, "", "")
     End Sub
 
     Private Sub Edit(StrID As String)

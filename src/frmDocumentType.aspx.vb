@@ -1,8 +1,8 @@
-Imports Seldeto
-Imports Seldeto.clsDL
-Imports Seldeto.sa
-Imports Seldeto.fs
-Imports Seldeto.DI
+Imports Kimmo
+Imports Kimmo.clsDL
+Imports Kimmo.sa
+Imports Kimmo.fs
+Imports Kimmo.DI
 
 Public Class frmDocumentType
 

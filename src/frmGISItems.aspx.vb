@@ -1,8 +1,8 @@
 Imports FineUI
-Imports Seldeto
-Imports Seldeto.clsFineUI
-Imports Seldeto.clsFineUI.ToolBar
-Imports Seldeto.WebSite
+Imports Kimmo
+Imports Kimmo.clsFineUI
+Imports Kimmo.clsFineUI.ToolBar
+Imports Kimmo.WebSite
 Imports System.Web.UI
 
 Public Class frmGISItems

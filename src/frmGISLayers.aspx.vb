@@ -1,5 +1,5 @@
 Imports FineUI
-Imports Seldeto
+Imports Kimmo
 
 Public Class frmGISLayers
     Inherits System.Web.UI.Page
@@ -12,24 +12,24 @@ Public Class frmGISLayers
     Dim cancelScript As String
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        cmdApplyComment = Seldeto.clsFineUI.ToolBar.AddButton(tblComment, "cmdApplyComment", "Add Comment", CType(1, Icon), "", "Add a comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        cmdCancelComment = Seldeto.clsFineUI.ToolBar.AddButton(tblComment, "cmdCancelComment", "Cancel", CType(283, Icon), "", "Cancel the comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        cmdApplyComment = Kimmo.clsFineUI.ToolBar.AddButton(tblComment, "cmdApplyComment", "Add Comment", CType(1, Icon), "", "Add a comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        cmdCancelComment = Kimmo.clsFineUI.ToolBar.AddButton(tblComment, "cmdCancelComment", "Cancel", CType(283, Icon), "", "Cancel the comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
 
-        btNew = Seldeto.clsFineUI.ToolBar.AddButton(tblLeft, "buttNew", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btEdit = Seldeto.clsFineUI.ToolBar.AddButton(tblLeft, "buttEdit", "Edit", Icon.None, "~/images/edit16.gif", "Edit record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btClone = Seldeto.clsFineUI.ToolBar.AddButton(tblLeft, "buttClone", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btDelete = Seldeto.clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttDelete", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btReport = Seldeto.clsFineUI.ToolBar.AddButton(tblLeft, "buttReport", "Report", Icon.None, "~/images/report16.gif", "View all records", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btPrint = Seldeto.clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttPrint", "Print", Icon.None, "~/images/print.gif", "Print All Records", "frmReports.aspx?report=gislayers", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        Seldeto.clsFineUI.ToolBar.AddFill(tblLeft)
-        btSearch = Seldeto.clsFineUI.ToolBar.AddTriggerBox(tblLeft, "btSearch", "Search", "", CType(1, TriggerIcon), "Search for records", 300)
+        btNew = Kimmo.clsFineUI.ToolBar.AddButton(tblLeft, "buttNew", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btEdit = Kimmo.clsFineUI.ToolBar.AddButton(tblLeft, "buttEdit", "Edit", Icon.None, "~/images/edit16.gif", "Edit record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btClone = Kimmo.clsFineUI.ToolBar.AddButton(tblLeft, "buttClone", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btDelete = Kimmo.clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttDelete", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btReport = Kimmo.clsFineUI.ToolBar.AddButton(tblLeft, "buttReport", "Report", Icon.None, "~/images/report16.gif", "View all records", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btPrint = Kimmo.clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttPrint", "Print", Icon.None, "~/images/print.gif", "Print All Records", "frmReports.aspx?report=gislayers", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        Kimmo.clsFineUI.ToolBar.AddFill(tblLeft)
+        btSearch = Kimmo.clsFineUI.ToolBar.AddTriggerBox(tblLeft, "btSearch", "Search", "", CType(1, TriggerIcon), "Search for records", 300)
 
-        btNew1 = Seldeto.clsFineUI.ToolBar.AddButton(tblCenter, "buttNew1", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btSave = Seldeto.clsFineUI.ToolBar.AddButton(tblCenter, "buttSave", "Save", Icon.None, "~/images/save16.gif", "Save record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btClone1 = Seldeto.clsFineUI.ToolBar.AddButton(tblCenter, "buttClone1", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btDelete1 = Seldeto.clsFineUI.ToolBar.AddButton(tblCenter, "buttDelete1", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btLike1 = Seldeto.clsFineUI.ToolBar.AddButton(tblCenter, "btLike1", "", Icon.None, "~/images/like.gif", "I like", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btComment1 = Seldeto.clsFineUI.ToolBar.AddButton(tblCenter, "btComment1", "", Icon.None, "~/images/commentt16.gif", "Add a comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btNew1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "buttNew1", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btSave = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "buttSave", "Save", Icon.None, "~/images/save16.gif", "Save record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btClone1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "buttClone1", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btDelete1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "buttDelete1", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btLike1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "btLike1", "", Icon.None, "~/images/like.gif", "I like", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btComment1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "btComment1", "", Icon.None, "~/images/commentt16.gif", "Add a comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
 
         btSave.ValidateForms = {"SimpleForm1"}
 

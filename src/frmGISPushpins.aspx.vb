@@ -1,5 +1,5 @@
 Imports FineUI
-Imports Seldeto
+Imports Kimmo
 
 Partial Public Class frmGISPushpins
     Inherits System.Web.UI.Page
@@ -360,7 +360,7 @@ Partial Public Class frmGISPushpins
         End Select
     End Sub
     Protected Sub grdViews_RowDoubleClick(ByVal sender As Object, ByVal e As FineUI.GridRowClickEventArgs) Handles grdViews.RowDoubleClick
-        Dim strID As String = Seldeto.clsFineUI.Grid.RowID(grdViews, e.RowIndex, 0)
+        Dim strID As String = Kimmo.clsFineUI.Grid.RowID(grdViews, e.RowIndex, 0)
         edit(strID)
     End Sub
     Protected Sub grdViews_RowDataBound(ByVal sender As Object, ByVal e As FineUI.GridRowEventArgs) Handles grdViews.RowDataBound
@@ -485,8 +485,8 @@ Partial Public Class frmGISPushpins
         End If
         FilePath = FileToUpload.PostedFile.FileName
         clsFineUI.MyAlert("Import Gis Pushpins File", "You have selected to import a file." & vbCrLf & "Please ensure that this file meets the import requirements." & vbCrLf & vbCrLf & "File Name: " & FilePath)
-        StrFileData = Seldeto.Files.File_Data(FileToUpload)
-        StrTempID = Seldeto.Files.File_Token(FilePath, Seldeto.Files.FileTokenType.ttStripExtensionAndPath)
+        StrFileData = Kimmo.Files.File_Data(FileToUpload)
+        StrTempID = Kimmo.Files.File_Token(FilePath, Kimmo.Files.FileTokenType.ttStripExtensionAndPath)
         clsGISPushpins.ImportFile(StrTempID, StrFileData)
         Report()
         Exit Sub

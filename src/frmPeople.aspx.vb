@@ -1,5 +1,5 @@
 Imports FineUI
-Imports Seldeto
+Imports Kimmo
 
 Public Class frmPeople
     Inherits System.Web.UI.Page

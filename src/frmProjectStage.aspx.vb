@@ -2,7 +2,7 @@ Imports System
 Imports System.Web
 Imports System.Web.UI
 Imports FineUI
-Imports Seldeto
+Imports Kimmo
 Imports System.Web.UI.WebControls
 
 Partial Public Class frmProjectStage
@@ -155,7 +155,7 @@ Partial Public Class frmProjectStage
         regLeft.Title = "Project Stage"
         regLeft.Title = "Project Stage"
         frmComment.Hidden = True
-        clsProjectStage.ShowGrid(grdViews)
+        clsProjectStage.ShowGrid(grdViews, "", "")
     End Sub
 
     Private Sub Edit(ByVal StrID As String)

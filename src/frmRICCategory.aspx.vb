@@ -1,5 +1,5 @@
 Imports FineUI
-Imports Seldeto
+Imports Kimmo
 
 Partial Public Class frmRICCategory
     Inherits System.Web.UI.Page

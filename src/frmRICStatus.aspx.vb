@@ -178,7 +178,7 @@ Public Class frmRICStatus
         regLeft.Title = "RIC Status"
         regLeft.Title = "RIC Status"
         frmComment.Hidden = True
-        clsRICStatus.ShowGrid(grdViews)
+        clsRICStatus.ShowGrid(grdViews, "", "")
 
     End Sub
 

@@ -1,4 +1,4 @@
-Imports Seldeto
+Imports Kimmo
 Imports System.Web.UI
 
 Partial Class frmWorkstream

@@ -1,0 +1,91 @@
+Imports System.IO
+Imports System.Net
+Imports System.Text.RegularExpressions
+
+''' <summary>Serves a copy of src/ (with a fresh database) through start.sh on a loopback port, and posts
+''' Web Forms pages back the way a browser does.</summary>
+Public Class SiteFixture
+    Implements IDisposable
+
+    Public Shared ReadOnly Repo As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../.."))
+    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "reportshow-site-" & Process.GetCurrentProcess().Id)
+    Public ReadOnly Port As Integer = 8300 + Process.GetCurrentProcess().Id Mod 500
+
+    Public Sub New()
+        Copy(Path.Combine(Repo, "src"), Root)
+        File.Delete(Path.Combine(Root, "App_Data", "TheReporter.sdf"))
+        Run("")
+    End Sub
+
+    Private Shared Sub Copy(ByVal source As String, ByVal target As String)
+        Directory.CreateDirectory(target)
+        For Each f In Directory.GetFiles(source)
+            If Not f.EndsWith(".vb") Then File.Copy(f, Path.Combine(target, Path.GetFileName(f)), True)
+        Next
+        For Each d In Directory.GetDirectories(source)
+            If Path.GetFileName(d) <> "obj" Then Copy(d, Path.Combine(target, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    Private Sub Run(ByVal argument As String)
+        Dim info As New ProcessStartInfo("bash", Path.Combine(Repo, "start.sh") & " " & argument) With {.UseShellExecute = False}
+        info.EnvironmentVariables("PORT") = Port.ToString
+        info.EnvironmentVariables("ROOT") = Root
+        info.EnvironmentVariables("NO_BUILD") = "1"
+        Process.Start(info).WaitForExit()
+    End Sub
+
+    Public Function Url(ByVal page As String) As String
+        Return "http://127.0.0.1:" & Port & "/" & page
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Run("stop")
+        Directory.Delete(Root, True)
+    End Sub
+
+End Class
+
+''' <summary>A browser session: keeps the cookies and the page's hidden fields, follows redirects.</summary>
+Public Class Browser
+    Inherits WebClient
+
+    Private ReadOnly Cookies As New CookieContainer
+    Public Html As String = ""
+    Public Address As String = ""
+    Public FollowRedirects As Boolean = True
+
+    Protected Overrides Function GetWebRequest(ByVal address As Uri) As WebRequest
+        Dim request = CType(MyBase.GetWebRequest(address), HttpWebRequest)
+        request.CookieContainer = Cookies
+        request.AllowAutoRedirect = FollowRedirects
+        request.Timeout = 120000
+        Return request
+    End Function
+
+    Protected Overrides Function GetWebResponse(ByVal request As WebRequest) As WebResponse
+        Dim response = MyBase.GetWebResponse(request)
+        Address = If(response.Headers("Location"), response.ResponseUri.ToString)
+        Return response
+    End Function
+
+    Public Function [Get](ByVal url As String) As String
+        Html = DownloadString(url)
+        Return Html
+    End Function
+
+    ''' <summary>Posts the current page back with its hidden fields, the given fields and the event target.</summary>
+    Public Function Post(ByVal target As String, ByVal ParamArray fields() As String) As String
+        Dim values As New Specialized.NameValueCollection
+        For Each m As Match In Regex.Matches(Html, "<input type=""hidden"" name=""([^""]*)"" id=""[^""]*"" value=""([^""]*)""")
+            values(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value)
+        Next
+        values("__EVENTTARGET") = target
+        For i = 0 To fields.Length - 2 Step 2
+            values(fields(i)) = fields(i + 1)
+        Next
+        Html = Text.Encoding.UTF8.GetString(UploadValues(Address, values))
+        Return Html
+    End Function
+
+End Class
