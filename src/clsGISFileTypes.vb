@@ -283,7 +283,7 @@ Public Class clsGISFileTypes
     End Sub
 
 
-    Public Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid, ByVal SearchField As String, ByVal SearchFor As String)
+    Public Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid, Optional ByVal SearchField As String = "", Optional ByVal SearchFor As String = "")
 
         clsFineUI.Grid.Clear(grdViews)
         clsFineUI.Grid.TableName = "GIS_FileTypes"

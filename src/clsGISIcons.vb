@@ -291,8 +291,8 @@ Public Class clsGISIcons
     End Sub
 
     Public Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid,
-                    ByVal SearchField As String,
-                    ByVal SearchFor As String)
+                    Optional ByVal SearchField As String = "",
+                    Optional ByVal SearchFor As String = "")
 
 
         clsFineUI.Grid.Clear(grdViews, "", "")

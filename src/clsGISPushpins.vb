@@ -757,7 +757,7 @@ Public Class clsGISPushpins
         cmd.Dispose()
     End Sub
     ' ----------------------------------------------------------------------
-    Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid, SearchField As String, SearchFor As String)
+    Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid, Optional SearchField As String = "", Optional SearchFor As String = "")
         clsFineUI.Grid.Clear(grdViews, "", "")
         clsFineUI.Grid.TableName = "GIS_Pushpins"
         clsFineUI.Grid.DataKeyNames = "ID"

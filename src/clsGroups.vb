@@ -205,7 +205,7 @@ Public Class clsGroups
 
     End Sub
 
-    Public Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid, ByVal SearchField As String, SearchFor As String)
+    Public Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid, Optional ByVal SearchField As String = "", Optional SearchFor As String = "")
 
         ' The shared grid settings are reset here, so everything below must follow this call.
         clsFineUI.Grid.Clear(grdViews, "", "")

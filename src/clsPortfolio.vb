@@ -527,7 +527,7 @@ SQLCompact.Connection.Close()
 End With
 Cmd.Dispose()
 End Sub
-Public Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid, ByVal SearchField As String, ByVal SearchFor As String)
+Public Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid, Optional ByVal SearchField As String = "", Optional ByVal SearchFor As String = "")
 ' Grid settings are held on clsFineUI.Grid and not on grdViews, so Clear runs first to keep
 ' columns and filters from a previous call out of this one.
 clsFineUI.Grid.Clear(grdViews, "", "")

@@ -174,7 +174,7 @@ Public Class clsProjectStage
     End Sub
 
     Public Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid, ByVal SearchField As String, ByVal SearchFor As String)
-        With clsFineUI.Grid
+        With New clsFineUI.Grid
             .Clear(grdViews, "", "")
             .TableName = "Project_Stage"
             .DataKeyNames = "ID"

@@ -483,7 +483,7 @@ Public Class clsUsers
     Public Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid, SearchField As String, SearchFor As String)
 
         Grid.Clear(grdViews, "", "")
-        With Grid
+        With New Grid
             .TableName = "Users"
             .DataKeyNames = "ID"
             .PageSize = 21
