@@ -197,7 +197,7 @@ Partial Public Class clsProjects
             Next
             dt.Dispose()
             ' The colour is set before SetProgressDataBar is called.
-            .DataBarColor = Color.LightBlue
+            .DataBarColor = System.Drawing.Color.LightBlue
             ' The range ends at intRow, one row past the last data row. With no rows it is F4:F4.
             .SetProgressDataBar("F4", "F" & intRow.ToString)
 
@@ -282,7 +282,7 @@ Partial Public Class clsProjects
                 intRow += 1
             Next
             dt.Dispose()
-            .DataBarColor = Color.LightBlue
+            .DataBarColor = System.Drawing.Color.LightBlue
             ' The range ends one row below the last data row, as in the information report.
             .SetProgressDataBar("F4", "F" & intRow.ToString)
 
@@ -448,7 +448,7 @@ Partial Public Class clsProjects
             ' empty row.
             .TotalRows = intRow
 
-            .DataBarColor = Color.LightBlue
+            .DataBarColor = System.Drawing.Color.LightBlue
             ' These ranges start at row 1, not StartRow, so rows 1 to 3 above the data fall inside
             ' the data bar ranges.
             .SetProgressDataBar("E1", "E" & .TotalRows)

@@ -25,7 +25,7 @@ Partial Public Class clsProjects
         clsDL.SetParameter("ReportDone", "")
 
         Dim objRow As DataRow
-        Dim objTable As DataTable
+        Dim objTable As System.Data.DataTable
         Dim rpt As New MyExcel
         Dim strWhere As String = ""
         Dim strTotalProjects As String
@@ -140,7 +140,7 @@ Partial Public Class clsProjects
         clsDL.SetParameter("ReportDone", "")
 
         Dim objRow As DataRow
-        Dim objTable As DataTable
+        Dim objTable As System.Data.DataTable
         Dim rpt As New MyExcel
         Dim strWhere As String = ""
         Dim strTotalProjects As String
@@ -236,7 +236,7 @@ Partial Public Class clsProjects
         clsDL.SetParameter("ReportDone", "")
 
         Dim objRow As DataRow
-        Dim objTable As DataTable
+        Dim objTable As System.Data.DataTable
         Dim rpt As New MyExcel
         Dim strWhere As String = ""
         Dim strTotalBudgetAmount As String
@@ -337,7 +337,7 @@ Partial Public Class clsProjects
         clsDL.SetParameter("ReportDone", "")
 
         Dim objRow As DataRow
-        Dim objTable As DataTable
+        Dim objTable As System.Data.DataTable
         Dim rpt As New MyExcel
         Dim strWhere As String = ""
         Dim strTotalBudgetAmount As String
@@ -434,7 +434,7 @@ Partial Public Class clsProjects
         ' The history key is the reporting month as six digits (yyyyMM), a hyphen, then the
         ' project ID, so each project has at most one history row per month. For example, project
         ' 57 gives "yyyyMM-57".
-        strID = Format(Me.ReportingDate, "yyyyMM") & "-" & Me.ID '*Format ID to be yyyyMM-ID
+        strID = Strings.Format(Me.ReportingDate, "yyyyMM") & "-" & Me.ID '*Format ID to be yyyyMM-ID
         ' A second save in the same month finds the existing key and updates that row instead of
         ' inserting a new one.
         IsNew = Not SQLCompact.RecordExists("Projects_History", "ID", strID, "text")

@@ -52,7 +52,7 @@ With objExcel
             .SetColumnFormatAlignment(1, "mmm-yyyy", Spreadsheet.HorizontalAlignmentValues.Left)
             .SetColumnFormatAlignment("#,##0.00", Spreadsheet.HorizontalAlignmentValues.Right, 2, 3, 5, 6)
             .SetColumnFormatAlignment("0%", Spreadsheet.HorizontalAlignmentValues.Right, 4, 7, 8, 9)
-            .AddRow(1, 1, MyExcel.ValueTypes.STRING, False, Drawing.Color.Green, Spreadsheet.HorizontalAlignmentValues.Left, "Period", "Total Budget", "Accumulated Expenditure", "% Expenditure", "Actual Expenditure", "Planned Expenditure", "Actual Progress", "Planned Progress", "Expected Progress")
+            .AddRow(1, 1, MyExcel.ValueTypes.STRING, False, System.Drawing.Color.Green, Spreadsheet.HorizontalAlignmentValues.Left, "Period", "Total Budget", "Accumulated Expenditure", "% Expenditure", "Actual Expenditure", "Planned Expenditure", "Actual Progress", "Planned Progress", "Expected Progress")
 
             ' Rows 2 to 13 hold months 1 to 12. The month is the row minus one, padded to two
             ' digits, with the day fixed at 01: row 5 gives "01/04/" followed by the reporting
@@ -91,7 +91,7 @@ With objExcel
             For I = 0 To J
                 ' Values start in column 2 and must follow the header order B to I. The four
                 ' progress and percentage values are divided by 100 to suit the "0%" format.
-                .AddRow(CurrentRow, 2, MyExcel.ValueTypes.DOUBLE, False, Drawing.Color.White, Spreadsheet.HorizontalAlignmentValues.Right, Val(clsDL.ProperAmount(MV_Budget(I), False)), Val(clsDL.ProperAmount(MV_AccumulatedExpenditure(I), False)), Val(clsDL.ProperAmount(MV_PercentageExpenditure(I), False) / 100), Val(clsDL.ProperAmount(MV_ActualExpenditure(I), False)), Val(clsDL.ProperAmount(MV_PlannedExpenditure(I), False)), Val(clsDL.ProperAmount(MV_ActualProgress(I), False) / 100), Val(clsDL.ProperAmount(MV_PlannedProgress(I), False) / 100), Val(clsDL.ProperAmount(MV_ExpectedProgress(I), False) / 100))
+                .AddRow(CurrentRow, 2, MyExcel.ValueTypes.DOUBLE, False, System.Drawing.Color.White, Spreadsheet.HorizontalAlignmentValues.Right, Val(clsDL.ProperAmount(MV_Budget(I), False)), Val(clsDL.ProperAmount(MV_AccumulatedExpenditure(I), False)), Val(clsDL.ProperAmount(MV_PercentageExpenditure(I), False) / 100), Val(clsDL.ProperAmount(MV_ActualExpenditure(I), False)), Val(clsDL.ProperAmount(MV_PlannedExpenditure(I), False)), Val(clsDL.ProperAmount(MV_ActualProgress(I), False) / 100), Val(clsDL.ProperAmount(MV_PlannedProgress(I), False) / 100), Val(clsDL.ProperAmount(MV_ExpectedProgress(I), False) / 100))
                 CurrentRow = CurrentRow + 1
             Next
 

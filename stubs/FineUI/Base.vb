@@ -106,16 +106,18 @@ Public MustInherit Class ControlBase
     End Function
 
     Private Const Resources As String = "<style type=""text/css"">
-.f-regionpanel{display:flex;flex-wrap:wrap;align-items:stretch;min-height:96vh;font:13px Tahoma,Arial,sans-serif}
+.f-regionpanel{font:13px Tahoma,Arial,sans-serif}
+.f-regionpanel>.f-body{display:flex;flex-wrap:wrap;align-items:stretch;min-height:96vh;padding:0}
 .f-region{box-sizing:border-box;border:1px solid #99bbe8;overflow:auto;order:2;flex:1 1 0;min-width:0}
 .f-region-left{order:1;flex:0 0 auto}.f-region-right{order:3;flex:0 0 auto}
 .f-region-top{order:0;flex:0 0 100%}.f-region-bottom{order:4;flex:0 0 100%}
 .f-header{background:#dfe8f6;border-bottom:1px solid #99bbe8;padding:4px 6px;font-weight:bold}
 .f-body{padding:2px}
 .f-panel,.f-form,.f-tabstrip,.f-grid,.f-tree,.f-tab{margin:2px 0}
-.f-toolbar{display:flex;flex-wrap:wrap;align-items:center;gap:3px;background:#f0f4fa;padding:2px;border-bottom:1px solid #c5d5ea}
+.f-toolbar{background:#f0f4fa;border-bottom:1px solid #c5d5ea}
+.f-toolbar>.f-body{display:flex;flex-wrap:wrap;align-items:center;gap:3px}
 .f-fill{flex:1}.f-sep{color:#99bbe8;padding:0 3px}
-.f-row{margin:3px 4px}.f-formrow{display:flex;gap:8px;flex-wrap:wrap}
+.f-row{margin:3px 4px}.f-formrow>.f-body{display:flex;gap:8px;flex-wrap:wrap;padding:0}
 .f-field{display:inline-block;vertical-align:middle}
 .f-form .f-field,.f-simpleform .f-field{display:flex;align-items:center}
 .f-label{display:inline-block;min-width:110px;padding-right:4px}.f-star{color:red}
@@ -270,7 +272,7 @@ Public MustInherit Class TextFieldBase
     Inherits FieldBase
     Implements IPostBackDataHandler
 
-    Public Property Text As String
+    Protected Property TextValue As String
         Get
             Return VS("Text", "")
         End Get
@@ -281,7 +283,7 @@ Public MustInherit Class TextFieldBase
 
     Public Overridable Function LoadPostData(postDataKey As String, postCollection As Specialized.NameValueCollection) As Boolean Implements IPostBackDataHandler.LoadPostData
         Dim v = postCollection(UniqueID)
-        If v IsNot Nothing AndAlso Enabled AndAlso Not [Readonly] Then Text = v
+        If v IsNot Nothing AndAlso Enabled AndAlso Not [Readonly] Then TextValue = v
         Return False
     End Function
 
@@ -289,6 +291,20 @@ Public MustInherit Class TextFieldBase
     End Sub
 
     Friend Overrides Function IsEmpty() As Boolean
-        Return Trim(Text) = ""
+        Return Trim(TextValue) = ""
     End Function
+End Class
+
+' A text field whose Text is a string.
+Public MustInherit Class RealTextField
+    Inherits TextFieldBase
+
+    Public Property Text As String
+        Get
+            Return TextValue
+        End Get
+        Set(value As String)
+            TextValue = value
+        End Set
+    End Property
 End Class

@@ -121,7 +121,7 @@ Public Class MenuButton
 End Class
 
 Public Class TextBox
-    Inherits TextFieldBase
+    Inherits RealTextField
 
     Protected Overrides Sub RenderInput(w As HtmlTextWriter)
         AddInputAttributes(w)
@@ -133,13 +133,13 @@ Public Class TextBox
 End Class
 
 Public Class TextArea
-    Inherits TextFieldBase
+    Inherits RealTextField
 
     Protected Overrides Sub RenderInput(w As HtmlTextWriter)
         AddInputAttributes(w)
         w.AddAttribute("rows", "4")
         w.RenderBeginTag("textarea")
-        w.WriteEncodedText(Text)
+        w.Write(HttpUtility.HtmlEncode(Text))
         w.RenderEndTag()
     End Sub
 End Class
@@ -150,35 +150,36 @@ Public Class DatePicker
     Private Shared ReadOnly Formats As String() = {"dd/MM/yyyy", "d/M/yyyy", "dd/MM/yy", "d/M/yy", "yyyy-MM-dd", "dd/MM/yyyy HH:mm:ss", "d/M/yyyy H:mm:ss"}
 
     ' A Date is shown as dd/MM/yyyy; text is kept as given.
-    Public Shadows Property Text As Object
+    Public Property Text As Object
         Get
-            Return MyBase.Text
+            Return TextValue
         End Get
         Set(value As Object)
             If TypeOf value Is Date Then
-                MyBase.Text = CDate(value).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
+                TextValue = CDate(value).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
             Else
-                MyBase.Text = If(value Is Nothing, "", value.ToString())
+                TextValue = If(value Is Nothing, "", value.ToString())
             End If
         End Set
     End Property
 
-    ' The text read day first; Nothing when empty or not a date.
+    ' The text read day first (else as the server culture reads it); Nothing when empty or not a date.
     Public Property SelectedDate As Date?
         Get
             Dim d As Date
-            If Date.TryParseExact(Trim(MyBase.Text), Formats, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then Return d
+            If Date.TryParseExact(Trim(TextValue), Formats, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then Return d
+            If Date.TryParse(Trim(TextValue), d) Then Return d
             Return Nothing
         End Get
         Set(value As Date?)
-            MyBase.Text = If(value.HasValue, value.Value.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture), "")
+            TextValue = If(value.HasValue, value.Value.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture), "")
         End Set
     End Property
 
     Protected Overrides Sub RenderInput(w As HtmlTextWriter)
         AddInputAttributes(w)
         w.AddAttribute("type", "text")
-        w.AddAttribute("value", MyBase.Text)
+        w.AddAttribute("value", TextValue)
         If String.IsNullOrEmpty(EmptyText) Then w.AddAttribute("placeholder", "dd/mm/yyyy")
         w.AddAttribute("size", "10")
         w.RenderBeginTag("input")
@@ -187,7 +188,7 @@ Public Class DatePicker
 End Class
 
 Public Class TriggerBox
-    Inherits TextFieldBase
+    Inherits RealTextField
     Implements IPostBackEventHandler
 
     Public Property TriggerIcon As TriggerIcon
@@ -355,11 +356,8 @@ Public Class DropDownList
         w.RenderBeginTag("select")
         Dim sel = SelectedIndex
         For i = 0 To Items.Count - 1
-            w.AddAttribute("value", Items(i).Value)
-            If i = sel Then w.AddAttribute("selected", "selected")
-            w.RenderBeginTag("option")
-            w.WriteEncodedText(Items(i).Text)
-            w.RenderEndTag()
+            w.Write("<option value=""" & HttpUtility.HtmlAttributeEncode(Items(i).Value) & """" & If(i = sel, " selected=""selected""", "") &
+                ">" & HttpUtility.HtmlEncode(Items(i).Text) & "</option>")
         Next
         w.RenderEndTag()
     End Sub

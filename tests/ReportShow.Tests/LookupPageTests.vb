@@ -1,0 +1,74 @@
+Imports System.Net
+Imports System.Text.RegularExpressions
+Imports Xunit
+
+Public Class LookupPageTests
+    Implements IClassFixture(Of SiteFixture)
+
+    Private ReadOnly Site As SiteFixture
+
+    Public Sub New(ByVal site As SiteFixture)
+        Me.Site = site
+    End Sub
+
+    ' The ID and description cells of each grid row.
+    Private Shared Function Rows(ByVal html As String) As List(Of String)
+        Dim list As New List(Of String)
+        For Each m As Match In Regex.Matches(html, "<tr ondblclick.*?<td[^>]*>([^<]*)</td><td[^>]*>([^<]*)</td>", RegexOptions.Singleline)
+            list.Add(m.Groups(1).Value & " " & m.Groups(2).Value)
+        Next
+        Return list
+    End Function
+
+    <Fact>
+    Public Sub Lookup_page_saves_finds_clones_and_deletes_a_record()
+        Dim b As New Browser With {.FollowRedirects = False}
+        b.Get(Site.Url("Default.aspx"))
+        b.FollowRedirects = True
+        b.Get(Site.Url("frmRICImpact.aspx"))
+        b.Post("buttNew1")
+        b.Post("buttSave", "txtBID", "-1", "txtBDescription", "severe", "cboRAG", "Red")
+        Assert.Equal({"1 Severe"}, Rows(b.Html))
+        Assert.Contains("value=""Red"" selected=""selected""", b.Html)
+
+        b.Post("btSearch", "btSearch", "sev")
+        Assert.Contains("action=search", b.Address)
+        Assert.Equal({"1 Severe"}, Rows(b.Html))
+
+        b.Get(Site.Url("frmRICImpact.aspx"))
+        b.Post("buttClone", "grdViews", "1", "grdViews_sel", "0")
+        Assert.Equal({"1 Severe", "2 Severe"}, Rows(b.Html))
+
+        b.Post("buttDelete1", "txtBID", "2")
+        Assert.Contains("confirm(", b.Html)
+        b.Get(Site.Url("frmRICImpact.aspx?action=dc"))
+        Assert.Equal({"1 Severe"}, Rows(b.Html))
+    End Sub
+
+    <Fact>
+    Public Sub Lookup_page_imports_a_csv_file()
+        Dim b As New Browser With {.FollowRedirects = False}
+        b.Get(Site.Url("Default.aspx"))
+        b.FollowRedirects = True
+        b.Get(Site.Url("frmDecisionType.aspx"))
+
+        ' A multipart postback of the Upload button with the file, as the browser sends it.
+        Dim boundary = "----lookup" & Guid.NewGuid().ToString("N")
+        Dim body As New Text.StringBuilder
+        Dim fields As New Dictionary(Of String, String)
+        For Each m As Match In Regex.Matches(b.Html, "<input type=""hidden"" name=""([^""]*)""(?: id=""[^""]*"")? value=""([^""]*)""")
+            fields(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value)
+        Next
+        fields("__EVENTTARGET") = "btUpload"
+        For Each f In fields
+            body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """" & vbCrLf & vbCrLf & f.Value & vbCrLf)
+        Next
+        body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""FileToUpload""; filename=""types.csv""" & vbCrLf &
+                    "Content-Type: text/csv" & vbCrLf & vbCrLf & "approve,1" & vbCrLf & " reject ,2" & vbCrLf & vbCrLf & "--" & boundary & "--" & vbCrLf)
+        b.Headers(HttpRequestHeader.ContentType) = "multipart/form-data; boundary=" & boundary
+        b.Html = Text.Encoding.UTF8.GetString(b.UploadData(b.Address, Text.Encoding.UTF8.GetBytes(body.ToString)))
+
+        Assert.Equal({"1 APPROVE", "2 REJECT"}, Rows(b.Html))
+    End Sub
+
+End Class
