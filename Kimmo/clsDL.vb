@@ -79,11 +79,11 @@ Public Class clsDL
         Return parts(parts.Length - 1)
     End Function
 
-    ' Keeps only the fields that hold an amount, joined by VM.
+    ' Keeps only the fields that hold an amount other than 0, joined by VM.
     Public Shared Function MvRemoveNoMoney(ByVal mv As String, ByVal x As String) As String
         Dim kept As New List(Of String)
         For Each part In Split(If(mv, ""), VM)
-            If part.Trim <> "" AndAlso IsNumeric(part.Trim) Then kept.Add(part)
+            If ProperAmount(part) <> "0" Then kept.Add(part)
         Next
         Return String.Join(VM, kept)
     End Function

@@ -57,7 +57,7 @@ Public Class frmPeople
         cboGroupFilter = clsFineUI.ToolBar.AddDropDownList(tblLeft, "cboGroupFilter", "", False, 200, True, True)
         clsFineUI.ComboBox.AddList(cboGroupFilter, LIST, True, True)
         clsFineUI.AddSplitButtonMenus(btPrint, LIST, "people")
-        clsFineUI.AddSplitButtonMenus(btDelete, LIST, "frmPeople", "deleteforinstitution", "action", "")
+        clsFineUI.AddSplitButtonMenus(btDelete, LIST, "frmPeople", "deleteforgroup", "action", "")
 
 
         'On the centre pane toolbar
@@ -392,11 +392,11 @@ Public Class frmPeople
                 Delete(StrID)
             Case "like"
                 StrItemID = clsDL.MvField(STR, 1, clsDL.VM)
-                strItemName = clsDL.MvField(STR, 2, clsDL.VM)
+                strItemName = clsDL.MvField(STR, 3, clsDL.VM)
                 clsLikes.Likes(StrItemID, ";", "People", strItemName, 0, "")
             Case "comment"
                 StrItemID = clsDL.MvField(STR, 1, clsDL.VM)
-                strItemName = clsDL.MvField(STR, 2, clsDL.VM)
+                strItemName = clsDL.MvField(STR, 3, clsDL.VM)
                 clsDL.SaveSetting("RecordID", StrItemID)
                 clsDL.SaveSetting("RecordName", strItemName)
                 frmComment.Hidden = False

@@ -392,7 +392,7 @@ Partial Public Class frmPortfolio
             .BudgetImage = clsDL.ExpenditureRAG(.Budget, .Expenditure)
             .ProgressImage = clsDL.ProgressRAG(.ActualProgress, .PlannedProgress)
             .GISProjectName = Me.cboBoxGISProjectName.SelectedValue
-            .GISProjectID = CInt(clsGISProjects.IDByProjectName(Me.cboBoxGISProjectName.SelectedValue))
+            .GISProjectID = Val(clsGISProjects.IDByProjectName(Me.cboBoxGISProjectName.SelectedValue))
             .Save()
 
 

@@ -222,9 +222,9 @@ Partial Public Class frmProgressReport
             .StageName = cboStageName.SelectedValue
             ' The stage ID is looked up from the selected description. The description text and
             ' the ID must match the lookup list.
-            .StageID = clsProjectStage.IDByDescription(cboStageName.SelectedValue)
+            .StageID = Val(clsProjectStage.IDByDescription(cboStageName.SelectedValue))
             .CategoryName = cboCategoryName.SelectedValue
-            .CategoryID = clsProjectCategory.IDByDescription(cboCategoryName.SelectedValue)
+            .CategoryID = Val(clsProjectCategory.IDByDescription(cboCategoryName.SelectedValue))
             ' The percentage is recomputed from budget and expenditure. Anything typed into the
             ' percentage box is not saved.
             .PercentageExpenditure = clsDL.ExpenditurePercentage(.Budget, .Expenditure, True)
@@ -388,7 +388,7 @@ Partial Public Class frmProgressReport
         StrID = r.SaveHistory
         clsDL.SetParameter("id", StrID)
         PIRefresh()
-        PIRead(clsDL.ReadSetting("id"))
+        PIRead(StrID)
     End Sub
     Private Sub PIClone(StrID As String)
         clsDL.SaveSetting("action", "clone")

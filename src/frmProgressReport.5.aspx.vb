@@ -32,7 +32,7 @@ Partial Class frmProgressReport
             ' rather than a date.
             .ReportingDate = IIf(IsDate(dkpJobsReportingDate.SelectedDate), dkpJobsReportingDate.SelectedDate, Nothing)
             .StageName = cboJobsStageName.SelectedText
-            .StageID = clsProjectStage.IDByDescription(cboJobsStageName.SelectedText)
+            .StageID = Val(clsProjectStage.IDByDescription(cboJobsStageName.SelectedText))
             ' Each count goes through Val, so blank or non-numeric boxes are saved as 0 rather
             ' than rejected.
             .SemiSkilled = Val(txtJobsSemiSkilled.Text)
@@ -213,25 +213,25 @@ Partial Class frmProgressReport
             .ProjectName = strProjectName
             ' Each ID is looked up from the same selected text that is stored as the name, so the
             ' ID and the name always come from one description.
-            .CategoryID = clsRICCategory.IDByDescription(cboChallengeCategory.SelectedValue)
+            .CategoryID = Val(clsRICCategory.IDByDescription(cboChallengeCategory.SelectedValue))
             .CategoryName = cboChallengeCategory.SelectedValue
             ' Challenge titles are proper-cased before saving, while risk titles are stored as
             ' typed.
             .Title = clsDL.ProperCase(txtChallengeTitle.Text, "\")
             .Description = txtChallengeDescription.Text
-            .ImpactID = clsRICImpact.IDByDescription(cboChallengeImpactName.SelectedValue)
+            .ImpactID = Val(clsRICImpact.IDByDescription(cboChallengeImpactName.SelectedValue))
             .ImpactName = cboChallengeImpactName.SelectedValue
             .ImpactRAG = clsRICImpact.RAGByDescription(cboChallengeImpactName.SelectedValue)
             .DateRaised = IIf(IsDate(dpkChallengeDateRaised.SelectedDate), dpkChallengeDateRaised.SelectedDate, Nothing)
-            .RaisedByID = clsPeople.IDByFullName(cboChallengeRaisedByName.SelectedValue)
+            .RaisedByID = Val(clsPeople.IDByFullName(cboChallengeRaisedByName.SelectedValue))
             .RaisedByName = cboChallengeRaisedByName.SelectedValue
-            .AssignedToID = clsPeople.IDByFullName(cboChallengeAssignedToName.SelectedValue)
+            .AssignedToID = Val(clsPeople.IDByFullName(cboChallengeAssignedToName.SelectedValue))
             .AssignedToName = cboChallengeAssignedToName.SelectedValue
             .DateDue = IIf(IsDate(dpkChallengeDateDue.SelectedDate), dpkChallengeDateDue.SelectedDate, Nothing)
             .Recommendations = txtChallengeRecommendations.Text
-            .PriorityID = clsRICPriority.IDByDescription(cboChallengePriorityName.SelectedValue)
+            .PriorityID = Val(clsRICPriority.IDByDescription(cboChallengePriorityName.SelectedValue))
             .PriorityName = cboChallengePriorityName.SelectedValue
-            .StatusID = clsRICStatus.IDByDescription(cboChallengeStatusName.SelectedValue)
+            .StatusID = Val(clsRICStatus.IDByDescription(cboChallengeStatusName.SelectedValue))
             .StatusName = cboChallengeStatusName.SelectedValue
             .PotentialImpact = txtChallengePotentialImpact.Text
             .CostImplications = clsDL.ProperAmount(txtChallengeCostImplications.Text, False)
@@ -275,23 +275,23 @@ Partial Class frmProgressReport
             .WorkstreamName = strWorkstreamName
             .ProjectID = Val(strProjectID)
             .ProjectName = strProjectName
-            .CategoryID = clsRICCategory.IDByDescription(cboRiskCategory.SelectedValue)
+            .CategoryID = Val(clsRICCategory.IDByDescription(cboRiskCategory.SelectedValue))
             .CategoryName = cboRiskCategory.SelectedValue
             .Title = txtRiskTitle.Text
             .Description = txtRiskDescription.Text
-            .ImpactID = clsRICImpact.IDByDescription(cboRiskImpactName.SelectedValue)
+            .ImpactID = Val(clsRICImpact.IDByDescription(cboRiskImpactName.SelectedValue))
             .ImpactName = cboRiskImpactName.SelectedValue
             .ImpactRAG = clsRICImpact.RAGByDescription(cboRiskImpactName.SelectedValue)
             .DateRaised = IIf(IsDate(dpkRiskDateRaised.SelectedDate), dpkRiskDateRaised.SelectedDate, Nothing)
-            .RaisedByID = clsPeople.IDByFullName(cboRiskRaisedByName.SelectedValue)
+            .RaisedByID = Val(clsPeople.IDByFullName(cboRiskRaisedByName.SelectedValue))
             .RaisedByName = cboRiskRaisedByName.SelectedValue
-            .AssignedToID = clsPeople.IDByFullName(cboRiskAssignedToName.SelectedValue)
+            .AssignedToID = Val(clsPeople.IDByFullName(cboRiskAssignedToName.SelectedValue))
             .AssignedToName = cboRiskAssignedToName.SelectedValue
             .DateDue = IIf(IsDate(dpkRiskDateDue.SelectedDate), dpkRiskDateDue.SelectedDate, Nothing)
             .Mitigation = txtRiskMitigation.Text
-            .ProbabilityID = clsRICProbability.IDByDescription(cboRiskPropability.SelectedValue)
+            .ProbabilityID = Val(clsRICProbability.IDByDescription(cboRiskPropability.SelectedValue))
             .ProbabilityName = cboRiskPropability.SelectedValue
-            .StatusID = clsRICStatus.IDByDescription(cboRiskStatusName.SelectedValue)
+            .StatusID = Val(clsRICStatus.IDByDescription(cboRiskStatusName.SelectedValue))
             .StatusName = cboRiskStatusName.SelectedValue
             .CostImplications = clsDL.ProperAmount(txtRiskCostImplications.Text, False)
             .TimeImplications = txtRiskTimeImplications.Text

@@ -75,7 +75,7 @@ Public Class frmProjectsHistory
     ''' The like is recorded against the current HistoryID in Projects_History.
     ''' </summary>
     Private Sub btLike_Click(sender As Object, e As EventArgs) Handles btLike.Click
-        Dim strRecordName As String = GetParameter("ProjectName")
+        Dim strRecordName As String = GetParameter("Project")
         Dim strRecordID As String = GetParameter("HistoryID")
         clsLikes.Likes(strRecordID, ";", "Projects_History", strRecordName, 0, "")
     End Sub
@@ -84,7 +84,7 @@ Public Class frmProjectsHistory
         Dim strRecordID As String = ReadSetting("RecordID")
         Dim strRecordName As String = ReadSetting("RecordName")
         ' CInt needs a numeric RecordID, so btComment_Click must have stored one first.
-        clsComments.Comments(txtAddComment.Text, "Projects_History", CInt(strRecordID), strRecordName, 0, "")
+        clsComments.Comments(txtAddComment.Text, "Projects_History", CInt(Val(strRecordID)), strRecordName, 0, "")
         frmComment.Hidden = True
     End Sub
 
@@ -96,7 +96,7 @@ Public Class frmProjectsHistory
         Dim strProject As String
         Dim strRecordID As String = GetParameter("HistoryID")
         Dim strRecordName As String = GetParameter("HistoryName")
-        strProject = GetParameter("ProjectName")
+        strProject = GetParameter("Project")
         SaveSetting("RecordID", strRecordID)
         SaveSetting("RecordName", strProject & "\" & strRecordName)
         frmComment.Hidden = False
@@ -638,7 +638,7 @@ Public Class frmProjectsHistory
     ''' </summary>
     Private Sub btCancelEasyCapture_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btCancelEasyCapture.Click
         wndEasyCapture.Hidden = True
-        Read(GetParameter("HistoryID"))
+        Read(GetParameter("ProjectID"))
         AccumulateExpenditure()
         Save()
 

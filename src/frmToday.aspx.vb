@@ -44,6 +44,7 @@ Partial Public Class frmToday
             ' as the Portfolio parameter.
             dr = dt.Rows(0)
             Kimmo.SQLCompact.SetParameter("Portfolio", dr("Description").ToString)
+            MyPortfolio = dr("Description").ToString
         Else
             clsProjects.TreeLoad(MyPortfolio, treeProjects, True, True, "", False, False)
         End If

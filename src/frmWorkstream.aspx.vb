@@ -359,12 +359,12 @@ Partial Class frmWorkstream
 
             Case "like"
                 like_id = clsDL.MvField(Line, 1, clsDL.VM)
-                like_name = clsDL.MvField(Line, 2, clsDL.VM)
+                like_name = clsDL.MvField(Line, 3, clsDL.VM)
                 clsLikes.Likes(like_id, ";", "Workstream", like_name, 0, "")
 
             Case "comment"
                 like_id = clsDL.MvField(Line, 1, clsDL.VM)
-                like_name = clsDL.MvField(Line, 2, clsDL.VM)
+                like_name = clsDL.MvField(Line, 3, clsDL.VM)
                 clsDL.SaveSetting("RecordID", like_id)
                 clsDL.SaveSetting("RecordName", like_name)
                 frmComment.Hidden = False
@@ -444,9 +444,9 @@ Partial Class frmWorkstream
             .ProjectType = Me.txtBProjectType.Text
             .ReportingDate = IIf(IsDate(Me.dpkReportingDate.SelectedDate), Me.dpkReportingDate.SelectedDate, Nothing)
 
-            .ByPersonID = clsPeople.IDByFullName(Me.cboByPersonName.SelectedValue)
+            .ByPersonID = Val(clsPeople.IDByFullName(Me.cboByPersonName.SelectedValue))
             .ByPersonName = Me.cboByPersonName.SelectedValue
-            .ForPersonID = clsPeople.IDByFullName(Me.cboForPersonName.SelectedValue)
+            .ForPersonID = Val(clsPeople.IDByFullName(Me.cboForPersonName.SelectedValue))
             .ForPersonName = Me.cboForPersonName.SelectedValue
             .TimeSheets = IIf(Me.chkTimeSheets.Checked = True, "Y", "N")
             .Expenditure = IIf(Me.chkExpenditure.Checked = True, "Y", "N")

@@ -41,7 +41,7 @@ Partial Public Class frmProgressReport
             .RequestedByName = cboScopeRequestedByName.SelectedValue
             ' The id is looked up from the selected value, so that value must be the person's full
             ' name as clsPeople expects it.
-            .RequestedByID = clsPeople.IDByFullName(cboScopeRequestedByName.SelectedValue)
+            .RequestedByID = Val(clsPeople.IDByFullName(cboScopeRequestedByName.SelectedValue))
             .DateRequested = IIf(IsDate(dpkScopeDateRequested.SelectedDate), dpkScopeDateRequested.SelectedDate, Nothing)
             .CostImplications = txtScopeCostImplications.Text
             .TimeImplications = txtScopeTimeImplications.Text
@@ -49,7 +49,7 @@ Partial Public Class frmProgressReport
             .ApprovalStageName = cboScopeApprovalName.SelectedValue
             ' The stage id is looked up from the selected description, which must match
             ' clsApprovalStatus text.
-            .ApprovalStageID = clsApprovalStatus.IDByDescription(cboScopeApprovalName.SelectedValue)
+            .ApprovalStageID = Val(clsApprovalStatus.IDByDescription(cboScopeApprovalName.SelectedValue))
             .ApprovalDate = IIf(IsDate(dpkScopeApprovalDate.SelectedDate), dpkScopeApprovalDate.SelectedDate, Nothing)
             ' The flag is stored as "Y" or "N". On reading, any value other than "Y" shows as
             ' unchecked.

@@ -1,0 +1,67 @@
+Imports System.IO
+Imports System.Text.RegularExpressions
+Imports Xunit
+
+Public Class ProgressReportTests
+    Implements IClassFixture(Of SiteFixture)
+
+    Private Const P As String = "ctl00$ContentPlaceHolder1$"
+    Private ReadOnly Site As SiteFixture
+
+    Public Sub New(ByVal site As SiteFixture)
+        Me.Site = site
+    End Sub
+
+    ' A workstream and a project in the schema's portfolio, made once per site.
+    Private Sub AddProject()
+        Dim info As New ProcessStartInfo("sqlite3", Path.Combine(Site.Root, "App_Data", "TheReporter.sdf")) With {.UseShellExecute = False, .RedirectStandardInput = True}
+        Dim p = Process.Start(info)
+        p.StandardInput.WriteLine("insert or ignore into Workstream (ID, Description, PortfolioID, PortfolioName) values (1, 'Roads', 1, 'Portfolio 1');")
+        p.StandardInput.WriteLine("insert or ignore into Projects (ID, Wbs, WorkstreamID, WorkstreamName, PortfolioID, PortfolioName, ProjectName, Budget, Expenditure) values (1, '1.1', 1, 'Roads', 1, 'Portfolio 1', 'Bridge A', 1000, 250);")
+        p.StandardInput.Close()
+        p.WaitForExit()
+    End Sub
+
+    ' Signs in, picks the portfolio to work on (frmPortfolio's row command), opens the page and selects the project.
+    Private Function OpenProject() As Browser
+        AddProject()
+        Dim b As New Browser With {.FollowRedirects = False}
+        b.Get(Site.Url("Default.aspx"))
+        b.FollowRedirects = True
+        b.Get(Site.Url("frmPortfolio.aspx"))
+        b.Post(P & "grdViews", "__EVENTARGUMENT", "cmd$0$8")
+        b.Get(Site.Url("frmProgressReport.aspx"))
+        b.Post(P & "treeProjects", "__EVENTARGUMENT", "cmd$0_0_0")
+        Assert.Contains("Progress Report: Portfolio 1\Roads\Bridge A", b.Html)
+        Return b
+    End Function
+
+    Private Shared Function Field(ByVal html As String, ByVal id As String) As String
+        Return Regex.Match(html, id & "_in""[^>]*?(?:value=""([^""]*)""|>([^<]*)</textarea>)").Groups.Cast(Of Group).Skip(1).First(Function(g) g.Success).Value
+    End Function
+
+    <Fact>
+    Public Sub Executive_summary_is_saved_for_the_workstream_and_read_back()
+        Dim b = OpenProject()
+        b.Post(P & "tblES_New0")
+        b.Post(P & "tblES_Save1", P & "dpESReportingDate", "01/03/2026", P & "txtESProblemStatement", "Floods")
+
+        b = OpenProject()
+        Assert.Contains(">01-Mar-2026<", b.Html)
+        b.Post(P & "treeES", "__EVENTARGUMENT", "cmd$0_0")
+        Assert.Equal("Floods", Field(b.Html, "txtESProblemStatement"))
+        Assert.Equal("01/03/2026", Field(b.Html, "dpESReportingDate"))
+    End Sub
+
+    <Fact>
+    Public Sub Project_information_new_copies_the_project_and_save_recomputes_the_expenditure_percentage()
+        Dim b = OpenProject()
+        b.Post(P & "tblPI_New0")
+        Assert.Equal("Bridge A", Field(b.Html, "txtBProjectName"))
+        Assert.Equal("250.00", Field(b.Html, "txtBExpenditure"))
+
+        b.Post(P & "tblPI_Save1", P & "txtBExpenditure", "500", P & "txtBPercentageExpenditure", "99")
+        Assert.Equal("50.00", Field(b.Html, "txtBPercentageExpenditure"))
+    End Sub
+
+End Class
