@@ -78,7 +78,7 @@ Partial Public Class clsProjects
                 ' Runs before Percent reformats strValues(4) on the next line, so the Workstream
                 ' table gets the unformatted ratio. Rows are matched on the trimmed workstream
                 ' name only, not on the portfolio.
-                SQLCompact.RunQuery("update workstream set TotalBudget = " & Val(strValues(2)) & ", TotalExpenditure = " & Val(strValues(3)) & ", PercentageExpenditure = " & Val(strValues(4)) & "where Description = '" & Replace(strValues(1), "'", "''") & "'", True)
+                SQLCompact.RunQuery("update workstream set TotalBudget = " & Val(strValues(2)) & ", TotalExpenditure = " & Val(strValues(3)) & ", PercentageExpenditure = " & Val(strValues(4)) & " where Description = '" & Replace(strValues(1), "'", "''") & "'", True)
                 strValues(4) = clsDL.Percent(strValues(4))
                 .SetCellValue(nRowIndex, 1, strValues(1)) ' Description
                 .SetCellValue(nRowIndex, 2, strValues(2), MyExcel.ValueTypes.Number, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right) ' Budget
