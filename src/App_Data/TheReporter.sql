@@ -71,7 +71,12 @@ CREATE TABLE [Workstream] (
     MajorChallenges TEXT COLLATE NOCASE,
     MajorRisks TEXT COLLATE NOCASE,
     Recommendations TEXT COLLATE NOCASE,
-    Other TEXT COLLATE NOCASE
+    Other TEXT COLLATE NOCASE,
+    TotalBudget FLOAT,
+    TotalExpenditure FLOAT,
+    PercentageExpenditure FLOAT,
+    PercentageProgress FLOAT,
+    PlannedProgress FLOAT
 );
 
 CREATE TABLE [Projects] (
