@@ -13,15 +13,9 @@ Public Class ContentPageTests
     End Sub
 
     Private Function Open(ByVal page As String) As Browser
-        Dim b As New Browser With {.FollowRedirects = False}
-        b.Get(Site.Url("Default.aspx"))
-        b.FollowRedirects = True
+        Dim b = Site.SignIn()
         b.Get(Site.Url(page))
         Return b
-    End Function
-
-    Private Shared Function Field(ByVal html As String, ByVal id As String) As String
-        Return Regex.Match(html, id & "_in""[^>]*?value=""([^""]*)""").Groups(1).Value
     End Function
 
     ' The text of the grid cells, row by row.
@@ -40,9 +34,9 @@ Public Class ContentPageTests
         b.Get(Site.Url("frmPortfolio.aspx"))
         Assert.StartsWith("2|Health|", Rows(b.Html)(0))
         b.Post(P & "grdViews", "__EVENTARGUMENT", "dbl$0")
-        Assert.Equal("120.00", Field(b.Html, "txtBPercentageExpenditure"))
-        Assert.Equal("red", Field(b.Html, "txtBBudgetImage"))
-        Assert.Equal("green", Field(b.Html, "txtBProgressImage"))
+        Assert.Equal("120.00", Browser.Field(b.Html, "txtBPercentageExpenditure"))
+        Assert.Equal("red", Browser.Field(b.Html, "txtBBudgetImage"))
+        Assert.Equal("green", Browser.Field(b.Html, "txtBProgressImage"))
     End Sub
 
     <Fact>
@@ -54,8 +48,8 @@ Public Class ContentPageTests
         b.Get(Site.Url("frmWorkstream.aspx"))
         b.Post(P & "cboGroupFilter", P & "cboGroupFilter", "Portfolio 1")
         Assert.Equal({"1|Portfolio 1|School Roofs"}, Rows(b.Html))
-        Assert.Equal("School Roofs", Field(b.Html, "txtBDescription"))
-        Assert.Equal("1", Field(b.Html, "txtBPortfolioID"))
+        Assert.Equal("School Roofs", Browser.Field(b.Html, "txtBDescription"))
+        Assert.Equal("1", Browser.Field(b.Html, "txtBPortfolioID"))
     End Sub
 
     <Fact>

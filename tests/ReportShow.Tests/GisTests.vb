@@ -1,4 +1,3 @@
-Imports System.Text.RegularExpressions
 Imports Xunit
 
 Public Class GisTests
@@ -13,9 +12,7 @@ Public Class GisTests
 
     <Fact>
     Public Sub Layer_hidden_through_the_map_tree_is_saved_and_left_off_the_map()
-        Dim b As New Browser With {.FollowRedirects = False}
-        b.Get(Site.Url("Default.aspx"))
-        b.FollowRedirects = True
+        Dim b = Site.SignIn()
         ' A map project, the layer type, file type and icon a layer names, one layer with a pin, and the portfolio showing that map.
         b.Get(Site.Url("frmGISProjects.aspx?action=new"))
         b.Post(P & "buttSave", P & "txtBID", "-1", P & "txtBProjectName", "city", P & "txtBZoom", "10", P & "txtBLatitude", "-25.75", P & "txtBLongitude", "28.19")

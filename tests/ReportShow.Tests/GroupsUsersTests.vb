@@ -12,9 +12,7 @@ Public Class GroupsUsersTests
     End Sub
 
     Private Function Open(ByVal page As String) As Browser
-        Dim b As New Browser With {.FollowRedirects = False}
-        b.Get(Site.Url("Default.aspx"))
-        b.FollowRedirects = True
+        Dim b = Site.SignIn()
         b.Get(Site.Url(page))
         Return b
     End Function

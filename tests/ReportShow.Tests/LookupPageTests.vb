@@ -22,9 +22,7 @@ Public Class LookupPageTests
 
     <Fact>
     Public Sub Lookup_page_saves_finds_clones_and_deletes_a_record()
-        Dim b As New Browser With {.FollowRedirects = False}
-        b.Get(Site.Url("Default.aspx"))
-        b.FollowRedirects = True
+        Dim b = Site.SignIn()
         b.Get(Site.Url("frmRICImpact.aspx"))
         b.Post("buttNew1")
         b.Post("buttSave", "txtBID", "-1", "txtBDescription", "severe", "cboRAG", "Red")
@@ -47,9 +45,7 @@ Public Class LookupPageTests
 
     <Fact>
     Public Sub Lookup_page_imports_a_csv_file()
-        Dim b As New Browser With {.FollowRedirects = False}
-        b.Get(Site.Url("Default.aspx"))
-        b.FollowRedirects = True
+        Dim b = Site.SignIn()
         b.Get(Site.Url("frmDecisionType.aspx"))
 
         ' A multipart postback of the Upload button with the file, as the browser sends it.

@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Text.RegularExpressions
 Imports Xunit
 
 Public Class ProgressReportTests
@@ -14,30 +12,20 @@ Public Class ProgressReportTests
 
     ' A workstream and a project in the schema's portfolio, made once per site.
     Private Sub AddProject()
-        Dim info As New ProcessStartInfo("sqlite3", Path.Combine(Site.Root, "App_Data", "TheReporter.sdf")) With {.UseShellExecute = False, .RedirectStandardInput = True}
-        Dim p = Process.Start(info)
-        p.StandardInput.WriteLine("insert or ignore into Workstream (ID, Description, PortfolioID, PortfolioName) values (1, 'Roads', 1, 'Portfolio 1');")
-        p.StandardInput.WriteLine("insert or ignore into Projects (ID, Wbs, WorkstreamID, WorkstreamName, PortfolioID, PortfolioName, ProjectName, Budget, Expenditure) values (1, '1.1', 1, 'Roads', 1, 'Portfolio 1', 'Bridge A', 1000, 250);")
-        p.StandardInput.Close()
-        p.WaitForExit()
+        Site.Sql("insert or ignore into Workstream (ID, Description, PortfolioID, PortfolioName) values (1, 'Roads', 1, 'Portfolio 1');",
+                 "insert or ignore into Projects (ID, Wbs, WorkstreamID, WorkstreamName, PortfolioID, PortfolioName, ProjectName, Budget, Expenditure) values (1, '1.1', 1, 'Roads', 1, 'Portfolio 1', 'Bridge A', 1000, 250);")
     End Sub
 
     ' Signs in, picks the portfolio to work on (frmPortfolio's row command), opens the page and selects the project.
     Private Function OpenProject() As Browser
         AddProject()
-        Dim b As New Browser With {.FollowRedirects = False}
-        b.Get(Site.Url("Default.aspx"))
-        b.FollowRedirects = True
+        Dim b = Site.SignIn()
         b.Get(Site.Url("frmPortfolio.aspx"))
         b.Post(P & "grdViews", "__EVENTARGUMENT", "cmd$0$8")
         b.Get(Site.Url("frmProgressReport.aspx"))
         b.Post(P & "treeProjects", "__EVENTARGUMENT", "cmd$0_0_0")
         Assert.Contains("Progress Report: Portfolio 1\Roads\Bridge A", b.Html)
         Return b
-    End Function
-
-    Private Shared Function Field(ByVal html As String, ByVal id As String) As String
-        Return Regex.Match(html, id & "_in""[^>]*?(?:value=""([^""]*)""|>([^<]*)</textarea>)").Groups.Cast(Of Group).Skip(1).First(Function(g) g.Success).Value
     End Function
 
     <Fact>
@@ -49,19 +37,19 @@ Public Class ProgressReportTests
         b = OpenProject()
         Assert.Contains(">01-Mar-2026<", b.Html)
         b.Post(P & "treeES", "__EVENTARGUMENT", "cmd$0_0")
-        Assert.Equal("Floods", Field(b.Html, "txtESProblemStatement"))
-        Assert.Equal("01/03/2026", Field(b.Html, "dpESReportingDate"))
+        Assert.Equal("Floods", Browser.Field(b.Html, "txtESProblemStatement"))
+        Assert.Equal("01/03/2026", Browser.Field(b.Html, "dpESReportingDate"))
     End Sub
 
     <Fact>
     Public Sub Project_information_new_copies_the_project_and_save_recomputes_the_expenditure_percentage()
         Dim b = OpenProject()
         b.Post(P & "tblPI_New0")
-        Assert.Equal("Bridge A", Field(b.Html, "txtBProjectName"))
-        Assert.Equal("250.00", Field(b.Html, "txtBExpenditure"))
+        Assert.Equal("Bridge A", Browser.Field(b.Html, "txtBProjectName"))
+        Assert.Equal("250.00", Browser.Field(b.Html, "txtBExpenditure"))
 
         b.Post(P & "tblPI_Save1", P & "txtBExpenditure", "500", P & "txtBPercentageExpenditure", "99")
-        Assert.Equal("50.00", Field(b.Html, "txtBPercentageExpenditure"))
+        Assert.Equal("50.00", Browser.Field(b.Html, "txtBPercentageExpenditure"))
     End Sub
 
 End Class

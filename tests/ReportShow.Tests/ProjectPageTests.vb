@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Text.RegularExpressions
 Imports Xunit
 
@@ -12,49 +11,28 @@ Public Class ProjectPageTests
         Me.Site = site
     End Sub
 
-    Private Sub Sql(ByVal ParamArray lines() As String)
-        Dim info As New ProcessStartInfo("sqlite3", Path.Combine(Site.Root, "App_Data", "TheReporter.sdf")) With {.UseShellExecute = False, .RedirectStandardInput = True}
-        Dim run = Process.Start(info)
-        For Each line In lines
-            run.StandardInput.WriteLine(line)
-        Next
-        run.StandardInput.Close()
-        run.WaitForExit()
-    End Sub
-
-    Private Function SignIn() As Browser
-        Dim b As New Browser With {.FollowRedirects = False}
-        b.Get(Site.Url("Default.aspx"))
-        b.FollowRedirects = True
-        Return b
-    End Function
-
-    Private Shared Function Field(ByVal html As String, ByVal id As String) As String
-        Return Regex.Match(html, id & "_in""[^>]*?(?:value=""([^""]*)""|>([^<]*)</textarea>)").Groups.Cast(Of Group).Skip(1).First(Function(g) g.Success).Value
-    End Function
-
     <Fact>
     Public Sub Project_save_computes_expenditure_and_RAG_and_reads_back()
-        Sql("insert or ignore into Workstream (ID, Description, PortfolioID, PortfolioName) values (1, 'Roads', 1, 'Portfolio 1');")
-        Dim b = SignIn()
+        Site.Sql("insert or ignore into Workstream (ID, Description, PortfolioID, PortfolioName) values (1, 'Roads', 1, 'Portfolio 1');")
+        Dim b = Site.SignIn()
         b.Get(Site.Url("frmProjects.aspx"))
         b.Post(P & "buttNew1")
         b.Post(P & "buttSave", P & "txtBProjectName", "bridge a", P & "cboPortfolioName", "Portfolio 1", P & "txtBBudget", "1000",
                P & "txtBExpenditure", "250", P & "txtBPercentageProgress", "40", P & "txtBPlannedProgress", "50")
-        Assert.Equal("25.00", Field(b.Html, "txtBPercentageExpenditure"))
+        Assert.Equal("25.00", Browser.Field(b.Html, "txtBPercentageExpenditure"))
         Assert.Matches("Bridge A</td>.*40 <img src=""/images/red.gif"" />.*25 <img src=""/images/green.gif"" />", b.Html)
 
-        b.Get(Site.Url("frmProjects.aspx?action=edit&id=" & Field(b.Html, "txtBID")))
-        Assert.Equal("Bridge A", Field(b.Html, "txtBProjectName"))
-        Assert.Equal("1,000.00", Field(b.Html, "txtBBudget"))
+        b.Get(Site.Url("frmProjects.aspx?action=edit&id=" & Browser.Field(b.Html, "txtBID")))
+        Assert.Equal("Bridge A", Browser.Field(b.Html, "txtBProjectName"))
+        Assert.Equal("1,000.00", Browser.Field(b.Html, "txtBBudget"))
     End Sub
 
     <Fact>
     Public Sub History_save_accumulates_the_month_grid_and_reads_back()
-        Sql("insert or ignore into Workstream (ID, Description, PortfolioID, PortfolioName) values (1, 'Roads', 1, 'Portfolio 1');",
+        Site.Sql("insert or ignore into Workstream (ID, Description, PortfolioID, PortfolioName) values (1, 'Roads', 1, 'Portfolio 1');",
             "insert or ignore into Projects (ID, Wbs, WorkstreamID, WorkstreamName, PortfolioID, PortfolioName, ProjectName, Budget, ReportingDate) values (7, '7.1', 1, 'Roads', 1, 'Portfolio 1', 'Dam', 1000, '2026-03-01 00:00:00');",
             "insert or ignore into Projects_History (ID, ProjectID, ProjectName, ReportingDate) values ('202603-7', 7, 'Dam', '2026-03-01 00:00:00');")
-        Dim b = SignIn()
+        Dim b = Site.SignIn()
         b.Get(Site.Url("frmPortfolio.aspx"))
         b.Post(P & "grdViews", "__EVENTARGUMENT", "cmd$0$8")
         b.Get(Site.Url("frmProjectsHistory.aspx"))
@@ -62,12 +40,12 @@ Public Class ProjectPageTests
         b.Post(P & "treeProjects", "__EVENTARGUMENT", node)
         b.Post(P & "btBudget")
         b.Post(P & "buttSave", P & "txtActExpBal", "100", P & "txtActExpJan", "50")
-        Assert.Equal("150.00", Field(b.Html, "txtAccExpJan"))
-        Assert.Equal("15.00", Field(b.Html, "txtPercExpJan"))
+        Assert.Equal("150.00", Browser.Field(b.Html, "txtAccExpJan"))
+        Assert.Equal("15.00", Browser.Field(b.Html, "txtPercExpJan"))
 
         b.Post(P & "treeProjects", "__EVENTARGUMENT", node)
-        Assert.Equal("1,000.00", Field(b.Html, "txtBudDec"))
-        Assert.Equal("150.00", Field(b.Html, "txtAccExpDec"))
+        Assert.Equal("1,000.00", Browser.Field(b.Html, "txtBudDec"))
+        Assert.Equal("150.00", Browser.Field(b.Html, "txtAccExpDec"))
     End Sub
 
 End Class

@@ -11,9 +11,7 @@ Public Class ReportsPageTests
 
     <Fact>
     Public Sub Report_tree_lists_the_portfolio_report_links()
-        Dim b As New Browser With {.FollowRedirects = False}
-        b.Get(Site.Url("Default.aspx"))
-        b.FollowRedirects = True
+        Dim b = Site.SignIn()
         ' A portfolio report (here one with no content) stores the portfolio that the Reports page shows.
         b.Get(Site.Url("frmOfficeViewer.aspx?r=costs&p=Portfolio%201&s=portfolio"))
         b.Get(Site.Url("frmReports.aspx"))

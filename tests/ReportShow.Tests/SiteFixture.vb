@@ -39,6 +39,25 @@ Public Class SiteFixture
         Return "http://127.0.0.1:" & Port & "/" & page
     End Function
 
+    ''' <summary>A browser signed in through Default.aspx (which opens the database), not yet on a page.</summary>
+    Public Function SignIn() As Browser
+        Dim browser As New Browser With {.FollowRedirects = False}
+        browser.Get(Url("Default.aspx"))
+        browser.FollowRedirects = True
+        Return browser
+    End Function
+
+    ''' <summary>Runs SQL lines against the site's database with the sqlite3 shell.</summary>
+    Public Sub Sql(ByVal ParamArray lines() As String)
+        Dim info As New ProcessStartInfo("sqlite3", Path.Combine(Root, "App_Data", "TheReporter.sdf")) With {.UseShellExecute = False, .RedirectStandardInput = True}
+        Dim run = Process.Start(info)
+        For Each line In lines
+            run.StandardInput.WriteLine(line)
+        Next
+        run.StandardInput.Close()
+        run.WaitForExit()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Run("stop")
         Directory.Delete(Root, True)
@@ -72,6 +91,11 @@ Public Class Browser
     Public Function [Get](ByVal url As String) As String
         Html = DownloadString(url)
         Return Html
+    End Function
+
+    ''' <summary>The value of the FineUI field with the given ID (a text box or a text area).</summary>
+    Public Shared Function Field(ByVal html As String, ByVal id As String) As String
+        Return Regex.Match(html, id & "_in""[^>]*?(?:value=""([^""]*)""|>([^<]*)</textarea>)").Groups.Cast(Of Group).Skip(1).First(Function(g) g.Success).Value
     End Function
 
     ''' <summary>Posts the current page back with its hidden fields, the given fields and the event target.</summary>
