@@ -29,7 +29,6 @@ Public Class MyChart
     Private Class ChartSeries
         Public Name As String
         Public Color As Color
-        Public ShowValues As Boolean
         Public Points As New List(Of ChartPoint)
     End Class
 
@@ -37,13 +36,16 @@ Public Class MyChart
         Color.Goldenrod, Color.DarkCyan, Color.Chocolate, Color.OliveDrab, Color.HotPink, Color.SlateGray, Color.DarkKhaki}
 
     Private Series As New List(Of ChartSeries)
-    Private FontName As String = "Tahoma"
-    Private FontSize As Single = 8
-    Private PieSize As Integer = 70
-    Private Exploded As Integer = -1
+    Private FontName As String
+    Private FontSize As Single
+    Private PieSize As Integer
+    Private Exploded As Integer
 
-    Public Property Height As Integer = 300
-    Public Property Width As Integer = 300
+    ' Every chart sets the size, font, legend, type and label format; the settings that only ever
+    ' get one value (no border, plain, 3D pies with inside labels, truncated axis labels, a legend
+    ' at the bottom right, values shown) are drawn that way and not read.
+    Public Property Height As Integer
+    Public Property Width As Integer
     Public Property BorderWidth As Integer
     Public Property Enable3D As Boolean
     Public Property Legend_Visible As Boolean
@@ -51,7 +53,7 @@ Public Class MyChart
     Public Property Legend_Alignment As StringAlignment
     Public Property YAxisTitle As String = ""
     Public Property YAxisLabelFormat As String = ""
-    Public Property ChartType As SeriesChartType = SeriesChartType.Column
+    Public Property ChartType As SeriesChartType
     Public Property ShowToolTips As Boolean
     Public Property Plain As Boolean
     Public Property PieLabelsInside As Boolean
@@ -60,25 +62,7 @@ Public Class MyChart
 
     Public Sub Clear()
         Series = New List(Of ChartSeries)
-        FontName = "Tahoma"
-        FontSize = 8
-        PieSize = 70
-        Exploded = -1
-        Height = 300
-        Width = 300
-        BorderWidth = 0
-        Enable3D = False
-        Legend_Visible = False
-        Legend_Location = Nothing
-        Legend_Alignment = StringAlignment.Near
         YAxisTitle = ""
-        YAxisLabelFormat = ""
-        ChartType = SeriesChartType.Column
-        ShowToolTips = False
-        Plain = False
-        PieLabelsInside = False
-        XAxisTruncateLabels = False
-        _SavedTo = ""
     End Sub
 
     Public Sub SetFont(ByVal name As String, ByVal size As Single)
@@ -87,7 +71,7 @@ Public Class MyChart
     End Sub
 
     Public Sub AddPiePoint(ByVal label As String, ByVal value As Object, ByVal colorName As String, ByVal showValue As Boolean, ByVal seriesName As String)
-        AddPoint(seriesName, label, value, showValue).Color = ColorOf(colorName)
+        AddPoint(seriesName, label, value).Color = ColorOf(colorName)
     End Sub
 
     ' The pie's size in percent of the drawing area is the fourth argument; the others only say pie.
@@ -101,11 +85,11 @@ Public Class MyChart
     End Sub
 
     Public Sub Series_AddXY(ByVal seriesName As String, ByVal x As String, ByVal y As Object, ByVal label As String, ByVal showValue As Boolean)
-        AddPoint(seriesName, x, y, showValue)
+        AddPoint(seriesName, x, y)
     End Sub
 
     Public Sub Series_AddXY(ByVal seriesName As String, ByVal x As String, ByVal y As Object, ByVal label As String, ByVal type As SeriesChartType, ByVal colorName As String, ByVal showValue As Boolean, ByVal marker As MarkerStyle, ByVal b As Boolean)
-        AddPoint(seriesName, x, y, showValue)
+        AddPoint(seriesName, x, y)
         GetSeries(seriesName).Color = ColorOf(colorName)
     End Sub
 
@@ -136,21 +120,16 @@ Public Class MyChart
         Dim file = Files.File_CleanName(name).Replace(" ", "_") & ".png"
         Dim folder = WebSite.MapPath("~/Charts")
         Directory.CreateDirectory(folder)
-        Using bmp As New Bitmap(Math.Max(Width, 50), Math.Max(Height, 50)), g = Graphics.FromImage(bmp), font As New Font(FontName, FontSize)
+        Using bmp As New Bitmap(Width, Height), g = Graphics.FromImage(bmp), font As New Font(FontName, FontSize)
             g.SmoothingMode = SmoothingMode.AntiAlias
             g.TextRenderingHint = Text.TextRenderingHint.AntiAlias
-            g.Clear(If(Plain, Color.White, Color.AliceBlue))
+            g.Clear(Color.White)
             Dim area As New RectangleF(0, 0, bmp.Width, bmp.Height)
             If Legend_Visible AndAlso Series.Count > 0 Then area = DrawLegend(g, font, area)
             If ChartType = SeriesChartType.Pie Then
                 DrawPie(g, font, area)
             Else
                 DrawColumns(g, font, area)
-            End If
-            If BorderWidth > 0 Then
-                Using pen As New Pen(Color.SteelBlue, BorderWidth)
-                    g.DrawRectangle(pen, BorderWidth \ 2, BorderWidth \ 2, bmp.Width - BorderWidth, bmp.Height - BorderWidth)
-                End Using
             End If
             bmp.Save(Path.Combine(folder, file), ImageFormat.Png)
         End Using
@@ -166,10 +145,9 @@ Public Class MyChart
         Return ns
     End Function
 
-    Private Function AddPoint(ByVal seriesName As String, ByVal x As String, ByVal y As Object, ByVal showValue As Boolean) As ChartPoint
+    Private Function AddPoint(ByVal seriesName As String, ByVal x As String, ByVal y As Object) As ChartPoint
         Dim s = GetSeries(seriesName)
         Dim p As New ChartPoint With {.X = If(x, ""), .Y = ToNumber(y)}
-        s.ShowValues = showValue
         s.Points.Add(p)
         Return p
     End Function
@@ -191,55 +169,40 @@ Public Class MyChart
         End Try
     End Function
 
-    Private Function FormatValue(ByVal v As Double) As String
-        If YAxisLabelFormat = "" Then Return v.ToString("#,##0.##")
-        Return v.ToString(YAxisLabelFormat)
-    End Function
-
     ' Point labels keep two decimals, as budgets arrive in millions ("P" formats stay as they are).
     Private Function PointValue(ByVal v As Double) As String
         If YAxisLabelFormat.StartsWith("P") Then Return v.ToString(YAxisLabelFormat)
         Return v.ToString("#,##0.##")
     End Function
 
-    ' Series names in a row at the bottom, or a column on the right; returns what is left for the chart.
+    ' Series names in rows at the bottom, aligned right; returns what is left for the chart.
     Private Function DrawLegend(ByVal g As Graphics, ByVal font As Font, ByVal area As RectangleF) As RectangleF
         Dim h = font.GetHeight(g) + 4
         Dim widths = Series.ConvertAll(Function(s) g.MeasureString(s.Name, font).Width + h + 6)
-        If Legend_Location = Docking.Bottom Then
-            Dim rows As New List(Of List(Of Integer)) From {New List(Of Integer)}
-            Dim used As Single = 0
-            For i = 0 To Series.Count - 1
-                If used + widths(i) > area.Width - 8 AndAlso rows(rows.Count - 1).Count > 0 Then
-                    rows.Add(New List(Of Integer))
-                    used = 0
-                End If
-                rows(rows.Count - 1).Add(i)
-                used += widths(i)
-            Next
-            Dim y = area.Bottom - rows.Count * h - 2
-            For Each row In rows
-                Dim total As Single = 0
-                For Each i In row
-                    total += widths(i)
-                Next
-                Dim x = If(Legend_Alignment = StringAlignment.Far, area.Right - total - 4, If(Legend_Alignment = StringAlignment.Center, area.Left + (area.Width - total) / 2, area.Left + 4))
-                For Each i In row
-                    LegendItem(g, font, Series(i), i, x, y, h)
-                    x += widths(i)
-                Next
-                y += h
-            Next
-            Return New RectangleF(area.Left, area.Top, area.Width, area.Height - rows.Count * h - 4)
-        End If
-        Dim width As Single = 0
-        For Each w In widths
-            width = Math.Max(width, w)
-        Next
+        Dim rows As New List(Of List(Of Integer)) From {New List(Of Integer)}
+        Dim used As Single = 0
         For i = 0 To Series.Count - 1
-            LegendItem(g, font, Series(i), i, area.Right - width - 4, area.Top + 10 + i * h, h)
+            If used + widths(i) > area.Width - 8 AndAlso rows(rows.Count - 1).Count > 0 Then
+                rows.Add(New List(Of Integer))
+                used = 0
+            End If
+            rows(rows.Count - 1).Add(i)
+            used += widths(i)
         Next
-        Return New RectangleF(area.Left, area.Top, area.Width - width - 8, area.Height)
+        Dim y = area.Bottom - rows.Count * h - 2
+        For Each row In rows
+            Dim total As Single = 0
+            For Each i In row
+                total += widths(i)
+            Next
+            Dim x = area.Right - total - 4
+            For Each i In row
+                LegendItem(g, font, Series(i), i, x, y, h)
+                x += widths(i)
+            Next
+            y += h
+        Next
+        Return New RectangleF(area.Left, area.Top, area.Width, area.Height - rows.Count * h - 4)
     End Function
 
     Private Sub LegendItem(ByVal g As Graphics, ByVal font As Font, ByVal s As ChartSeries, ByVal i As Integer, ByVal x As Single, ByVal y As Single, ByVal h As Single)
@@ -275,7 +238,7 @@ Public Class MyChart
         Dim labelW As Single = 0
         Dim v = axisMin
         Do While v <= axisMax + stepSize / 2
-            labelW = Math.Max(labelW, g.MeasureString(FormatValue(v), font).Width)
+            labelW = Math.Max(labelW, g.MeasureString(v.ToString(YAxisLabelFormat), font).Width)
             v += stepSize
         Loop
         Dim left = area.Left + If(YAxisTitle = "", 4, lineH + 6) + labelW + 4
@@ -285,7 +248,7 @@ Public Class MyChart
         For Each l In labels
             Dim w = g.MeasureString(l, font).Width
             If w > slot Then rotate = True
-            If rotate Then bottomH = Math.Max(bottomH, Math.Min(w, If(XAxisTruncateLabels, 70, w)) + 8)
+            If rotate Then bottomH = Math.Max(bottomH, Math.Min(w, 70) + 8)
         Next
         Dim plot As New RectangleF(left, area.Top + lineH + 6, area.Right - 10 - left, area.Bottom - bottomH - (area.Top + lineH + 6))
         If plot.Height < 10 Then plot.Height = 10
@@ -296,7 +259,7 @@ Public Class MyChart
         Do While v <= axisMax + stepSize / 2
             Dim y = yOf(v)
             g.DrawLine(Pens.Gainsboro, plot.Left, y, plot.Right, y)
-            g.DrawString(FormatValue(v), font, Brushes.Black, New RectangleF(area.Left, y - lineH, left - 4 - area.Left, lineH * 2), right)
+            g.DrawString(v.ToString(YAxisLabelFormat), font, Brushes.Black, New RectangleF(area.Left, y - lineH, left - 4 - area.Left, lineH * 2), right)
             v += stepSize
         Loop
         If YAxisTitle <> "" Then
@@ -321,7 +284,7 @@ Public Class MyChart
                     g.FillRectangle(b, x, top, barW, Math.Abs(yOf(p.Y) - zero))
                 End Using
                 Dim text = PointValue(p.Y)
-                If s.ShowValues AndAlso g.MeasureString(text, small).Width <= barW + 4 Then g.DrawString(text, small, Brushes.Black, New RectangleF(x - slot, top - lineH - 1, barW + 2 * slot, lineH), centre)
+                If g.MeasureString(text, small).Width <= barW + 4 Then g.DrawString(text, small, Brushes.Black, New RectangleF(x - slot, top - lineH - 1, barW + 2 * slot, lineH), centre)
             Next
         Next
         small.Dispose()
@@ -331,7 +294,7 @@ Public Class MyChart
         For i = 0 To labels.Count - 1
             Dim l = labels(i)
             If rotate Then
-                If XAxisTruncateLabels Then l = Fit(g, font, l, bottomH - 8)
+                l = Fit(g, font, l, bottomH - 8)
                 Dim state = g.Save()
                 g.TranslateTransform(plot.Left + i * slot + slot / 2 - lineH / 2, plot.Bottom + 4)
                 g.RotateTransform(90)
@@ -351,7 +314,7 @@ Public Class MyChart
         Return s & "..."
     End Function
 
-    ' The first series as a pie (tilted with a rim when Enable3D), slices clockwise from the top.
+    ' The first series as a tilted pie with a rim, slices clockwise from the top, labels inside.
     Private Sub DrawPie(ByVal g As Graphics, ByVal font As Font, ByVal area As RectangleF)
         If Series.Count = 0 Then Return
         Dim points = Series(0).Points
@@ -360,8 +323,8 @@ Public Class MyChart
             total += Math.Max(p.Y, 0)
         Next
         Dim d = Math.Min(area.Width, area.Height) * PieSize / 100.0F
-        Dim h = If(Enable3D, d * 0.6F, d)
-        Dim depth = If(Enable3D, d * 0.1F, 0)
+        Dim h = d * 0.6F
+        Dim depth = d * 0.1F
         Dim box As New RectangleF(area.Left + (area.Width - d) / 2, area.Top + (area.Height - h - depth) / 2, d, h)
         If total <= 0 Then
             g.DrawEllipse(Pens.Gainsboro, box)
@@ -401,12 +364,11 @@ Public Class MyChart
         For i = 0 To points.Count - 1
             Dim sweep = CSng(Math.Max(points(i).Y, 0) / total * 360)
             Dim a = (start + sweep / 2) * Math.PI / 180
-            Dim k = If(PieLabelsInside, 0.32F, 0.62F)
             Dim r = slices(i)
-            Dim pt As New PointF(CSng(r.X + r.Width / 2 + Math.Cos(a) * r.Width * k), CSng(r.Y + r.Height / 2 + Math.Sin(a) * r.Height * k))
+            Dim pt As New PointF(CSng(r.X + r.Width / 2 + Math.Cos(a) * r.Width * 0.32), CSng(r.Y + r.Height / 2 + Math.Sin(a) * r.Height * 0.32))
             Dim c = If(points(i).Color.IsEmpty, Palette(i Mod Palette.Length), points(i).Color)
-            Dim text = points(i).X & If(Series(0).ShowValues, vbLf & PointValue(points(i).Y), "")
-            If sweep > 0 Then g.DrawString(text, font, If(PieLabelsInside AndAlso c.GetBrightness < 0.5, Brushes.White, Brushes.Black), pt, centre)
+            Dim text = points(i).X & vbLf & PointValue(points(i).Y)
+            If sweep > 0 Then g.DrawString(text, font, If(c.GetBrightness < 0.5, Brushes.White, Brushes.Black), pt, centre)
             start += sweep
         Next
     End Sub

@@ -24,13 +24,8 @@ Public Class MyDashboard
     Private ReadOnly Columns As New List(Of Column)
     Private SelectCommand As String = ""
 
+    ' The pages call it right after New, when the dashboard is still empty.
     Public Sub Reset()
-        Columns.Clear()
-        TableName = ""
-        Filter = ""
-        OrderBy = ""
-        Title = ""
-        SelectCommand = ""
     End Sub
 
     Public Sub AddColumn(ByVal field As String, ByVal header As String, ByVal format As String, ByVal align As FineUI.TextAlign)
@@ -52,9 +47,7 @@ Public Class MyDashboard
                 If f <> "" AndAlso Not fields.Contains("[" & f & "]") Then fields.Add("[" & f & "]")
             Next
         Next
-        SelectCommand = "SELECT " & String.Join(",", fields) & " FROM [" & TableName & "]"
-        If Filter <> "" Then SelectCommand &= " WHERE " & Filter
-        If OrderBy <> "" Then SelectCommand &= " ORDER BY " & OrderBy
+        SelectCommand = "SELECT " & String.Join(",", fields) & " FROM [" & TableName & "] WHERE " & Filter & " ORDER BY " & OrderBy
     End Sub
 
     ' Writes ~/Files/<title>.xlsx (title, headers, rows), converts it to PDF and saves the PDF's URL as setting "file".

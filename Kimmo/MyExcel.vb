@@ -77,10 +77,10 @@ Public Class MyExcel
     Private Shared ReadOnly DayFirst As New CultureInfo("en-GB")
     Private Shared ReadOnly Converting As New Object
 
-    ' "~/Files/x.xlsx" (or "Files/x.xlsx") is under the web root; a rooted path is used as it is.
+    ' "~/Files/x.xlsx" is under the web root; a rooted path is used as it is.
     Private Shared Function MapFile(ByVal file As String) As String
         If Path.IsPathRooted(file) Then Return file
-        Return WebSite.MapPath("~/" & file.TrimStart("~"c).TrimStart("/"c))
+        Return WebSite.MapPath(file)
     End Function
 
     Public Sub OpenWorkBookFromTemplate()
@@ -321,7 +321,7 @@ Public Class MyExcel
                 Dim label = CType(serie, Object).DataLabel
                 label.ShowCategory = ChartShowCategoryName
                 label.ShowPercent = ChartShowPercentage
-                label.Position = [Enum].Parse(GetType(eLabelPosition), ChartDataLabelPosition.ToString.Replace("Inside", "In").Replace("Outside", "Out"))
+                label.Position = [Enum].Parse(GetType(eLabelPosition), ChartDataLabelPosition.ToString)
             End If
         Next
         If ChartTitle <> "" Then chart.Title.Text = ChartTitle
@@ -415,14 +415,15 @@ Public Class MyExcel
     End Sub
 
     ' The saved workbook (or OriginalFile) as PDF, and as PNG when withImage; the names are URLs under the
-    ' web root for "~/" files.
+    ' web root.
     Public Sub SaveAsImage(ByVal withImage As Boolean)
         Dim source = If(OriginalFile <> "", OriginalFile, TargetFile)
         PDFFileName = Convert(source, "pdf")
         If withImage Then ImageFileName = Convert(source, "png")
     End Sub
 
-    Private Shared Function Convert(ByVal source As String, ByVal format As String) As String
+    ' Also makes PowerPoint's PNG, so LibreOffice runs one conversion at a time in one profile.
+    Friend Shared Function Convert(ByVal source As String, ByVal format As String) As String
         Dim file = MapFile(source)
         Dim output = Path.ChangeExtension(file, format)
         Dim profile = Path.Combine(Path.GetTempPath(), "reportshow-soffice-" & Process.GetCurrentProcess().Id)
@@ -435,7 +436,6 @@ Public Class MyExcel
             End Using
         End SyncLock
         If Not IO.File.Exists(output) Then Throw New IOException("LibreOffice made no " & format & " of " & file)
-        If Path.IsPathRooted(source) Then Return output
         Return Path.ChangeExtension(source.TrimStart("~"c).TrimStart("/"c), format)
     End Function
 

@@ -1,6 +1,5 @@
 ' A presentation made from a template: the Open XML SDK replaces the tokens, LibreOffice (soffice) makes the PNG.
 Imports System.Globalization
-Imports System.IO
 Imports System.Text.RegularExpressions
 Imports DocumentFormat.OpenXml.Packaging
 Imports A = DocumentFormat.OpenXml.Drawing
@@ -12,7 +11,6 @@ Public Class PowerPoint
     Public Property FileName As String = ""
 
     Private ReadOnly Fields As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-    Private Shared ReadOnly Converting As New Object
 
     Public Sub AddField(ByVal token As String, ByVal value As String)
         Fields(token) = If(value, "")
@@ -20,7 +18,6 @@ Public Class PowerPoint
 
     ' One pass over the text with the longest tokens tried first, so "malex" does not eat "femalex".
     Private Function Replace(ByVal text As String) As String
-        If Fields.Count = 0 Then Return text
         Dim tokens = Fields.Keys.OrderByDescending(Function(k) k.Length).Select(Function(k) Regex.Escape(k))
         Return Regex.Replace(text, String.Join("|", tokens), Function(m) Fields(m.Value), RegexOptions.IgnoreCase)
     End Function
@@ -68,18 +65,7 @@ Public Class PowerPoint
 
     ' The first slide as <same name>.png beside the .pptx.
     Public Sub SaveAsImage(ByVal withImage As Boolean)
-        If Not withImage Then Exit Sub
-        Dim output = Path.ChangeExtension(FileName, "png")
-        Dim profile = Path.Combine(Path.GetTempPath(), "reportshow-soffice-pptx-" & Diagnostics.Process.GetCurrentProcess().Id)
-        SyncLock Converting
-            File.Delete(output)
-            Dim info As New ProcessStartInfo("soffice", "-env:UserInstallation=" & New Uri(profile).AbsoluteUri & " --headless --convert-to png --outdir """ & Path.GetDirectoryName(FileName) & """ """ & FileName & """")
-            info.UseShellExecute = False
-            Using run = Diagnostics.Process.Start(info)
-                run.WaitForExit()
-            End Using
-        End SyncLock
-        If Not File.Exists(output) Then Throw New IOException("LibreOffice made no png of " & FileName)
+        MyExcel.Convert(FileName, "png")
     End Sub
 
 End Class

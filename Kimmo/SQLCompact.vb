@@ -48,7 +48,7 @@ Public Class SQLCompact
         Return New SqlCeCommand(sql.Trim.TrimEnd(";"c), Connection)
     End Function
 
-    Public Shared Function RunQuery(ByVal sql As String, Optional ByVal b As Boolean = True) As Integer
+    Public Shared Function RunQuery(ByVal sql As String, ByVal b As Boolean) As Integer
         Using cmd = OpenCommand(sql)
             RunQuery = cmd.ExecuteNonQuery()
         End Using
@@ -79,7 +79,7 @@ Public Class SQLCompact
         Dim text = If(value Is Nothing, "", value.ToString)
         Dim d As Double
         Select Case LCase(keyType)
-            Case "long", "integer", "int", "double"
+            Case "long", "integer", "double"
                 If Not Double.TryParse(text, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.CurrentCulture, d) Then d = Val(text)
                 If LCase(keyType) = "double" Then Return d
                 Return CLng(Math.Truncate(d))

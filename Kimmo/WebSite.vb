@@ -36,9 +36,7 @@ Public Class WebSite
     End Function
 
     Public Shared Sub File_Copy(ByVal source As String, ByVal target As String, ByVal overwrite As Boolean)
-        If source.StartsWith("~") Then source = MapPath(source)
-        If target.StartsWith("~") Then target = MapPath(target)
-        File.Copy(source, target, overwrite)
+        File.Copy(MapPath(source), MapPath(target), overwrite)
     End Sub
 
 End Class

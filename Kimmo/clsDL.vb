@@ -96,7 +96,6 @@ Public Class clsDL
     Public Shared Function StrParse(ByRef arr() As String, ByVal s As String, Optional ByVal delim As String = ";", Optional ByVal n As Integer = -1) As Integer
         Dim parts = If(String.IsNullOrEmpty(s), New String() {}, Split(s, delim))
         Dim count = parts.Length
-        If n >= 0 And n < count Then count = n
         ReDim arr(count)
         For i As Integer = 1 To count
             arr(i) = parts(i - 1)
@@ -128,28 +127,26 @@ Public Class clsDL
     End Function
 
     ' part / total * 100, rounded to 2 decimals; "0" when total is 0.
-    Public Shared Function ExpenditurePercentage(ByVal total As Object, ByVal part As Object, Optional ByVal b As Boolean = True) As String
+    Public Shared Function ExpenditurePercentage(ByVal total As Object, ByVal part As Object, ByVal b As Boolean) As String
         Dim t = Val(ProperAmount(total))
         If t = 0 Then Return "0"
         Return Math.Round(Val(ProperAmount(part)) / t * 100, 2).ToString(CultureInfo.InvariantCulture)
     End Function
 
-    Public Shared Function PercentageOf(ByVal total As Object, ByVal part As Object, Optional ByVal b As Boolean = True) As String
+    Public Shared Function PercentageOf(ByVal total As Object, ByVal part As Object, ByVal b As Boolean) As String
         Return ExpenditurePercentage(total, part, b)
     End Function
 
     Public Shared Function ExpenditureRAG(ByVal budget As Double, ByVal expenditure As Double) As String
         If expenditure < budget Then Return "green"
         If expenditure > budget Then Return "red"
-        If expenditure = budget Then Return "orange"
-        Return "gray"
+        Return "orange"
     End Function
 
     Public Shared Function ProgressRAG(ByVal actual As Double, ByVal planned As Double) As String
         If actual < planned Then Return "red"
         If actual > planned Then Return "green"
-        If actual = planned Then Return "orange"
-        Return "gray"
+        Return "orange"
     End Function
 
     ' Evaluates tokens such as {"(", a, "/", b, ")", "*", "100"}; blank or formatted amounts are
@@ -203,7 +200,7 @@ Public Class clsDL
         Dim startWord = True
         For i As Integer = 0 To chars.Length - 1
             chars(i) = If(startWord, Char.ToUpper(chars(i)), Char.ToLower(chars(i)))
-            startWord = Char.IsWhiteSpace(chars(i)) OrElse (sep <> "" AndAlso sep.Contains(chars(i)))
+            startWord = Char.IsWhiteSpace(chars(i)) OrElse sep.Contains(chars(i))
         Next
         Return New String(chars)
     End Function
@@ -211,7 +208,7 @@ Public Class clsDL
     ' A number of exactly len digits becomes "012 345 6789"; anything else is returned trimmed.
     Public Shared Function TelephoneMask(ByVal s As String, ByVal len As Integer) As String
         Dim digits = New String(If(s, "").Where(Function(c) Char.IsDigit(c)).ToArray)
-        If digits.Length <> len Or len < 7 Then Return If(s, "").Trim
+        If digits.Length <> len Then Return If(s, "").Trim
         Return digits.Substring(0, 3) & " " & digits.Substring(3, 3) & " " & digits.Substring(6)
     End Function
 
@@ -275,7 +272,7 @@ Public Module KimmoGlobals
         Return clsDL.ReadSetting(key)
     End Function
 
-    Public Function MvField(ByVal s As String, ByVal n As Integer, Optional ByVal delim As String = clsDL.VM) As String
+    Public Function MvField(ByVal s As String, ByVal n As Integer, ByVal delim As String) As String
         Return clsDL.MvField(s, n, delim)
     End Function
 

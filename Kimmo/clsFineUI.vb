@@ -40,9 +40,7 @@ Public Class clsFineUI
     End Sub
 
     Private Shared Sub RunScript(ByVal script As String)
-        Dim page = TryCast(If(HttpContext.Current Is Nothing, Nothing, HttpContext.Current.Handler), Page)
-        If page Is Nothing Then Return
-        page.ClientScript.RegisterStartupScript(GetType(clsFineUI), script, script, True)
+        CType(HttpContext.Current.Handler, Page).ClientScript.RegisterStartupScript(GetType(clsFineUI), script, script, True)
     End Sub
 
     Private Shared Function JsText(ByVal title As String, ByVal message As String) As String
@@ -59,7 +57,7 @@ Public Class clsFineUI
         Return url
     End Function
 
-    ' One grid set-up at a time: Clear names the grid and resets everything, the callers set the
+    ' One grid set-up at a time: Clear names the grid and resets what Update reads, the callers set the
     ' properties and columns, then Update binds the rows. The state is per thread, so requests
     ' running at the same time do not mix their set-ups.
     Public Class Grid
@@ -78,14 +76,9 @@ Public Class clsFineUI
             Target = grid
             Columns = New List(Of FineUI.GridColumn)
             ImageTexts = New List(Of String())
-            TableName = "" : DataKeyNames = "" : Title = "" : ToolTipField = "" : Filter = "" : OrderBy = "" : SelectCommand = ""
+            TableName = "" : DataKeyNames = "" : Title = "" : Filter = "" : OrderBy = "" : SelectCommand = ""
             PageSize = 0
-            AllowPaging = False : AllowSorting = False : LoadMask = False : ShowBorder = False : ShowHeader = False
-            EnableRowNumber = False : AutoHeight = False : AutoPostBack = False : EnableCheckBoxSelect = False : AutoWidth = False
-            EnableAlternateRowColor = False : EnableCollapse = False : EnableMouseOverColor = False : EnableMultiSelect = False
-            EnableViewState = False : EnableAjax = False : ColumnLines = False : IsDatabasePaging = False : ShowGridHeader = False
-            EnableHeaderMenu = False : EnableColumnHide = False : ForceFitAllTime = False
-            UseSQLCompact = True
+            AllowPaging = False : AllowSorting = False : EnableRowNumber = False : EnableCheckBoxSelect = False : EnableMultiSelect = False
         End Sub
 
         Public Shared Sub AddColumn(ByVal field As String, ByVal header As String, ByVal format As String, Optional ByVal s4 As String = "", Optional ByVal s5 As String = "",
@@ -166,6 +159,7 @@ Public Class clsFineUI
                 .Title = Title
                 .PageSize = PageSize
                 .AllowPaging = AllowPaging
+                .AllowSorting = AllowSorting
                 .EnableCheckBoxSelect = EnableCheckBoxSelect
                 .EnableMultiSelect = EnableMultiSelect
                 .EnableRowNumber = EnableRowNumber
@@ -238,7 +232,7 @@ Public Class clsFineUI
             Return bt
         End Function
 
-        Public Shared Function AddSplitButton(ByVal tb As FineUI.Toolbar, ByVal id As String, Optional ByVal text As String = "", Optional ByVal icon As FineUI.Icon = FineUI.Icon.None,
+        Public Shared Function AddSplitButton(ByVal tb As FineUI.Toolbar, ByVal id As String, ByVal text As String, Optional ByVal icon As FineUI.Icon = FineUI.Icon.None,
                                               Optional ByVal iconUrl As String = "", Optional ByVal toolTip As String = "", Optional ByVal url As String = "", Optional ByVal s8 As String = "",
                                               Optional ByVal align As FineUI.IconAlign = FineUI.IconAlign.Left, Optional ByVal size As FineUI.ButtonSize = FineUI.ButtonSize.Small,
                                               Optional ByVal arrow As FineUI.ArrowAlign = FineUI.ArrowAlign.Right) As FineUI.SplitButton
@@ -258,10 +252,6 @@ Public Class clsFineUI
             mb.IconUrl = iconUrl
             mb.ToolTip = toolTip
             mb.EnablePostBack = postBack
-            If Len(url) > 0 Then
-                mb.OnClientClick = WebSite.GotoPageScript(url)
-                mb.EnablePostBack = False
-            End If
             split.Menu.Items.Add(mb)
             Return mb
         End Function
@@ -283,7 +273,7 @@ Public Class clsFineUI
             Return ddl
         End Function
 
-        Public Shared Function AddFileUpload(ByVal tb As FineUI.Toolbar, ByVal id As String, Optional ByVal emptyText As String = "", Optional ByVal width As Integer = 0) As FineUI.FileUpload
+        Public Shared Function AddFileUpload(ByVal tb As FineUI.Toolbar, ByVal id As String, ByVal emptyText As String, Optional ByVal width As Integer = 0) As FineUI.FileUpload
             Dim fu As New FineUI.FileUpload
             fu.ID = id
             fu.EmptyText = emptyText
@@ -341,7 +331,7 @@ Public Class clsFineUI
 
     Public Class ComboBox
         ' Items have text = value, in the given order; addNone puts "None" first.
-        Public Shared Sub BindToList(ByVal ddl As FineUI.DropDownList, ByVal list As List(Of String), Optional ByVal addNone As Boolean = False)
+        Public Shared Sub BindToList(ByVal ddl As FineUI.DropDownList, ByVal list As List(Of String), ByVal addNone As Boolean)
             ddl.Items.Clear()
             If addNone Then ddl.Items.Add(New FineUI.ListItem("None", "None"))
             For Each s In list
@@ -349,7 +339,7 @@ Public Class clsFineUI
             Next
         End Sub
 
-        Public Shared Sub BindToMV(ByVal ddl As FineUI.DropDownList, ByVal mv As String, ByVal delim As String, Optional ByVal addNone As Boolean = False)
+        Public Shared Sub BindToMV(ByVal ddl As FineUI.DropDownList, ByVal mv As String, ByVal delim As String, ByVal addNone As Boolean)
             BindToList(ddl, New List(Of String)(Split(mv, delim)), addNone)
         End Sub
 

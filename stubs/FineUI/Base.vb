@@ -36,15 +36,6 @@ Public MustInherit Class ControlBase
         End Set
     End Property
 
-    Public Property Enabled As Boolean
-        Get
-            Return VS("Enabled", True)
-        End Get
-        Set(value As Boolean)
-            ViewState("Enabled") = value
-        End Set
-    End Property
-
     Public Property Width As Unit
     Public Property Height As Unit
     Public Property ToolTip As String
@@ -250,13 +241,12 @@ Public MustInherit Class FieldBase
         w.RenderEndTag()
     End Sub
 
-    ' name, id, size, placeholder, disabled and readonly of the input tag.
+    ' name, id, size, placeholder and readonly of the input tag.
     Protected Sub AddInputAttributes(w As HtmlTextWriter, Optional name As String = Nothing)
         w.AddAttribute("name", If(name, UniqueID))
         w.AddAttribute("id", ClientID & "_in")
         If SizeStyle() <> "" Then w.AddAttribute("style", SizeStyle())
         If Not String.IsNullOrEmpty(EmptyText) Then w.AddAttribute("placeholder", EmptyText)
-        If Not Enabled Then w.AddAttribute("disabled", "disabled")
         If [Readonly] Then w.AddAttribute("readonly", "readonly")
     End Sub
 
@@ -281,13 +271,13 @@ Public MustInherit Class TextFieldBase
         End Set
     End Property
 
-    Public Overridable Function LoadPostData(postDataKey As String, postCollection As Specialized.NameValueCollection) As Boolean Implements IPostBackDataHandler.LoadPostData
+    Public Function LoadPostData(postDataKey As String, postCollection As Specialized.NameValueCollection) As Boolean Implements IPostBackDataHandler.LoadPostData
         Dim v = postCollection(UniqueID)
-        If v IsNot Nothing AndAlso Enabled AndAlso Not [Readonly] Then TextValue = v
+        If v IsNot Nothing AndAlso Not [Readonly] Then TextValue = v
         Return False
     End Function
 
-    Public Overridable Sub RaisePostDataChangedEvent() Implements IPostBackDataHandler.RaisePostDataChangedEvent
+    Public Sub RaisePostDataChangedEvent() Implements IPostBackDataHandler.RaisePostDataChangedEvent
     End Sub
 
     Friend Overrides Function IsEmpty() As Boolean

@@ -14,33 +14,39 @@ Public Class Button
     Public Property Text As String
     Public Property Icon As Icon
     Public Property IconUrl As String
-    Public Property IconAlign As IconAlign
-    Public Property Size As ButtonSize
     Public Property EnablePostBack As Boolean = True
     Public Property OnClientClick As String
+    ' Set but not drawn: IconAlign and Size by Kimmo's toolbar helpers; DisableControlBeforePostBack only ever False.
+    Public Property IconAlign As IconAlign
+    Public Property Size As ButtonSize
     Public Property DisableControlBeforePostBack As Boolean
     Public Property ValidateForms As String()
 
-    Public Event Click As EventHandler
-
-    Protected Overridable ReadOnly Property CssName As String
+    Public Property Enabled As Boolean
         Get
-            Return "f-btn"
+            Return VS("Enabled", True)
         End Get
+        Set(value As Boolean)
+            ViewState("Enabled") = value
+        End Set
     End Property
+
+    Public Event Click As EventHandler
 
     Protected Overrides Sub Render(w As HtmlTextWriter)
         RenderButton(w)
     End Sub
 
     Protected Sub RenderButton(w As HtmlTextWriter)
-        AddCommon(w, CssName)
+        AddCommon(w, "f-btn")
         w.AddAttribute("type", "button")
         If Not Enabled Then w.AddAttribute("disabled", "disabled")
-        Dim js = If(OnClientClick, "")
-        If js <> "" AndAlso Not js.TrimEnd().EndsWith(";") Then js &= ";"
-        If EnablePostBack Then js &= If(DisableControlBeforePostBack, "this.disabled=true;", "") & PostBackJs("")
-        If js <> "" Then w.AddAttribute("onclick", js)
+        ' OnClientClick is only set together with EnablePostBack False.
+        If EnablePostBack Then
+            w.AddAttribute("onclick", PostBackJs(""))
+        ElseIf Not String.IsNullOrEmpty(OnClientClick) Then
+            w.AddAttribute("onclick", OnClientClick)
+        End If
         w.RenderBeginTag("button")
         RenderIcon(w, IconUrl)
         If Not String.IsNullOrEmpty(Text) Then
@@ -116,8 +122,6 @@ End Class
 
 Public Class MenuButton
     Inherits Button
-
-    Public Property CommandArgument As String
 End Class
 
 Public Class TextBox
@@ -206,7 +210,7 @@ Public Class TriggerBox
         w.AddAttribute("class", "f-btn")
         w.AddAttribute("onclick", PostBackJs(""))
         w.RenderBeginTag("button")
-        w.Write(If(TriggerIcon = TriggerIcon.Search, "&#128269;", "&#8230;"))
+        w.Write("&#128269;")
         w.RenderEndTag()
     End Sub
 
@@ -247,7 +251,7 @@ Public Class CheckBox
     End Sub
 
     Public Function LoadPostData(postDataKey As String, postCollection As Specialized.NameValueCollection) As Boolean Implements IPostBackDataHandler.LoadPostData
-        If Enabled AndAlso Not [Readonly] Then Checked = postCollection(UniqueID & "_cb") IsNot Nothing
+        If Not [Readonly] Then Checked = postCollection(UniqueID & "_cb") IsNot Nothing
         Return False
     End Function
 
@@ -258,9 +262,6 @@ End Class
 Public Class ListItem
     Public Property Text As String
     Public Property Value As String
-
-    Public Sub New()
-    End Sub
 
     Public Sub New(text As String, value As String)
         Me.Text = text
@@ -294,18 +295,13 @@ Public Class DropDownList
     End Property
 
     ' The item holding SelectedValue; the first item when none does, as a browser shows it.
-    Public Property SelectedIndex As Integer
-        Get
-            Dim v = VS("Value", "")
-            For i = 0 To Items.Count - 1
-                If Items(i).Value = v Then Return i
-            Next
-            Return If(Items.Count > 0, 0, -1)
-        End Get
-        Set(value As Integer)
-            If value >= 0 AndAlso value < Items.Count Then ViewState("Value") = Items(value).Value Else ViewState("Value") = ""
-        End Set
-    End Property
+    Private Function SelectedIndex() As Integer
+        Dim v = VS("Value", "")
+        For i = 0 To Items.Count - 1
+            If Items(i).Value = v Then Return i
+        Next
+        Return If(Items.Count > 0, 0, -1)
+    End Function
 
     Public ReadOnly Property SelectedText As String
         Get
@@ -400,11 +396,6 @@ Public Class FileUpload
             Return f IsNot Nothing AndAlso f.FileName <> "" AndAlso f.ContentLength > 0
         End Get
     End Property
-
-    Protected Overrides Sub OnLoad(e As EventArgs)
-        MyBase.OnLoad(e)
-        If Page.Form IsNot Nothing Then Page.Form.Enctype = "multipart/form-data"
-    End Sub
 
     Protected Overrides Sub OnPreRender(e As EventArgs)
         MyBase.OnPreRender(e)

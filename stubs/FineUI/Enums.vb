@@ -37,7 +37,6 @@ End Enum
 
 Public Enum TextAlign
     Left = 0
-    Center = 1
     Right = 2
 End Enum
 
@@ -50,40 +49,24 @@ End Enum
 
 Public Enum ButtonSize
     Small = 0
-    Medium = 1
-    Large = 2
     [Default] = 3
 End Enum
 
 Public Enum ArrowAlign
     Right = 0
-    Bottom = 1
 End Enum
 
 Public Enum MessageBoxIcon
     Information = 0
     Warning = 1
-    Question = 2
     [Error] = 3
 End Enum
 
 Public Enum TriggerIcon
-    None = 0
     Search = 1
-    Clear = 2
-    [Date] = 3
 End Enum
 
 Public Enum Layout
-    Container = 0
     Fit = 1
-    Anchor = 2
-    Absolute = 3
-    Column = 4
-    Form = 5
-    HBox = 6
-    VBox = 7
-    Table = 8
-    Accordion = 9
     Region = 10
 End Enum

@@ -11,17 +11,9 @@ Public MustInherit Class GridColumn
     Public Property Width As Unit
     Public Property TextAlign As TextAlign
     Public Property ExpandUnusedSpace As Boolean
-    Public Property ColumnID As String
-    Public Property Hidden As Boolean
 
     ' The cell HTML for one bound row.
     Friend MustOverride Function CellHtml(row As DataRow, grid As Grid) As String
-
-    Friend Overridable ReadOnly Property SortField As String
-        Get
-            Return ColumnID
-        End Get
-    End Property
 
     Protected Shared Function Format(fmt As String, ParamArray values As Object()) As String
         If String.IsNullOrEmpty(fmt) Then Return If(values.Length > 0, Convert.ToString(values(0)), "")
@@ -43,24 +35,16 @@ Public Class BoundField
         Dim s = Format(DataFormatString, row(DataField))
         Return If(HtmlEncode, HttpUtility.HtmlEncode(s), s)
     End Function
-
-    Friend Overrides ReadOnly Property SortField As String
-        Get
-            Return DataField
-        End Get
-    End Property
 End Class
 
 Public Class LinkButtonField
     Inherits GridColumn
 
     Public Property CommandName As String
-    Public Property CommandArgument As String
     Public Property Text As String
     Public Property Icon As Icon
     Public Property IconUrl As String
     Public Property ToolTip As String
-    Public Property ConfirmText As String
 
     ' Drawn when the grid renders (it holds the postback link), so nothing is kept here.
     Friend Overrides Function CellHtml(row As DataRow, grid As Grid) As String
@@ -98,17 +82,13 @@ Public Class GridColumnCollection
 End Class
 
 Public Class GridRow
-    Public Property RowIndex As Integer
     Public Property Values As String()
-    Public Property DataKeys As Object()
 End Class
 
 Public Class GridCommandEventArgs
     Inherits EventArgs
     Public Property CommandName As String
-    Public Property CommandArgument As String
     Public Property RowIndex As Integer
-    Public Property ColumnIndex As Integer
 End Class
 
 Public Class GridPageEventArgs
@@ -121,17 +101,13 @@ Public Class GridRowClickEventArgs
     Public Property RowIndex As Integer
 End Class
 
+' The pages' RowDataBound and Sort handlers are empty.
 Public Class GridRowEventArgs
     Inherits EventArgs
-    Public Property RowIndex As Integer
-    Public Property DataItem As Object
-    Public Property Values As String()
 End Class
 
 Public Class GridSortEventArgs
     Inherits EventArgs
-    Public Property SortField As String
-    Public Property SortDirection As String
 End Class
 
 ' Shows the rows last bound (kept in control state, so a postback that does not bind again still
@@ -141,18 +117,17 @@ Public Class Grid
     Implements IPostBackEventHandler, IPostBackDataHandler
 
     Public ReadOnly Property Columns As New GridColumnCollection
-    Public Property DataSource As Object
+    Public Property DataSource As DataTable
     Public Property Title As String
-    Public Property ShowHeader As Boolean = True
-    Public Property PageSize As Integer = 20
+    Public Property PageSize As Integer
     Public Property AllowPaging As Boolean
     Public Property AllowSorting As Boolean
     Public Property PageIndex As Integer
     Public Property EnableCheckBoxSelect As Boolean
-    Public Property EnableMultiSelect As Boolean = True
+    ' Set by Kimmo but not drawn: the pages always ask for multi-select and no row numbers.
+    Public Property EnableMultiSelect As Boolean
     Public Property EnableRowNumber As Boolean
     Public Property DataKeyNames As String()
-    Public Property RecordCount As Integer
     Public Property SelectedRowIndexArray As Integer() = New Integer() {}
 
     Public Event RowCommand As EventHandler(Of GridCommandEventArgs)
@@ -161,8 +136,8 @@ Public Class Grid
     Public Event RowDataBound As EventHandler(Of GridRowEventArgs)
     Public Event Sort As EventHandler(Of GridSortEventArgs)
 
-    ' What was bound: per column {kind, header, width, align, hidden, sort field, command name,
-    ' command argument, text, icon url, tooltip, confirm text}; per row its cells and its keys.
+    ' What was bound: per column {kind, header, width, align, command name, text, icon url, tooltip};
+    ' per row its cells and its keys.
     Private cols As New List(Of String())
     Private cells As New List(Of String())
     Private keys As New List(Of Object())
@@ -173,33 +148,23 @@ Public Class Grid
     End Sub
 
     Protected Overrides Function SaveControlState() As Object
-        Return New Object() {Title, ShowHeader, PageSize, AllowPaging, AllowSorting, PageIndex, EnableCheckBoxSelect,
-            EnableMultiSelect, EnableRowNumber, DataKeyNames, RecordCount, SelectedRowIndexArray,
-            cols.ToArray(), cells.ToArray(), keys.ToArray()}
+        Return New Object() {Title, PageSize, AllowPaging, PageIndex, EnableCheckBoxSelect, DataKeyNames, SelectedRowIndexArray,
+            cols.ToArray(), cells.ToArray(), keys.ToArray(), AllowSorting}
     End Function
 
     Protected Overrides Sub LoadControlState(savedState As Object)
         Dim s = TryCast(savedState, Object())
         If s Is Nothing Then Return
-        Title = CStr(s(0)) : ShowHeader = CBool(s(1)) : PageSize = CInt(s(2)) : AllowPaging = CBool(s(3))
-        AllowSorting = CBool(s(4)) : PageIndex = CInt(s(5)) : EnableCheckBoxSelect = CBool(s(6))
-        EnableMultiSelect = CBool(s(7)) : EnableRowNumber = CBool(s(8)) : DataKeyNames = CType(s(9), String())
-        RecordCount = CInt(s(10)) : SelectedRowIndexArray = CType(s(11), Integer())
-        cols = New List(Of String())(CType(s(12), String()()))
-        cells = New List(Of String())(CType(s(13), String()()))
-        keys = New List(Of Object())(CType(s(14), Object()()))
+        Title = CStr(s(0)) : PageSize = CInt(s(1)) : AllowPaging = CBool(s(2)) : PageIndex = CInt(s(3))
+        EnableCheckBoxSelect = CBool(s(4)) : DataKeyNames = CType(s(5), String()) : SelectedRowIndexArray = CType(s(6), Integer())
+        cols = New List(Of String())(CType(s(7), String()()))
+        cells = New List(Of String())(CType(s(8), String()()))
+        keys = New List(Of Object())(CType(s(9), Object()()))
+        AllowSorting = CBool(s(10))
     End Sub
 
     Public Overrides Sub DataBind()
         OnDataBinding(EventArgs.Empty)
-        Dim view As DataView = Nothing
-        If TypeOf DataSource Is DataView Then
-            view = CType(DataSource, DataView)
-        ElseIf TypeOf DataSource Is DataTable Then
-            view = CType(DataSource, DataTable).DefaultView
-        ElseIf TypeOf DataSource Is DataSet AndAlso CType(DataSource, DataSet).Tables.Count > 0 Then
-            view = CType(DataSource, DataSet).Tables(0).DefaultView
-        End If
         cols.Clear()
         cells.Clear()
         keys.Clear()
@@ -208,29 +173,28 @@ Public Class Grid
             Dim lb = TryCast(c, LinkButtonField)
             If lb Is Nothing Then lb = New LinkButtonField()
             cols.Add(New String() {kind, c.HeaderText, If(c.Width.IsEmpty, "", c.Width.ToString()), CInt(c.TextAlign).ToString(),
-                c.Hidden.ToString(), c.SortField, lb.CommandName, lb.CommandArgument, lb.Text, lb.IconUrl,
-                If(lb.ToolTip, If(lb.Icon = Icon.None, "", lb.Icon.ToString())), lb.ConfirmText})
+                lb.CommandName, lb.Text, lb.IconUrl, If(lb.ToolTip, "")})
         Next
-        If view IsNot Nothing Then
-            For Each drv As DataRowView In view
-                Dim row = drv.Row
-                Dim rowCells(Columns.Count - 1) As String
-                For c = 0 To Columns.Count - 1
-                    rowCells(c) = Columns(c).CellHtml(row, Me)
-                Next
-                Dim rowKeys As New List(Of Object)
-                If DataKeyNames IsNot Nothing Then
-                    For Each k In DataKeyNames
-                        rowKeys.Add(If(IsDBNull(row(k)), Nothing, row(k)))
-                    Next
-                End If
-                cells.Add(rowCells)
-                keys.Add(rowKeys.ToArray())
-                RaiseEvent RowDataBound(Me, New GridRowEventArgs With {.RowIndex = cells.Count - 1, .DataItem = row, .Values = Values(cells.Count - 1)})
+        For Each row As DataRow In DataSource.Rows
+            Dim rowCells(Columns.Count - 1) As String
+            For c = 0 To Columns.Count - 1
+                rowCells(c) = Columns(c).CellHtml(row, Me)
             Next
-        End If
-        RecordCount = cells.Count
+            Dim rowKeys As New List(Of Object)
+            For Each k In DataKeyNames
+                rowKeys.Add(If(IsDBNull(row(k)), Nothing, row(k)))
+            Next
+            cells.Add(rowCells)
+            keys.Add(rowKeys.ToArray())
+            RaiseEvent RowDataBound(Me, New GridRowEventArgs)
+        Next
     End Sub
+
+    Public ReadOnly Property RecordCount As Integer
+        Get
+            Return cells.Count
+        End Get
+    End Property
 
     ' The values of DataKeyNames for each bound row.
     Public ReadOnly Property DataKeys As List(Of Object())
@@ -243,7 +207,7 @@ Public Class Grid
         Get
             Dim list As New List(Of GridRow)
             For i = 0 To cells.Count - 1
-                list.Add(New GridRow With {.RowIndex = i, .Values = Values(i), .DataKeys = keys(i)})
+                list.Add(New GridRow With {.Values = Values(i)})
             Next
             Return list
         End Get
@@ -259,12 +223,11 @@ Public Class Grid
 
     Private Function LinkHtml(rowIndex As Integer, c As Integer) As String
         Dim col = cols(c)
-        Dim js = Page.ClientScript.GetPostBackEventReference(Me, "cmd$" & rowIndex & "$" & c) & ";return false;"
-        If Not String.IsNullOrEmpty(col(11)) Then js = "if(!confirm(" & JsString(col(11)) & "))return false;" & js
+        Dim js = PostBackJs("cmd$" & rowIndex & "$" & c)
         Dim face = ""
-        If Not String.IsNullOrEmpty(col(9)) Then face = "<img class=""f-icon"" alt="""" src=""" & HttpUtility.HtmlAttributeEncode(Url(col(9))) & """>"
-        face &= If(String.IsNullOrEmpty(col(8)), If(face = "", HttpUtility.HtmlEncode(If(col(10) = "", "»", col(10))), ""), col(8))
-        Return "<a href=""#"" title=""" & HttpUtility.HtmlAttributeEncode(col(10)) & """ onclick=""" & HttpUtility.HtmlAttributeEncode(js) & """>" & face & "</a>"
+        If Not String.IsNullOrEmpty(col(6)) Then face = "<img class=""f-icon"" alt="""" src=""" & HttpUtility.HtmlAttributeEncode(Url(col(6))) & """>"
+        face &= If(String.IsNullOrEmpty(col(5)), If(face = "", HttpUtility.HtmlEncode(If(col(7) = "", "»", col(7))), ""), col(5))
+        Return "<a href=""#"" title=""" & HttpUtility.HtmlAttributeEncode(col(7)) & """ onclick=""" & HttpUtility.HtmlAttributeEncode(js) & """>" & face & "</a>"
     End Function
 
     Private ReadOnly Property PageCount As Integer
@@ -282,31 +245,25 @@ Public Class Grid
         AddCommon(w, "f-grid")
         w.RenderBeginTag("div")
         w.Write("<input type=""hidden"" name=""" & UniqueID & """ value=""1"">")
-        If ShowHeader AndAlso Not String.IsNullOrEmpty(Title) Then w.Write("<div class=""f-header"">" & Title & "</div>")
+        If Not String.IsNullOrEmpty(Title) Then w.Write("<div class=""f-header"">" & Title & "</div>")
         w.Write("<table><thead><tr>")
         If EnableCheckBoxSelect Then
-            w.Write("<th>" & If(EnableMultiSelect, "<input type=""checkbox"" onclick=""fAll(this,'" & UniqueID & "_sel')"">", "") & "</th>")
+            w.Write("<th><input type=""checkbox"" onclick=""fAll(this,'" & UniqueID & "_sel')""></th>")
         End If
-        If EnableRowNumber Then w.Write("<th></th>")
         For c = 0 To cols.Count - 1
-            If cols(c)(4) = "True" Then Continue For
-            w.Write("<th" & CellStyle(c))
-            If AllowSorting AndAlso Not String.IsNullOrEmpty(cols(c)(5)) Then
-                w.Write(" style=""cursor:pointer"" onclick=""" & HttpUtility.HtmlAttributeEncode(Page.ClientScript.GetPostBackEventReference(Me, "sort$" & c)) & """")
-            End If
-            w.Write(">" & cols(c)(1) & "</th>")
+            Dim header = cols(c)(1)
+            If AllowSorting And cols(c)(0) = "cell" Then header = "<a href=""#"" onclick=""" & HttpUtility.HtmlAttributeEncode(PostBackJs("sort$" & c)) & """>" & header & "</a>"
+            w.Write("<th" & CellStyle(c) & ">" & header & "</th>")
         Next
         w.Write("</tr></thead><tbody>")
         For r = first To last
             w.Write("<tr ondblclick=""" & HttpUtility.HtmlAttributeEncode(Page.ClientScript.GetPostBackEventReference(Me, "dbl$" & r)) & """>")
             If EnableCheckBoxSelect Then
-                w.Write("<td><input type=""" & If(EnableMultiSelect, "checkbox", "radio") & """ name=""" & UniqueID & "_sel"" value=""" & r & """" &
+                w.Write("<td><input type=""checkbox"" name=""" & UniqueID & "_sel"" value=""" & r & """" &
                     If(selected.Contains(r), " checked=""checked""", "") & "></td>")
             End If
-            If EnableRowNumber Then w.Write("<td>" & (r + 1) & "</td>")
             Dim v = Values(r)
             For c = 0 To cols.Count - 1
-                If cols(c)(4) = "True" Then Continue For
                 w.Write("<td" & CellStyle(c) & ">" & v(c) & "</td>")
             Next
             w.Write("</tr>")
@@ -330,10 +287,7 @@ Public Class Grid
 
     Private Function CellStyle(c As Integer) As String
         Dim s = If(cols(c)(2) = "", "", "width:" & cols(c)(2) & ";")
-        Select Case cols(c)(3)
-            Case CInt(TextAlign.Center).ToString() : s &= "text-align:center;"
-            Case CInt(TextAlign.Right).ToString() : s &= "text-align:right;"
-        End Select
+        If cols(c)(3) = CInt(TextAlign.Right).ToString() Then s &= "text-align:right;"
         Return If(s = "", "", " style=""" & s & """")
     End Function
 
@@ -358,13 +312,13 @@ Public Class Grid
         Select Case a(0)
             Case "page"
                 RaiseEvent PageIndexChange(Me, New GridPageEventArgs With {.NewPageIndex = CInt(a(1))})
+            Case "sort"
+                RaiseEvent Sort(Me, New GridSortEventArgs)
             Case "dbl"
                 RaiseEvent RowDoubleClick(Me, New GridRowClickEventArgs With {.RowIndex = CInt(a(1))})
             Case "cmd"
                 Dim col = cols(CInt(a(2)))
-                RaiseEvent RowCommand(Me, New GridCommandEventArgs With {.RowIndex = CInt(a(1)), .ColumnIndex = CInt(a(2)), .CommandName = col(6), .CommandArgument = col(7)})
-            Case "sort"
-                RaiseEvent Sort(Me, New GridSortEventArgs With {.SortField = cols(CInt(a(1)))(5), .SortDirection = "ASC"})
+                RaiseEvent RowCommand(Me, New GridCommandEventArgs With {.RowIndex = CInt(a(1)), .CommandName = col(4)})
         End Select
     End Sub
 End Class

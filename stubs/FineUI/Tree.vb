@@ -7,7 +7,6 @@ Imports System.Web.UI
 Public Class TreeNode
     Public Property NodeID As String
     Public Property Text As String
-    Public Property Icon As Icon
     Public Property IconUrl As String
     Public Property NavigateUrl As String
     Public Property Target As String
@@ -16,35 +15,29 @@ Public Class TreeNode
     Public Property EnableCheckBox As Boolean
     Public Property EnablePostBack As Boolean
     Public Property AutoPostBack As Boolean
+    ' Set by the pages but not drawn (only IconUrl is shown; Enabled is only ever set True).
+    Public Property Icon As Icon
     Public Property SingleClickExpand As Boolean
-    Public Property Leaf As Boolean
     Public Property Enabled As Boolean = True
     Public Property CommandName As String
     Public Property CommandArgument As String
-    Public Property ParentNode As TreeNode
-
-    Public ReadOnly Property Nodes As TreeNodeCollection
-
-    Public Sub New()
-        Nodes = New TreeNodeCollection(Me)
-    End Sub
+    Public ReadOnly Property Nodes As New TreeNodeCollection
 
     Friend Function Save() As Object()
         Dim children As New List(Of Object)
         For Each n In Nodes
             children.Add(n.Save())
         Next
-        Return New Object() {NodeID, Text, CInt(Icon), IconUrl, NavigateUrl, Target, Expanded, Checked, EnableCheckBox,
-            EnablePostBack, AutoPostBack, SingleClickExpand, Leaf, Enabled, CommandName, CommandArgument, children.ToArray()}
+        Return New Object() {NodeID, Text, IconUrl, NavigateUrl, Target, Expanded, Checked, EnableCheckBox,
+            EnablePostBack, AutoPostBack, CommandName, CommandArgument, children.ToArray()}
     End Function
 
     Friend Shared Function Load(s As Object()) As TreeNode
-        Dim n As New TreeNode With {.NodeID = CStr(s(0)), .Text = CStr(s(1)), .Icon = CType(s(2), Icon), .IconUrl = CStr(s(3)),
-            .NavigateUrl = CStr(s(4)), .Target = CStr(s(5)), .Expanded = CBool(s(6)), .Checked = CBool(s(7)),
-            .EnableCheckBox = CBool(s(8)), .EnablePostBack = CBool(s(9)), .AutoPostBack = CBool(s(10)),
-            .SingleClickExpand = CBool(s(11)), .Leaf = CBool(s(12)), .Enabled = CBool(s(13)),
-            .CommandName = CStr(s(14)), .CommandArgument = CStr(s(15))}
-        For Each c As Object() In CType(s(16), Object())
+        Dim n As New TreeNode With {.NodeID = CStr(s(0)), .Text = CStr(s(1)), .IconUrl = CStr(s(2)),
+            .NavigateUrl = CStr(s(3)), .Target = CStr(s(4)), .Expanded = CBool(s(5)), .Checked = CBool(s(6)),
+            .EnableCheckBox = CBool(s(7)), .EnablePostBack = CBool(s(8)), .AutoPostBack = CBool(s(9)),
+            .CommandName = CStr(s(10)), .CommandArgument = CStr(s(11))}
+        For Each c As Object() In CType(s(12), Object())
             n.Nodes.Add(Load(c))
         Next
         Return n
@@ -53,17 +46,6 @@ End Class
 
 Public Class TreeNodeCollection
     Inherits Collection(Of TreeNode)
-
-    Private ReadOnly owner As TreeNode
-
-    Public Sub New(owner As TreeNode)
-        Me.owner = owner
-    End Sub
-
-    Protected Overrides Sub InsertItem(index As Integer, item As TreeNode)
-        item.ParentNode = owner
-        MyBase.InsertItem(index, item)
-    End Sub
 End Class
 
 Public Class TreeCommandEventArgs
@@ -77,7 +59,6 @@ End Class
 Public Class TreeCheckEventArgs
     Inherits EventArgs
     Public Property Node As TreeNode
-    Public Property NodeID As String
     Public Property Checked As Boolean
 End Class
 
@@ -87,7 +68,7 @@ Public Class Tree
     Inherits ControlBase
     Implements IPostBackEventHandler, IPostBackDataHandler
 
-    Public ReadOnly Property Nodes As New TreeNodeCollection(Nothing)
+    Public ReadOnly Property Nodes As New TreeNodeCollection
     Public Property Title As String
     Public Property ShowHeader As Boolean = True
 
@@ -171,16 +152,17 @@ Public Class Tree
             w.RenderEndTag()
         End If
         RenderIcon(w, n.IconUrl)
-        If Not n.Enabled Then
-            w.AddAttribute("style", "color:gray")
-        ElseIf Not String.IsNullOrEmpty(n.NavigateUrl) Then
+        Dim tag = "a"
+        If Not String.IsNullOrEmpty(n.NavigateUrl) Then
             w.AddAttribute("href", Url(n.NavigateUrl))
             If Not String.IsNullOrEmpty(n.Target) Then w.AddAttribute("target", n.Target)
         ElseIf n.EnablePostBack OrElse n.AutoPostBack Then
             w.AddAttribute("href", "#")
             w.AddAttribute("onclick", PostBackJs("cmd$" & path))
+        Else
+            tag = "span"
         End If
-        w.RenderBeginTag(If(n.Enabled AndAlso (Not String.IsNullOrEmpty(n.NavigateUrl) OrElse n.EnablePostBack OrElse n.AutoPostBack), "a", "span"))
+        w.RenderBeginTag(tag)
         w.Write(n.Text)
         w.RenderEndTag()
     End Sub
@@ -206,7 +188,7 @@ Public Class Tree
         Dim n = NodeAt(a(1))
         If n Is Nothing Then Return
         If a(0) = "chk" Then
-            RaiseEvent NodeCheck(Me, New TreeCheckEventArgs With {.Node = n, .NodeID = n.NodeID, .Checked = n.Checked})
+            RaiseEvent NodeCheck(Me, New TreeCheckEventArgs With {.Node = n, .Checked = n.Checked})
         Else
             RaiseEvent NodeCommand(Me, New TreeCommandEventArgs With {.Node = n, .NodeID = n.NodeID, .CommandName = n.CommandName, .CommandArgument = n.CommandArgument})
         End If

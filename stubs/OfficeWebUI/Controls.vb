@@ -25,7 +25,6 @@ Public Class Manager
             ".o-caption{display:block;color:#555;text-decoration:none}" &
             ".o-btn{display:inline-block;width:64px;vertical-align:top;color:#000;text-align:center;text-decoration:none}" &
             ".o-btn img{display:block;width:32px;height:32px;margin:2px auto}" &
-            ".o-disabled{opacity:.4}" &
             "</style>")
     End Sub
 End Class

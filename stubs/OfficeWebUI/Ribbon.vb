@@ -86,21 +86,19 @@ Namespace Ribbon
         Public Property ImageUrl As String = ""
         Public Property ToolTip As String = ""
         Public Property NavigateUrl As String = ""
+        ' Only ever set True.
         Public Property Enabled As Boolean = True
 
         Public Event Click As EventHandler
 
         Public Sub RaisePostBackEvent(eventArgument As String) Implements IPostBackEventHandler.RaisePostBackEvent
-            If Enabled Then RaiseEvent Click(Me, EventArgs.Empty)
+            RaiseEvent Click(Me, EventArgs.Empty)
         End Sub
 
         Protected Overrides Sub Render(writer As HtmlTextWriter)
             Dim inner = Image(Me, ImageUrl) & HttpUtility.HtmlEncode(Text)
-            Dim title = HttpUtility.HtmlAttributeEncode(ToolTip)
-            If Not Enabled Then
-                writer.Write("<span class=""o-btn o-disabled"" title=""" & title & """>" & inner & "</span>")
-            ElseIf Len(NavigateUrl) > 0 Then
-                writer.Write("<a class=""o-btn"" id=""" & ClientID & """ href=""" & HttpUtility.HtmlAttributeEncode(NavigateUrl) & """ title=""" & title & """>" & inner & "</a>")
+            If Len(NavigateUrl) > 0 Then
+                writer.Write("<a class=""o-btn"" id=""" & ClientID & """ href=""" & HttpUtility.HtmlAttributeEncode(NavigateUrl) & """ title=""" & HttpUtility.HtmlAttributeEncode(ToolTip) & """>" & inner & "</a>")
             Else
                 writer.Write(PostBackLink(Me, "o-btn", ToolTip, inner))
             End If

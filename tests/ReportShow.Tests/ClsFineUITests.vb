@@ -17,8 +17,8 @@ Public Class ClsFineUITests
     Public Sub Grid_selects_with_filter_and_order_then_finds_row_keys_cells_and_selection()
         File.WriteAllBytes(DbFile, New Byte() {})
         SQLCompact.OpenConnection(DbFile, "", "", False, False)
-        SQLCompact.RunQuery("create table Groups (ID integer, GroupName text, Permissions text, RAG text)")
-        SQLCompact.RunQuery("insert into Groups values (3, 'Admins', 'rw', 'red'), (7, 'Staff', 'r', 'green'), (9, 'Guests', '', 'gray')")
+        SQLCompact.RunQuery("create table Groups (ID integer, GroupName text, Permissions text, RAG text)", True)
+        SQLCompact.RunQuery("insert into Groups values (3, 'Admins', 'rw', 'red'), (7, 'Staff', 'r', 'green'), (9, 'Guests', '', 'gray')", True)
         Dim page As New Page
         Dim grd As New FineUI.Grid With {.ID = "grdViews"}
         page.Controls.Add(grd)

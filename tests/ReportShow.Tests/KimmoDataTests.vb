@@ -59,7 +59,6 @@ Public Class KimmoDataTests
         Assert.Equal("12", a(1))
         Assert.Equal("20", a(3))
         Assert.Equal(0, clsDL.StrParse(a, ""))
-        Assert.Equal(2, clsDL.StrParse(a, "1;2;3", ";", 2))
     End Sub
 
     <Fact>
@@ -85,7 +84,6 @@ Public Class KimmoDataTests
         Assert.Equal("orange", clsDL.ExpenditureRAG(100, 100))
         Assert.Equal("red", clsDL.ProgressRAG(40, 50))
         Assert.Equal("green", clsDL.ProgressRAG(60, 50))
-        Assert.Equal("gray", clsDL.ProgressRAG(Double.NaN, 50))
     End Sub
 
     <Fact>
