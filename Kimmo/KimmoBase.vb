@@ -7,15 +7,24 @@ Public Class KimmoBase
     Public Shared UseParentPath As Boolean
     Public Shared ParentPath As String = ""
 
-    ' Parameters live in the user's session, apart from the settings.
-    Public Shared Function GetParameter(ByVal key As String) As String
-        Dim v = HttpContext.Current.Session("parameter:" & LCase(key))
+    ' Settings and parameters live in the user's session as text, each under its own prefix;
+    ' keys ignore case and an unset key reads as "".
+    Friend Shared Function SessionRead(ByVal key As String) As String
+        Dim v = HttpContext.Current.Session(LCase(key))
         If v Is Nothing Then Return ""
         Return v.ToString
     End Function
 
+    Friend Shared Sub SessionWrite(ByVal key As String, ByVal value As Object)
+        HttpContext.Current.Session(LCase(key)) = If(value Is Nothing, "", value.ToString)
+    End Sub
+
+    Public Shared Function GetParameter(ByVal key As String) As String
+        Return SessionRead("parameter:" & key)
+    End Function
+
     Public Shared Sub SetParameter(ByVal key As String, ByVal value As Object)
-        HttpContext.Current.Session("parameter:" & LCase(key)) = If(value Is Nothing, "", value.ToString)
+        SessionWrite("parameter:" & key, value)
     End Sub
 
     Public Shared Sub GotoPage(ByVal url As String, Optional ByVal b As Boolean = False)

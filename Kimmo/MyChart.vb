@@ -2,7 +2,6 @@ Imports System.Collections.Generic
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
-Imports System.IO
 Imports System.Web.UI
 Imports System.Web.UI.DataVisualization.Charting
 
@@ -118,8 +117,7 @@ Public Class MyChart
     ' Draws the chart to ~/Charts/<cleaned name>.png.
     Public Sub Save(ByVal name As String)
         Dim file = Files.File_CleanName(name).Replace(" ", "_") & ".png"
-        Dim folder = WebSite.MapPath("~/Charts")
-        Directory.CreateDirectory(folder)
+        WebSite.Directory_Create("Charts")
         Using bmp As New Bitmap(Width, Height), g = Graphics.FromImage(bmp), font As New Font(FontName, FontSize)
             g.SmoothingMode = SmoothingMode.AntiAlias
             g.TextRenderingHint = Text.TextRenderingHint.AntiAlias
@@ -131,7 +129,7 @@ Public Class MyChart
             Else
                 DrawColumns(g, font, area)
             End If
-            bmp.Save(Path.Combine(folder, file), ImageFormat.Png)
+            bmp.Save(WebSite.MapPath("~/Charts/" & file), ImageFormat.Png)
         End Using
         _SavedTo = "~/Charts/" & file & "?" & DateTime.Now.Ticks
     End Sub

@@ -11,15 +11,12 @@ Public Class clsDL
     Public Const FM As String = ChrW(254)
 
 #Region "Settings"
-    ' Settings live in the user's session; keys ignore case.
     Public Shared Sub SaveSetting(ByVal key As String, ByVal value As Object)
-        HttpContext.Current.Session("setting:" & LCase(key)) = If(value Is Nothing, "", value.ToString)
+        SessionWrite("setting:" & key, value)
     End Sub
 
     Public Shared Function ReadSetting(ByVal key As String) As String
-        Dim v = HttpContext.Current.Session("setting:" & LCase(key))
-        If v Is Nothing Then Return ""
-        Return v.ToString
+        Return SessionRead("setting:" & key)
     End Function
 
     Public Shared Sub ClearSetting(ByVal key As String)

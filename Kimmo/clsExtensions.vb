@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Runtime.CompilerServices
 
 ' Extension methods the pages call on FineUI controls.
@@ -17,7 +16,7 @@ Public Module clsExtensions
     Public Function Save(ByVal upload As FineUI.FileUpload, ByVal folder As String) As String
         Dim name = upload.PostedFile.FileName.Replace("\", "/")
         Dim path = "~/" & folder & "/" & name.Substring(name.LastIndexOf("/"c) + 1)
-        Directory.CreateDirectory(WebSite.MapPath("~/" & folder))
+        WebSite.Directory_Create(folder)
         upload.PostedFile.SaveAs(WebSite.MapPath(path))
         Return path
     End Function

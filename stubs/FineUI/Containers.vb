@@ -36,13 +36,7 @@ Public Class Panel
 End Class
 
 Public Class ContentPanel
-    Inherits ContainerBase
-
-    Protected Overrides ReadOnly Property CssName As String
-        Get
-            Return "f-panel"
-        End Get
-    End Property
+    Inherits Panel
 End Class
 
 ' Each nested control on a row of its own: label then field.
