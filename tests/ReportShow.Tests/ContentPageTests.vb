@@ -3,20 +3,11 @@ Imports System.Text.RegularExpressions
 Imports Xunit
 
 Public Class ContentPageTests
-    Implements IClassFixture(Of SiteFixture)
-
-    Private Const P As String = "ctl00$ContentPlaceHolder1$"
-    Private ReadOnly Site As SiteFixture
+    Inherits SiteTests
 
     Public Sub New(ByVal site As SiteFixture)
-        Me.Site = site
+        MyBase.New(site)
     End Sub
-
-    Private Function Open(ByVal page As String) As Browser
-        Dim b = Site.SignIn()
-        b.Get(Site.Url(page))
-        Return b
-    End Function
 
     ' The text of the grid cells, row by row.
     Private Shared Function Rows(ByVal html As String) As List(Of String)

@@ -1,19 +1,15 @@
 Imports Xunit
 
 Public Class ExecutiveSummaryTests
-    Implements IClassFixture(Of SiteFixture)
-
-    Private Const P As String = "ctl00$ContentPlaceHolder1$"
-    Private ReadOnly Site As SiteFixture
+    Inherits SiteTests
 
     Public Sub New(ByVal site As SiteFixture)
-        Me.Site = site
+        MyBase.New(site)
     End Sub
 
     <Fact>
     Public Sub Summary_edited_after_its_first_save_is_updated_and_reopened_by_the_portfolio_filter()
-        Dim b = Site.SignIn()
-        b.Get(Site.Url("frmExecutiveSummary.aspx"))
+        Dim b = Open("frmExecutiveSummary.aspx")
         b.Post(P & "buttNew")
         b.Post(P & "buttSave", P & "txtBDescription", "clinics", P & "cboPortfolioName", "Portfolio 1", P & "txtProblemStatement", "Too few")
         b.Post(P & "buttSave", P & "txtProblemStatement", "Too few nurses", P & "txtMajorRisks", "Budget cut")

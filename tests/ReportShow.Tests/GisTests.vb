@@ -1,13 +1,10 @@
 Imports Xunit
 
 Public Class GisTests
-    Implements IClassFixture(Of SiteFixture)
-
-    Private Const P As String = "ctl00$ContentPlaceHolder1$"
-    Private ReadOnly Site As SiteFixture
+    Inherits SiteTests
 
     Public Sub New(ByVal site As SiteFixture)
-        Me.Site = site
+        MyBase.New(site)
     End Sub
 
     <Fact>

@@ -2,20 +2,11 @@ Imports System.Text.RegularExpressions
 Imports Xunit
 
 Public Class GroupsUsersTests
-    Implements IClassFixture(Of SiteFixture)
-
-    Private Const P As String = "ctl00$ContentPlaceHolder1$"
-    Private ReadOnly Site As SiteFixture
+    Inherits SiteTests
 
     Public Sub New(ByVal site As SiteFixture)
-        Me.Site = site
+        MyBase.New(site)
     End Sub
-
-    Private Function Open(ByVal page As String) As Browser
-        Dim b = Site.SignIn()
-        b.Get(Site.Url(page))
-        Return b
-    End Function
 
     ' Saves a new group with the given permission tree paths checked; returns its ID.
     Private Shared Function SaveGroup(ByVal b As Browser, ByVal name As String, ByVal checks As String) As String

@@ -3,12 +3,10 @@ Imports System.Text.RegularExpressions
 Imports Xunit
 
 Public Class LookupPageTests
-    Implements IClassFixture(Of SiteFixture)
-
-    Private ReadOnly Site As SiteFixture
+    Inherits SiteTests
 
     Public Sub New(ByVal site As SiteFixture)
-        Me.Site = site
+        MyBase.New(site)
     End Sub
 
     ' The ID and description cells of each grid row.
@@ -22,8 +20,7 @@ Public Class LookupPageTests
 
     <Fact>
     Public Sub Lookup_page_saves_finds_clones_and_deletes_a_record()
-        Dim b = Site.SignIn()
-        b.Get(Site.Url("frmRICImpact.aspx"))
+        Dim b = Open("frmRICImpact.aspx")
         b.Post("buttNew1")
         b.Post("buttSave", "txtBID", "-1", "txtBDescription", "severe", "cboRAG", "Red")
         Assert.Equal({"1 Severe"}, Rows(b.Html))
@@ -45,8 +42,7 @@ Public Class LookupPageTests
 
     <Fact>
     Public Sub Lookup_page_imports_a_csv_file()
-        Dim b = Site.SignIn()
-        b.Get(Site.Url("frmDecisionType.aspx"))
+        Dim b = Open("frmDecisionType.aspx")
 
         ' A multipart postback of the Upload button with the file, as the browser sends it.
         Dim boundary = "----lookup" & Guid.NewGuid().ToString("N")

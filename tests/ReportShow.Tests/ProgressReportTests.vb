@@ -1,13 +1,10 @@
 Imports Xunit
 
 Public Class ProgressReportTests
-    Implements IClassFixture(Of SiteFixture)
-
-    Private Const P As String = "ctl00$ContentPlaceHolder1$"
-    Private ReadOnly Site As SiteFixture
+    Inherits SiteTests
 
     Public Sub New(ByVal site As SiteFixture)
-        Me.Site = site
+        MyBase.New(site)
     End Sub
 
     ' A workstream and a project in the schema's portfolio, made once per site.
@@ -19,8 +16,7 @@ Public Class ProgressReportTests
     ' Signs in, picks the portfolio to work on (frmPortfolio's row command), opens the page and selects the project.
     Private Function OpenProject() As Browser
         AddProject()
-        Dim b = Site.SignIn()
-        b.Get(Site.Url("frmPortfolio.aspx"))
+        Dim b = Open("frmPortfolio.aspx")
         b.Post(P & "grdViews", "__EVENTARGUMENT", "cmd$0$8")
         b.Get(Site.Url("frmProgressReport.aspx"))
         b.Post(P & "treeProjects", "__EVENTARGUMENT", "cmd$0_0_0")

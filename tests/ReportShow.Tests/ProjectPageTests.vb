@@ -2,20 +2,16 @@ Imports System.Text.RegularExpressions
 Imports Xunit
 
 Public Class ProjectPageTests
-    Implements IClassFixture(Of SiteFixture)
-
-    Private Const P As String = "ctl00$ContentPlaceHolder1$"
-    Private ReadOnly Site As SiteFixture
+    Inherits SiteTests
 
     Public Sub New(ByVal site As SiteFixture)
-        Me.Site = site
+        MyBase.New(site)
     End Sub
 
     <Fact>
     Public Sub Project_save_computes_expenditure_and_RAG_and_reads_back()
         Site.Sql("insert or ignore into Workstream (ID, Description, PortfolioID, PortfolioName) values (1, 'Roads', 1, 'Portfolio 1');")
-        Dim b = Site.SignIn()
-        b.Get(Site.Url("frmProjects.aspx"))
+        Dim b = Open("frmProjects.aspx")
         b.Post(P & "buttNew1")
         b.Post(P & "buttSave", P & "txtBProjectName", "bridge a", P & "cboPortfolioName", "Portfolio 1", P & "txtBBudget", "1000",
                P & "txtBExpenditure", "250", P & "txtBPercentageProgress", "40", P & "txtBPlannedProgress", "50")
@@ -32,8 +28,7 @@ Public Class ProjectPageTests
         Site.Sql("insert or ignore into Workstream (ID, Description, PortfolioID, PortfolioName) values (1, 'Roads', 1, 'Portfolio 1');",
             "insert or ignore into Projects (ID, Wbs, WorkstreamID, WorkstreamName, PortfolioID, PortfolioName, ProjectName, Budget, ReportingDate) values (7, '7.1', 1, 'Roads', 1, 'Portfolio 1', 'Dam', 1000, '2026-03-01 00:00:00');",
             "insert or ignore into Projects_History (ID, ProjectID, ProjectName, ReportingDate) values ('202603-7', 7, 'Dam', '2026-03-01 00:00:00');")
-        Dim b = Site.SignIn()
-        b.Get(Site.Url("frmPortfolio.aspx"))
+        Dim b = Open("frmPortfolio.aspx")
         b.Post(P & "grdViews", "__EVENTARGUMENT", "cmd$0$8")
         b.Get(Site.Url("frmProjectsHistory.aspx"))
         Dim node = Regex.Match(b.Html, "(cmd\$[0-9_]+)&#39;\);return false;"">2026-Mar<").Groups(1).Value

@@ -1,12 +1,10 @@
 Imports Xunit
 
 Public Class ReportsPageTests
-    Implements IClassFixture(Of SiteFixture)
-
-    Private ReadOnly Site As SiteFixture
+    Inherits SiteTests
 
     Public Sub New(ByVal site As SiteFixture)
-        Me.Site = site
+        MyBase.New(site)
     End Sub
 
     <Fact>

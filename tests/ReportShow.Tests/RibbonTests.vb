@@ -2,12 +2,10 @@ Imports Xunit
 
 ' The ribbon that main.Master builds on every page.
 Public Class RibbonTests
-    Implements IClassFixture(Of SiteFixture)
-
-    Private ReadOnly Site As SiteFixture
+    Inherits SiteTests
 
     Public Sub New(ByVal site As SiteFixture)
-        Me.Site = site
+        MyBase.New(site)
     End Sub
 
     <Fact>

@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Net
 Imports System.Text.RegularExpressions
+Imports Xunit
 
 ''' <summary>Serves a copy of src/ (with a fresh database) through start.sh on a loopback port, and posts
 ''' Web Forms pages back the way a browser does.</summary>
@@ -62,6 +63,26 @@ Public Class SiteFixture
         Run("stop")
         Directory.Delete(Root, True)
     End Sub
+
+End Class
+
+''' <summary>Tests that drive the site a SiteFixture serves; P prefixes the controls of a content page of main.Master.</summary>
+Public MustInherit Class SiteTests
+    Implements IClassFixture(Of SiteFixture)
+
+    Protected Const P As String = "ctl00$ContentPlaceHolder1$"
+    Protected ReadOnly Site As SiteFixture
+
+    Protected Sub New(ByVal site As SiteFixture)
+        Me.Site = site
+    End Sub
+
+    ''' <summary>Signs in and opens the page.</summary>
+    Protected Function Open(ByVal page As String) As Browser
+        Dim browser = Site.SignIn()
+        browser.Get(Site.Url(page))
+        Return browser
+    End Function
 
 End Class
 

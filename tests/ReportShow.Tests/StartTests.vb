@@ -2,12 +2,10 @@ Imports System.IO
 Imports Xunit
 
 Public Class StartTests
-    Implements IClassFixture(Of SiteFixture)
-
-    Private ReadOnly Site As SiteFixture
+    Inherits SiteTests
 
     Public Sub New(ByVal site As SiteFixture)
-        Me.Site = site
+        MyBase.New(site)
     End Sub
 
     <Fact>

@@ -3,12 +3,10 @@ Imports System.Text.RegularExpressions
 Imports Xunit
 
 Public Class TodayTests
-    Implements IClassFixture(Of SiteFixture)
-
-    Private ReadOnly Site As SiteFixture
+    Inherits SiteTests
 
     Public Sub New(ByVal site As SiteFixture)
-        Me.Site = site
+        MyBase.New(site)
     End Sub
 
     <Fact>
