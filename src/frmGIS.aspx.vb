@@ -28,8 +28,8 @@ Public Class frmGIS
         Me.cmdMapLayers = Kimmo.clsFineUI.ToolBar.AddButton(Me.tlbTopMap, "cmdMapLayers", "Layers", FineUI.Icon.TagBlue, "", "", "frmGISLayers.aspx")
         Me.cmdPushpins = Kimmo.clsFineUI.ToolBar.AddButton(Me.tlbTopMap, "cmdPushpins", "Pushpins", FineUI.Icon.TagBlue, "", "", "frmGISPushpins.aspx")
         Kimmo.clsFineUI.ToolBar.AddFill(Me.tlbTopMap)
-        Me.cmdMapFileTypes = Kimmo.clsFineUI.ToolBar.AddButton(Me.tlbTopMap, "cmdMapFileTypes", "File Types", FineUI.Icon.Shape, "", "")
-        Me.cmdMapItems = Kimmo.clsFineUI.ToolBar.AddButton(Me.tlbTopMap, "cmdMapItems", "Items", FineUI.Icon.Shape, "", "")
+        Me.cmdMapFileTypes = Kimmo.clsFineUI.ToolBar.AddButton(Me.tlbTopMap, "cmdMapFileTypes", "File Types", FineUI.Icon.Shape, "", "", "frmGISFileTypes.aspx")
+        Me.cmdMapItems = Kimmo.clsFineUI.ToolBar.AddButton(Me.tlbTopMap, "cmdMapItems", "Items", FineUI.Icon.Shape, "", "", "frmGISItems.aspx")
         ' The toolbar buttons are created on every request, postbacks included, because controls
         ' added in code must exist again on postback for their Click handlers to fire.
         If IsPostBack Then

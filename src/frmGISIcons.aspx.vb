@@ -225,7 +225,7 @@ Public Class frmGISIcons
             MyMsgBox("Search Error", "Please enter a search string first!")
             Exit Sub
         End If
-        GotoPage("GIS/frmGISIcons.aspx?action=search&searchfor=" & StrSearch, True)
+        GotoPage("frmGISIcons.aspx?action=search&searchfor=" & StrSearch, True)
     End Sub
 
     Private Sub cmdCancelComment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancelComment.Click
@@ -249,7 +249,7 @@ Public Class frmGISIcons
         StrList = clsDL.ListToString(MyList)
         clsDL.SetParameter("action", "deleterecord")
         clsDL.SetParameter("id", StrList)
-        GotoPage("GIS/frmGISIcons.aspx?action=deleterecords&id=" & StrList, True)
+        GotoPage("frmGISIcons.aspx?action=deleterecords&id=" & StrList, True)
     End Sub
 
     Private Sub btEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btEdit.Click
@@ -290,7 +290,7 @@ Public Class frmGISIcons
     End Sub
 
     Private Sub btExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btExit.Click
-        GotoPage("GIS/frmGISIcons.aspx?action=exit", True)
+        GotoPage("frmGISIcons.aspx?action=exit", True)
     End Sub
 
     Private Sub btLike_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btLike.Click
@@ -455,7 +455,7 @@ Public Class frmGISIcons
             ' gives -1, "12abc" gives 12, and "" gives 0.
             .ID = CLng(Val(txtBID.Text))
             .IconName = clsDL.ProperCase(txtBIconName.Text)
-            .IconURL = clsDL.ProperCase(txtBIconURL.Text)
+            .IconURL = txtBIconURL.Text
             .Save()
         End With
         ' The form is reloaded from the ID the object holds after Save, then the grid is

@@ -412,13 +412,13 @@ Public Class frmGISLayers
             End If
             .ID = Val(txtBID.Text)
             .Description = clsDL.ProperCase(txtBDescription.Text, "\")
-            .ProjectID = clsGISProjects.IDByProjectName(cboProjectName.SelectedValue)
+            .ProjectID = Val(clsGISProjects.IDByProjectName(cboProjectName.SelectedValue))
             .ProjectName = cboProjectName.SelectedValue
-            .OfTypeID = clsGISItems.IDByItemName(cboOfTypeName.SelectedValue)
+            .OfTypeID = Val(clsGISItems.IDByItemName(cboOfTypeName.SelectedValue))
             .OfTypeName = cboOfTypeName.SelectedValue
             .Bubble = (IIf(chkBubble.Checked = True, "Y", "N"))
             .zIndex = Val(txtBzIndex.Text)
-            .SourceFileTypeID = clsGISFileTypes.IDByFileTypeName(cboSourceFileTypeName.SelectedValue)
+            .SourceFileTypeID = Val(clsGISFileTypes.IDByFileTypeName(cboSourceFileTypeName.SelectedValue))
             .SourceFileTypeName = cboSourceFileTypeName.SelectedValue
             .DataLatField = clsDL.ProperCase(txtBDataLatField.Text, "\")
             .DataLngField = clsDL.ProperCase(txtBDataLngField.Text, "\")
@@ -431,7 +431,7 @@ Public Class frmGISLayers
             .SourceFile = txtBSourceFile.Text
             .DefaultIcon = cboDefaultIcon.Text
             .IconFile = clsGISIcons.IconURLByIconName(cboDefaultIcon.SelectedValue)
-            .IconFileID = clsGISIcons.IDByIconName(cboDefaultIcon.SelectedValue)
+            .IconFileID = Val(clsGISIcons.IDByIconName(cboDefaultIcon.SelectedValue))
             ''save record
             .Save()
         End With

@@ -85,7 +85,7 @@ Public Class frmGISProjects
         Select Case LCase(StrAction)
             Case "new"
                 regCenter.Title = "Add New GIS Projects"
-                Clear()
+                Clear("-1")
 
             Case "edit"
                 regCenter.Title = "Edit GIS Projects"
@@ -211,7 +211,7 @@ Public Class frmGISProjects
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", FineUI.MessageBoxIcon.Information, "")
             Exit Sub
         End If
-        clsFineUI.GotoPage("GIS/frmGISProjects.aspx?action=search&searchfor=" & X, True)
+        clsFineUI.GotoPage("frmGISProjects.aspx?action=search&searchfor=" & X, True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As EventArgs) Handles cmdCancelComment.Click
@@ -234,7 +234,7 @@ Public Class frmGISProjects
         StrIDs = clsDL.ListToString(sl, ";")
         clsDL.SaveSetting("action", "deleterecord")
         clsDL.SaveSetting("id", StrIDs)
-        clsFineUI.GotoPage("GIS/frmGISProjects.aspx?action=deleterecords&id=" & StrIDs, True)
+        clsFineUI.GotoPage("frmGISProjects.aspx?action=deleterecords&id=" & StrIDs, True)
     End Sub
 
     Private Sub btEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btEdit.Click
@@ -269,7 +269,7 @@ Public Class frmGISProjects
     End Sub
 
     Private Sub btExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btExit.Click
-        clsFineUI.GotoPage("GIS/frmGISProjects.aspx?action=exit", True)
+        clsFineUI.GotoPage("frmGISProjects.aspx?action=exit", True)
     End Sub
 
     Private Sub btLike_Click(sender As Object, e As EventArgs) Handles btLike.Click

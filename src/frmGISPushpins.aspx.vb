@@ -444,7 +444,7 @@ Partial Public Class frmGISPushpins
             End If
             .ID = Val(Me.txtBID.Text)
             .pText = clsDL.ProperCase(Me.txtBpText.Text)
-            .LayerID = clsGISLayers.IDByDescription(Me.cboLayerName.SelectedValue)
+            .LayerID = Val(clsGISLayers.IDByDescription(Me.cboLayerName.SelectedValue))
             .LayerName = Me.cboLayerName.SelectedValue
             .Lat = Val(clsDL.ProperAmount(Me.txtBLat.Text))
             .Lng = Val(clsDL.ProperAmount(Me.txtBLng.Text))
@@ -467,7 +467,7 @@ Partial Public Class frmGISPushpins
             .ShowOnTree = IIf(Me.chkShowOnTree.Checked, "Y", "N")
             .IconName = Me.cboIconName.SelectedValue
             .IconURL = clsGISIcons.IconURLByIconName(Me.cboIconName.SelectedValue)
-            .IconID = clsGISIcons.IDByIconName(Me.cboIconName.SelectedValue)
+            .IconID = Val(clsGISIcons.IDByIconName(Me.cboIconName.SelectedValue))
             .ImageURL = Me.txtBImageURL.Text
             .Save()
         End With

@@ -330,7 +330,7 @@ Partial Class frmUsers
             .FirstName = clsDL.ProperCase(txtBFirstName.Text, "\")
             .LastName = clsDL.ProperCase(txtBLastName.Text, "\")
             .FullName = .FirstName + " " + .LastName
-            .GroupID = clsGroups.IDByGroupName(cboGroupName.SelectedText)
+            .GroupID = Val(clsGroups.IDByGroupName(cboGroupName.SelectedText))
             .GroupName = cboGroupName.SelectedText
             .Telephone = clsDL.TelephoneMask(txtBTelephone.Text, 10)
             .EmailAddress = txtBEmailAddress.Text

@@ -38,4 +38,18 @@ Public Class GisTests
         Assert.DoesNotContain(">Main Clinic</td>", b.Html)
     End Sub
 
+    <Fact>
+    Public Sub Items_csv_file_is_imported_through_the_items_page()
+        Dim b = Open("frmGISItems.aspx")
+        b.PostFile(P & "btUpload", P & "FileToUpload", "items.csv", "road,x" & vbCrLf & " river ,x" & vbCrLf)
+        Assert.Matches(">ROAD<[\s\S]*>RIVER<", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub Layer_is_saved_with_its_file_type_and_icon_left_at_none()
+        Dim b = Open("frmGISLayers.aspx?action=new")
+        b.Post(P & "buttSave", P & "txtBID", "-1", P & "txtBDescription", "rivers", P & "cboSourceFileTypeName", "None", P & "cboDefaultIcon", "None")
+        Assert.Contains(">Rivers<", b.Html)
+    End Sub
+
 End Class

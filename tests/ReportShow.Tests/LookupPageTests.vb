@@ -1,4 +1,3 @@
-Imports System.Net
 Imports System.Text.RegularExpressions
 Imports Xunit
 
@@ -44,21 +43,7 @@ Public Class LookupPageTests
     Public Sub Lookup_page_imports_a_csv_file()
         Dim b = Open("frmDecisionType.aspx")
 
-        ' A multipart postback of the Upload button with the file, as the browser sends it.
-        Dim boundary = "----lookup" & Guid.NewGuid().ToString("N")
-        Dim body As New Text.StringBuilder
-        Dim fields As New Dictionary(Of String, String)
-        For Each m As Match In Regex.Matches(b.Html, "<input type=""hidden"" name=""([^""]*)""(?: id=""[^""]*"")? value=""([^""]*)""")
-            fields(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value)
-        Next
-        fields("__EVENTTARGET") = "btUpload"
-        For Each f In fields
-            body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """" & vbCrLf & vbCrLf & f.Value & vbCrLf)
-        Next
-        body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""FileToUpload""; filename=""types.csv""" & vbCrLf &
-                    "Content-Type: text/csv" & vbCrLf & vbCrLf & "approve,1" & vbCrLf & " reject ,2" & vbCrLf & vbCrLf & "--" & boundary & "--" & vbCrLf)
-        b.Headers(HttpRequestHeader.ContentType) = "multipart/form-data; boundary=" & boundary
-        b.Html = Text.Encoding.UTF8.GetString(b.UploadData(b.Address, Text.Encoding.UTF8.GetBytes(body.ToString)))
+        b.PostFile("btUpload", "FileToUpload", "types.csv", "approve,1" & vbCrLf & " reject ,2" & vbCrLf)
 
         Assert.Equal({"1 APPROVE", "2 REJECT"}, Rows(b.Html))
     End Sub

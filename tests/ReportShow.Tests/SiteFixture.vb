@@ -133,4 +133,23 @@ Public Class Browser
         Return Html
     End Function
 
+    ''' <summary>Posts the current page back as multipart form data with its hidden fields, the event target and one file.</summary>
+    Public Function PostFile(ByVal target As String, ByVal upload As String, ByVal fileName As String, ByVal content As String) As String
+        Dim boundary = "----" & Guid.NewGuid().ToString("N")
+        Dim fields As New Dictionary(Of String, String)
+        For Each m As Match In Regex.Matches(Html, "<input type=""hidden"" name=""([^""]*)""(?: id=""[^""]*"")? value=""([^""]*)""")
+            fields(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value)
+        Next
+        fields("__EVENTTARGET") = target
+        Dim body As New Text.StringBuilder
+        For Each f In fields
+            body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """" & vbCrLf & vbCrLf & f.Value & vbCrLf)
+        Next
+        body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & upload & """; filename=""" & fileName & """" & vbCrLf &
+                    "Content-Type: text/csv" & vbCrLf & vbCrLf & content & vbCrLf & "--" & boundary & "--" & vbCrLf)
+        Headers(HttpRequestHeader.ContentType) = "multipart/form-data; boundary=" & boundary
+        Html = Text.Encoding.UTF8.GetString(UploadData(Address, Text.Encoding.UTF8.GetBytes(body.ToString)))
+        Return Html
+    End Function
+
 End Class
