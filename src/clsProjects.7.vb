@@ -451,6 +451,7 @@ Partial Public Class clsProjects
             ' this object by PropertyGet, so each name must exist here as a property.
             FieldsToUpdate = SQLCompact.Table_FieldNames("Projects_History", False, ",")
         End If
+        If clsDL.MvSearch(FieldsToUpdate, "ProjectID", ",") = 0 Then FieldsToUpdate &= ",ProjectID" '*The entry carries its project's ID
         strPrefix = clsDL.MvPrefixBy(Me.FieldsToUpdate, "@", ",")
 
         If Me.IsNew Then

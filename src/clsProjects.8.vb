@@ -81,14 +81,15 @@ With objExcel
             Dim MV_PlannedProgress() As String = Split(sPlannedProgress, clsDL.VM)
             Dim MV_ExpectedProgress() As String = Split(sExpectedProgress, clsDL.VM)
 
-            ' The budget array alone sets the row count, and its last element is never written.
+            ' The budget array alone sets the row count. Element 0, the balance, is not written;
+            ' elements 1 to 12, January to December, go to rows 2 to 13.
             ' Every other array needs at least as many elements or indexing throws. An empty
             ' budget string splits to one element, so no data rows are written. More than 13
             ' elements would write below row 13, outside the data bars and TotalRows.
             J = UBound(MV_Budget) - 1
             I = 0
             CurrentRow = 2
-            For I = 0 To J
+            For I = 1 To J + 1
                 ' Values start in column 2 and must follow the header order B to I. The four
                 ' progress and percentage values are divided by 100 to suit the "0%" format.
                 .AddRow(CurrentRow, 2, MyExcel.ValueTypes.DOUBLE, False, System.Drawing.Color.White, Spreadsheet.HorizontalAlignmentValues.Right, Val(clsDL.ProperAmount(MV_Budget(I), False)), Val(clsDL.ProperAmount(MV_AccumulatedExpenditure(I), False)), Val(clsDL.ProperAmount(MV_PercentageExpenditure(I), False) / 100), Val(clsDL.ProperAmount(MV_ActualExpenditure(I), False)), Val(clsDL.ProperAmount(MV_PlannedExpenditure(I), False)), Val(clsDL.ProperAmount(MV_ActualProgress(I), False) / 100), Val(clsDL.ProperAmount(MV_PlannedProgress(I), False) / 100), Val(clsDL.ProperAmount(MV_ExpectedProgress(I), False) / 100))

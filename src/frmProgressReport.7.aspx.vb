@@ -384,6 +384,10 @@ Partial Public Class frmProgressReport
         ObjectiveRefresh()
     End Sub
 
+    Private Sub btPhotoNew_Click(sender As Object, e As EventArgs) Handles btPhotoNew.Click
+        PhotoClear()
+    End Sub
+
     Private Sub btPhotoRefresh_Click(sender As Object, e As EventArgs) Handles btPhotoRefresh.Click
         PhotoRefresh()
     End Sub

@@ -388,7 +388,7 @@ Partial Public Class frmProjects
         strAction = e.CommandName
         strRecord = clsFineUI.Grid.GetRow(grdViews, e.RowIndex, clsDL.VM, True)
         StrID = clsDL.MvField(strRecord, 1, clsDL.VM)
-        strName = clsDL.MvField(strRecord, 2, clsDL.VM)
+        strName = clsDL.MvField(strRecord, 3, clsDL.VM)
 
         Select Case strAction.ToLower
             Case "edit"
@@ -590,7 +590,7 @@ Partial Public Class frmProjects
             If StrAction = "edit" Then .IsNew = False
 
             .ID = CStr(Val(txtBID.Text))
-            .WorkstreamID = clsWorkstream.IDByDescription(cboWorkstreamName.SelectedText)
+            .WorkstreamID = Val(clsWorkstream.IDByDescription(cboWorkstreamName.SelectedText))
             .WorkstreamName = cboWorkstreamName.SelectedText
             .Reference = Val(clsDL.ProperAmount(txtBReference.Text, False))
             .ReportingDate = IIf(IsDate(dpkReportingDate.SelectedDate), dpkReportingDate.SelectedDate, Nothing)
@@ -630,7 +630,7 @@ Partial Public Class frmProjects
 
             .AffectProgress = IIf(chkAffectProgress.Checked, "Y", "N")
 
-            .PortfolioID = clsPortfolio.IDByDescription(cboPortfolioName.SelectedValue)
+            .PortfolioID = Val(clsPortfolio.IDByDescription(cboPortfolioName.SelectedValue))
             .PortfolioName = cboPortfolioName.SelectedValue
 
 

@@ -1,4 +1,7 @@
+Imports System.IO
+Imports System.Net
 Imports System.Text.RegularExpressions
+Imports OfficeOpenXml
 Imports Xunit
 
 Public Class ProjectPageTests
@@ -34,13 +37,36 @@ Public Class ProjectPageTests
         Dim node = Regex.Match(b.Html, "(cmd\$[0-9_]+)&#39;\);return false;"">2026-Mar<").Groups(1).Value
         b.Post(P & "treeProjects", "__EVENTARGUMENT", node)
         b.Post(P & "btBudget")
-        b.Post(P & "buttSave", P & "txtActExpBal", "100", P & "txtActExpJan", "50")
+        b.Post(P & "buttSave", P & "txtActExpBal", "100", P & "txtActExpJan", "50", P & "txtActExpDec", "7")
         Assert.Equal("150.00", Browser.Field(b.Html, "txtAccExpJan"))
         Assert.Equal("15.00", Browser.Field(b.Html, "txtPercExpJan"))
 
         b.Post(P & "treeProjects", "__EVENTARGUMENT", node)
         Assert.Equal("1,000.00", Browser.Field(b.Html, "txtBudDec"))
-        Assert.Equal("150.00", Browser.Field(b.Html, "txtAccExpDec"))
+        Assert.Equal("157.00", Browser.Field(b.Html, "txtAccExpDec"))
+
+        ' Excel writes the workbook before LibreOffice (missing on some hosts) makes its PDF.
+        Try
+            b.Post(P & "btExcel")
+        Catch ex As WebException
+        End Try
+        Using book As New ExcelPackage(New FileInfo(Path.Combine(Site.Root, "Files", "Project History - Roads - Dam.xlsx")))
+            Dim sheet = book.Workbook.Worksheets(1)
+            Assert.Equal("50.00", sheet.Cells("E2").Text) ' January's actual expenditure, not the balance
+            Assert.Equal("7.00", sheet.Cells("E13").Text) ' December's
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Project_save_lists_its_month_under_the_project_in_the_history_tree()
+        Site.Sql("insert or ignore into Workstream (ID, Description, PortfolioID, PortfolioName) values (1, 'Roads', 1, 'Portfolio 1');")
+        Dim b = Open("frmPortfolio.aspx")
+        b.Post(P & "grdViews", "__EVENTARGUMENT", "cmd$0$8")
+        b.Get(Site.Url("frmProjects.aspx"))
+        b.Post(P & "buttNew1")
+        b.Post(P & "buttSave", P & "txtBProjectName", "weir c", P & "cboPortfolioName", "Portfolio 1", P & "cboWorkstreamName", "Roads", P & "dpkReportingDate", "01/05/2026")
+        b.Get(Site.Url("frmProjectsHistory.aspx"))
+        Assert.Matches("(?s)>Weir C</a>(?:(?!</ul>).)*>2026-May<", b.Html)
     End Sub
 
 End Class
