@@ -51,6 +51,13 @@ Partial Public Class frmReports
             ' This must follow TreeLoad, because LinkTarget walks the nodes that TreeLoad has just
             ' added. Nodes added after this call would not get the rptFrame target.
             treeReports.LinkTarget(treeReports.Nodes, "rptFrame")
+            Dim rpt = GetType(frmReports).GetMethod("Report_" & WebSite.GetQueryValue("report"), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.IgnoreCase)
+            If rpt IsNot Nothing Then
+                rpt.Invoke(Me, {WebSite.GetQueryValue("id")})
+                Me.rptContent.Hidden = False
+                regCenter.EnableIFrame = False
+                regCenter.IFrameUrl = ""
+            End If
 
         End If
     End Sub
@@ -414,7 +421,7 @@ Partial Public Class frmReports
         Dim intLen As Integer = Len(rptID)
         If intLen = 0 Then
             Me.Title = "TheReporter > Reports > GIS Items"
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [GIS_Items] order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [GIS_Items] order by ItemName;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("GIS Items Report")
             RdlcGenerator.GroupByField = "ItemName"
@@ -423,7 +430,7 @@ Partial Public Class frmReports
             RdlcGenerator.GroupByFieldWidth = "2in"
         Else
             Me.Title = "TheReporter > Reports > GIS Items For " + rptID
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [GIS_Items] where [ItemName] = '" & Replace(rptID, "'", "''") & "' order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [GIS_Items] where [ItemName] = '" & Replace(rptID, "'", "''") & "' order by ItemName;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("GIS Items Report For " + rptID)
         End If
@@ -452,7 +459,7 @@ Partial Public Class frmReports
         Dim intLen As Integer = Len(rptID)
         If intLen = 0 Then
             Me.Title = "TheReporter > Reports > GIS FileTypes"
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [GIS_FileTypes] order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [GIS_FileTypes] order by FileTypeName;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("GIS FileTypes Report")
             RdlcGenerator.GroupByField = "FileTypeName"
@@ -461,7 +468,7 @@ Partial Public Class frmReports
             RdlcGenerator.GroupByFieldWidth = "2in"
         Else
             Me.Title = "TheReporter > Reports > GIS FileTypes For " + rptID
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [GIS_FileTypes] where [FileTypeName] = '" & Replace(rptID, "'", "''") & "' order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [GIS_FileTypes] where [FileTypeName] = '" & Replace(rptID, "'", "''") & "' order by FileTypeName;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("GIS FileTypes Report For " + rptID)
         End If

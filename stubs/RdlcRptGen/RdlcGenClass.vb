@@ -1,4 +1,5 @@
-' Stand-in for RdlcRptGen.RdlcGenClass (builds an .rdlc for ReportViewer): keeps the settings, writes and shows nothing.
+' Stand-in for RdlcRptGen.RdlcGenClass (builds an .rdlc for ReportViewer): keeps the records, the header and each
+' column's field and caption, and hands them to the viewer; the style settings are kept, no .rdlc is written.
 Imports System.Data
 Imports Microsoft.Reporting.WebForms
 
@@ -19,13 +20,20 @@ Namespace RdlcRptGen
         Public Property PrintOnLastPage As Boolean
         Public Property ReportFooter As String
 
+        Private ReadOnly Table As DataTable
+        Private Header As String
+        Private ReadOnly Columns As New List(Of String())
+
         Public Sub New(ByVal table As DataTable)
+            Me.Table = table
         End Sub
 
         Public Sub AddReportHeader(ByVal text As String)
+            Header = text
         End Sub
 
         Public Sub AddReportColumns(ByVal field As String, ByVal width As String, ByVal caption As String, ByVal align As String, ByVal format As String, ByVal flag As Boolean)
+            Columns.Add({field, caption})
         End Sub
 
         Public Sub AddReportTotalFields(ByVal field As String)
@@ -38,6 +46,9 @@ Namespace RdlcRptGen
         End Sub
 
         Public Sub ShowReport(ByVal viewer As ReportViewer, ByVal a As Boolean, ByVal b As Boolean)
+            viewer.Header = Header
+            viewer.Table = Table
+            viewer.Columns = Columns
         End Sub
     End Class
 
