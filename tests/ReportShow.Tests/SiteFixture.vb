@@ -121,11 +121,7 @@ Public Class Browser
 
     ''' <summary>Posts the current page back with its hidden fields, the given fields and the event target.</summary>
     Public Function Post(ByVal target As String, ByVal ParamArray fields() As String) As String
-        Dim values As New Specialized.NameValueCollection
-        For Each m As Match In Regex.Matches(Html, "<input type=""hidden"" name=""([^""]*)"" id=""[^""]*"" value=""([^""]*)""")
-            values(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value)
-        Next
-        values("__EVENTTARGET") = target
+        Dim values = HiddenFields(target)
         For i = 0 To fields.Length - 2 Step 2
             values(fields(i)) = fields(i + 1)
         Next
@@ -136,20 +132,26 @@ Public Class Browser
     ''' <summary>Posts the current page back as multipart form data with its hidden fields, the event target and one file.</summary>
     Public Function PostFile(ByVal target As String, ByVal upload As String, ByVal fileName As String, ByVal content As String) As String
         Dim boundary = "----" & Guid.NewGuid().ToString("N")
-        Dim fields As New Dictionary(Of String, String)
-        For Each m As Match In Regex.Matches(Html, "<input type=""hidden"" name=""([^""]*)""(?: id=""[^""]*"")? value=""([^""]*)""")
-            fields(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value)
-        Next
-        fields("__EVENTTARGET") = target
+        Dim fields = HiddenFields(target)
         Dim body As New Text.StringBuilder
-        For Each f In fields
-            body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """" & vbCrLf & vbCrLf & f.Value & vbCrLf)
+        For Each key As String In fields
+            body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & key & """" & vbCrLf & vbCrLf & fields(key) & vbCrLf)
         Next
         body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & upload & """; filename=""" & fileName & """" & vbCrLf &
                     "Content-Type: text/csv" & vbCrLf & vbCrLf & content & vbCrLf & "--" & boundary & "--" & vbCrLf)
         Headers(HttpRequestHeader.ContentType) = "multipart/form-data; boundary=" & boundary
         Html = Text.Encoding.UTF8.GetString(UploadData(Address, Text.Encoding.UTF8.GetBytes(body.ToString)))
         Return Html
+    End Function
+
+    ' The page's hidden fields, as the browser posts them back, and the event target.
+    Private Function HiddenFields(ByVal target As String) As Specialized.NameValueCollection
+        Dim values As New Specialized.NameValueCollection
+        For Each m As Match In Regex.Matches(Html, "<input type=""hidden"" name=""([^""]*)""(?: id=""[^""]*"")? value=""([^""]*)""")
+            values(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value)
+        Next
+        values("__EVENTTARGET") = target
+        Return values
     End Function
 
 End Class
