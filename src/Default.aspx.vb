@@ -19,10 +19,10 @@ Public Class [Default]
         WebSite.Directory_Create("GIS\Layers")
         WebSite.Directory_Create("GIS\Icons")
 
-        If IsPostBack Then
+        If Not IsPostBack Then
             bUseParentPath = WebSite.GetQueryValue("usepath")
             ' Only a case-insensitive "true" turns the parent path on; a missing or any other
-            ' value turns it off. This runs only on a postback.
+            ' value turns it off. This runs only on the first request, not on a postback.
             If LCase(bUseParentPath) = "true" Then
                 clsDL.UseParentPath = True
                 clsFineUI.UseParentPath = True
