@@ -90,7 +90,7 @@ Public Class clsDecisionType
         Dim Flds() As String
         Dim sVal As String
         Dim sRow As String
-        SQLCompact.RunQuery("delete from [Decision_Type] where SourceFile = ' & SourceFile & ';", True)
+        SQLCompact.RunQuery("delete from [Decision_Type] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
         Dim sRows() As String
         Dim iLBound As Integer
         Dim iUBound As Integer
@@ -109,7 +109,7 @@ Public Class clsDecisionType
             ReDim Preserve Flds(1)
             Dim strDescription As String
             Dim Str_ID As String
-            Str_ID = Flds(1).Trim.ToUpper
+            Str_ID = (Flds(1) & "").Trim.ToUpper
             ' Only the first field is stored, trimmed and upper-cased.
             strDescription = Flds(0).Trim.ToUpper
             ' The maximum is read again for every row, so each insert sees the one before it. With
@@ -124,6 +124,7 @@ Public Class clsDecisionType
                 .ExecuteNonQuery()
                 SQLCompact.Connection.Close()
             End With
+            CmAdd.Dispose()
         Next
     End Sub
     Public Sub Save()
