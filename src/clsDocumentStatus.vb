@@ -86,7 +86,7 @@ Public Class clsDocumentStatus
         Dim Flds() As String
         Dim sVal As String
         Dim sRow As String
-        SQLCompact.RunQuery("delete from [Document_Status] where SourceFile = ' & SourceFile & ';", True)
+        SQLCompact.RunQuery("delete from [Document_Status] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
         Dim sRows() As String
         Dim iLBound As Integer
         Dim iUBound As Integer
@@ -105,7 +105,7 @@ Public Class clsDocumentStatus
             ReDim Preserve Flds(1)
             Dim strDescription As String
             Dim Str_ID As String
-            Str_ID = Flds(1).Trim.ToUpper
+            Str_ID = Trim(Flds(1)).ToUpper
             ' Only the first field is stored, trimmed and upper-cased.
             strDescription = Flds(0).Trim.ToUpper
             ' The maximum is read again for every row, so each insert sees the one before it. With
@@ -120,6 +120,7 @@ Public Class clsDocumentStatus
                 .ExecuteNonQuery()
                 SQLCompact.Connection.Close()
             End With
+            CmAdd.Dispose()
         Next
     End Sub
     Public Sub Save()
