@@ -175,12 +175,15 @@ Public Class clsExecutiveSummary
 
             Next
 
-            .ExecuteNonQuery()
-            ' The shared connection is closed after each save.
-            SQLCompact.Connection.Close()
+            Try
+                .ExecuteNonQuery()
+                Me.IsNew = False
+            Finally
+                ' The shared connection is closed after each save.
+                SQLCompact.Connection.Close()
+                oCommand.Dispose()
+            End Try
         End With
-
-        oCommand.Dispose()
 
     End Sub
 
