@@ -135,7 +135,7 @@ Public Class clsGISIcons
     Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As String)
         Dim cmdText As String
         Dim Cmd As New SqlCeCommand
-        SQLCompact.RunQuery("delete from [GIS_Icons] where SourceFile = ' & SourceFile & ';", True)
+        SQLCompact.RunQuery("delete from [GIS_Icons] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
         Dim StrID As Integer
 
         Dim FileCells() As String
@@ -164,11 +164,11 @@ Public Class clsGISIcons
 
             mv = Split(sCell, ",")
             ' Pads or cuts each line to exactly three fields, and anything past the third field is
-            ' dropped. A line with fewer than three fields leaves Nothing in the padded slots, and
-            ' the Trim calls below then throw.
+            ' dropped. A line with fewer than two fields leaves Nothing in the URL slot, and its
+            ' Trim call below then throws.
             ReDim Preserve mv(2)
 
-            LastField = mv(UBound(mv)).Trim.ToUpper
+            LastField = (mv(UBound(mv)) & "").Trim.ToUpper
             ' Names and URLs are stored upper-cased.
             IconName = mv(0).Trim.ToUpper
             IconURL = mv(1).Trim.ToUpper
@@ -180,14 +180,18 @@ Public Class clsGISIcons
             cmdText = "INSERT INTO GIS_Icons (ID,IconName,IconURL) VALUES (@ID,@IconName,@IconURL)"
 
             Cmd = SQLCompact.OpenCommand(cmdText)
+            Try
             With Cmd
                 .Parameters.Clear()
                 .Parameters.AddWithValue("@ID", StrID)
                 .Parameters.AddWithValue("@IconName", IconName)
                 .Parameters.AddWithValue("@IconURL", IconURL)
                 .ExecuteNonQuery()
-                SQLCompact.Connection.Close()
             End With
+            Finally
+                SQLCompact.Connection.Close()
+                Cmd.Dispose()
+            End Try
         Next
 
 
@@ -232,6 +236,7 @@ Public Class clsGISIcons
         MvFieldNames = Split(FieldsToUpdate, ",")
         iUpdateField = UBound(MvFieldNames)
 
+        Try
         With Cmd
             .Parameters.Clear()
 
@@ -252,10 +257,11 @@ Public Class clsGISIcons
             Next
 
             .ExecuteNonQuery()
-            SQLCompact.Connection.Close()
         End With
-
-        Cmd.Dispose()
+        Finally
+            SQLCompact.Connection.Close()
+            Cmd.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
