@@ -594,11 +594,11 @@ Public Class clsGISPushpins
                     "INSERT INTO GIS_Pushpins " _
                     & "(ID,pText,LayerID,LayerName,Lat,Lng,pWidth,pHeight,Draggable" _
                             & ",IsVisible,TextOffset,ShowToolTip,ShowText,ToolTip,MoveTo,ZoomLevel" _
-                            & ",Anchor,TypeName,Title,LinkText,LinkURL,ShowInfoBoxOnCLick,ShowOnTree) " _
+                            & ",Anchor,TypeName,Title,LinkText,LinkURL,ShowInfoBoxOnCLick,ShowOnTree,SourceFile) " _
                 & "VALUES " _
                     & "(@ID,@pText,@LayerID,@LayerName,@Lat,@Lng,@pWidth,@pHeight,@Draggable" _
                             & ",@IsVisible,@TextOffset,@ShowToolTip,@ShowText,@ToolTip,@MoveTo,@ZoomLevel" _
-                            & ",@Anchor,@TypeName,@Title,@LinkText,@LinkURL,@ShowInfoBoxOnCLick,@ShowOnTree)"
+                            & ",@Anchor,@TypeName,@Title,@LinkText,@LinkURL,@ShowInfoBoxOnCLick,@ShowOnTree,@SourceFile)"
                 cmd = SQLCompact.OpenCommand(InsCmd)
                 With cmd
                     .Parameters.Clear()
@@ -625,6 +625,7 @@ Public Class clsGISPushpins
                     .Parameters.AddWithValue("@LinkURL", LinkURL)
                     .Parameters.AddWithValue("@ShowInfoBoxOnCLick", ShowInfoBoxOnCLick)
                     .Parameters.AddWithValue("@ShowOnTree", ShowOnTree)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     ' The connection is closed after each row and there is no enclosing
                     ' transaction, so each insert stands on its own.
