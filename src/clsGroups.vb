@@ -142,13 +142,13 @@ Public Class clsGroups
                 ' comma is dropped.
                 ReDim Preserve fields(2)
                 szGroupName = fields(0).Trim
-                szPermissions = fields(1).Trim
+                szPermissions = If(fields(1), "").Trim
 
                 ' The new ID is one above the value TableMaxValue returns, read again for every
                 ' line so each insert counts the row before it.
                 gid = Val(SQLCompact.TableMaxValue("Groups", "ID", "") + 1)
 
-                sqlQuery = "INSERT INTO Groups (ID,GroupName,Permissions) VALUES (@ID,@GroupName,@Permissions)"
+                sqlQuery = "INSERT INTO Groups (ID,GroupName,Permissions,SourceFile) VALUES (@ID,@GroupName,@Permissions,@SourceFile)"
 
                 cmd = SQLCompact.OpenCommand(sqlQuery)
 
@@ -158,12 +158,14 @@ Public Class clsGroups
                     .Parameters.AddWithValue("@ID", gid)
                     .Parameters.AddWithValue("@GroupName", szGroupName)
                     .Parameters.AddWithValue("@Permissions", szPermissions)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
 
                     .ExecuteNonQuery()
 
                     SQLCompact.Connection.Close()
 
                 End With
+                cmd.Dispose()
             End If
 
         Next
