@@ -529,7 +529,7 @@ Public Class clsJobs
         Dim LineArray() As String
         Dim LineData As String
         Dim Cmd As New SqlCeCommand
-        RunQuery("delete from [Jobs] where SourceFile = ' & SourceFile & ';", True)
+        DeleteForFile(SourceFile)
         Lines = Split(FileData, vbCrLf)
         FromLine = LBound(Lines)
         ToLine = UBound(Lines)
@@ -564,9 +564,9 @@ Public Class clsJobs
             sSQL = "INSERT INTO " &
                         "Jobs " &
                         "(" &
-                        "ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,ReportingDate,StageName,StageID,SemiSkilled,Unskilled,Black,White,Coloured,Indian,Other,Male,Female,Youth,PWD,Jobs" &
+                        "ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,ReportingDate,StageName,StageID,SemiSkilled,Unskilled,Black,White,Coloured,Indian,Other,Male,Female,Youth,PWD,Jobs,SourceFile" &
                         ") VALUES (" &
-                        "@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@ReportingDate,@StageName,@StageID,@SemiSkilled,@Unskilled,@Black,@White,@Coloured,@Indian,@Other,@Male,@Female,@Youth,@PWD,@Jobs" &
+                        "@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@ReportingDate,@StageName,@StageID,@SemiSkilled,@Unskilled,@Black,@White,@Coloured,@Indian,@Other,@Male,@Female,@Youth,@PWD,@Jobs,@SourceFile" &
                         ")"
             Cmd = OpenCommand(sSQL)
             With Cmd
@@ -598,8 +598,13 @@ Public Class clsJobs
                 .Parameters.AddWithValue("@Youth", Val(tempYouth))
                 .Parameters.AddWithValue("@PWD", Val(tempPWD))
                 .Parameters.AddWithValue("@Jobs", Val(tempJobs))
-                .ExecuteNonQuery()
-                Connection.Close()
+                .Parameters.AddWithValue("@SourceFile", If(SourceFile, ""))
+                Try
+                    .ExecuteNonQuery()
+                Finally
+                    Connection.Close()
+                    Cmd.Dispose()
+                End Try
             End With
 LineLoop:
         Next
@@ -660,12 +665,14 @@ LineLoop:
                 End If
             Next
             '@ Execute SQL Command
-            .ExecuteNonQuery()
-
-            '@ Close database
-            Connection.Close()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                '@ Close database
+                Connection.Close()
+                cmd.Dispose()
+            End Try
         End With
-        cmd.Dispose()
     End Sub
 #End Region
 
