@@ -98,7 +98,7 @@ Public Class clsLikes
 		Dim s As New DataSet
 		Dim tt As String = "select count(ID) as Records from [Likes]"
 		s = OpenDataSet(tt)
-		Count = s.Tables(0).Rows.Count
+		Count = Val(s.Tables(0).Rows(0)("Records").ToString)
 		s.Dispose()
 	End Function 'Count
 
@@ -273,7 +273,7 @@ Public Class clsLikes
 		Dim iLow As Integer
 		Dim iHigh As Integer
 		Dim sArray() As String
-		RunQuery("delete from [Likes] where SourceFile = ' & SourceFile & ';", True) ''avoid duplicates
+		RunQuery("delete from [Likes] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True) ''avoid duplicates
 		' The text is split on CR+LF only, so text that uses bare LF line endings stays one
 		' single line.
 		Dim FileLines() As String = Split(FileData, vbNewLine)
@@ -300,6 +300,7 @@ Public Class clsLikes
 			sNewId = Val(TableMaxValue("Likes", "ID", "") + 1)  ''need to insert new sequence no
 			StrSql = "INSERT INTO Likes (ID,ParentFile,ParentID,ParentName,LikeDate,LikeByID,LikeByName,Age) VALUES (@ID,@ParentFile,@ParentID,@ParentName,@LikeDate,@LikeByID,@LikeByName,@Age)"
 			vComm = OpenCommand(StrSql)
+			Try
 			With vComm
 				.Parameters.Clear()
 				.Parameters.AddWithValue("@ID", sNewId)
@@ -312,7 +313,7 @@ Public Class clsLikes
 				If Len(LikeDate) = 0 Then
 					.Parameters.AddWithValue("@LikeDate", DBNull.Value)
 				Else
-					.Parameters.AddWithValue("@LikeDate", IIf(IsDate(LikeDate), CDate(LikeDate), DBNull.Value))
+					.Parameters.AddWithValue("@LikeDate", If(IsDate(LikeDate), CObj(CDate(LikeDate)), DBNull.Value))
 				End If
 				.Parameters.AddWithValue("@LikeByID", Val(LikeByID))
 				.Parameters.AddWithValue("@LikeByName", LikeByName)
@@ -322,6 +323,10 @@ Public Class clsLikes
 				' own.
 				Connection.Close()
 			End With
+			Finally
+				Connection.Close()
+				vComm.Dispose()
+			End Try
 		Next
 	End Sub 'ImportFile
 
