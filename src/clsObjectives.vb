@@ -72,7 +72,7 @@ Public Class clsObjectives
         Dim oTable As New DataSet
 
         oTable = SQLCompact.OpenDataSet("select count(ID) as Records from [Objectives]")
-        Count = oTable.Tables(0).Rows.Count
+        Count = Val(oTable.Tables(0).Rows(0)("Records").ToString)
         oTable.Dispose()
 
     End Function
@@ -402,9 +402,9 @@ Public Class clsObjectives
 
             '- And insert the record onto the database
             sQuery = "INSERT INTO Objectives " &
-                          "(ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,ReportingDate,Objective,Description,WBS,DueDate,Responsibility) " &
+                          "(ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,ReportingDate,Objective,Description,WBS,DueDate,Responsibility,SourceFile) " &
                       "VALUES " &
-                          "(@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@ReportingDate,@Objective,@Description,@WBS,@DueDate,@Responsibility)"
+                          "(@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@ReportingDate,@Objective,@Description,@WBS,@DueDate,@Responsibility,@SourceFile)"
             oCmd = SQLCompact.OpenCommand(sQuery)
             With oCmd
                 .Parameters.Clear()
@@ -421,7 +421,7 @@ Public Class clsObjectives
                 If (Len(ReportingDate) = 0) Then
                     .Parameters.AddWithValue("@ReportingDate", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@ReportingDate", IIf(IsDate(ReportingDate), CDate(ReportingDate), DBNull.Value))
+                    .Parameters.AddWithValue("@ReportingDate", If(IsDate(ReportingDate), CObj(CDate(ReportingDate)), DBNull.Value))
                 End If
                 .Parameters.AddWithValue("@Objective", Objective)
                 .Parameters.AddWithValue("@Description", Description)
@@ -429,9 +429,10 @@ Public Class clsObjectives
                 If (Len(DueDate) = 0) Then
                     .Parameters.AddWithValue("@DueDate", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@DueDate", IIf(IsDate(DueDate), CDate(DueDate), DBNull.Value))
+                    .Parameters.AddWithValue("@DueDate", If(IsDate(DueDate), CObj(CDate(DueDate)), DBNull.Value))
                 End If
                 .Parameters.AddWithValue("@Responsibility", Responsibility)
+                .Parameters.AddWithValue("@SourceFile", SourceFile)
 
                 '- Execute the Command
                 .ExecuteNonQuery()
@@ -439,6 +440,7 @@ Public Class clsObjectives
                 '- And Close to Commit changes
                 SQLCompact.Connection.Close()
             End With
+            oCmd.Dispose()
 
         Next
 
@@ -506,15 +508,17 @@ Public Class clsObjectives
                 End If
             Next
 
-            '- Now we are ready to execute the command
-            .ExecuteNonQuery()
+            Try
+                '- Now we are ready to execute the command
+                .ExecuteNonQuery()
+            Finally
+                '- And Close to Commit changes
+                SQLCompact.Connection.Close()
 
-            '- And Close to Commit changes
-            SQLCompact.Connection.Close()
+                '- Clean up
+                oCmd.Dispose()
+            End Try
         End With
-
-        '- Clean up
-        oCmd.Dispose()
 
     End Sub
 
