@@ -321,6 +321,9 @@ Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As Strin
 		' The array is cut or extended to 14 slots. Fields after the fourteenth are dropped, and
 		' slot 13 is never read.
 		ReDim Preserve records(13)
+		For n = 0 To 13
+			If records(n) Is Nothing Then records(n) = ""
+		Next
 		' Every imported text value, notes included, is stored in upper case.
 		sPortfolioID = records(0).Trim.ToUpper
 		sPortfolioName = records(1).Trim.ToUpper
@@ -340,7 +343,7 @@ Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As Strin
 		' highest ID is 40, three lines get 41, 42 and 43.
 		n = CInt(Val(TableMaxValue("Photographs", "ID", "") + 1))
 
-		strSQL = "INSERT INTO Photographs (ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,Title,DateTaken,ReportingDate,Latitude,Longitude,Notes,IsCurrent) VALUES (@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@Title,@DateTaken,@ReportingDate,@Latitude,@Longitude,@Notes,@IsCurrent)"
+		strSQL = "INSERT INTO Photographs (ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,Title,DateTaken,ReportingDate,Latitude,Longitude,Notes,IsCurrent,SourceFile) VALUES (@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@Title,@DateTaken,@ReportingDate,@Latitude,@Longitude,@Notes,@IsCurrent,@SourceFile)"
 
 		cmd = OpenCommand(strSQL)
 		With cmd
@@ -359,20 +362,24 @@ Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As Strin
 			If Len(sDateTaken) = 0 Then
 				.Parameters.AddWithValue("@DateTaken", DBNull.Value)
 			Else
-				.Parameters.AddWithValue("@DateTaken", IIf(IsDate(sDateTaken), CDate(sDateTaken), DBNull.Value))
+				.Parameters.AddWithValue("@DateTaken", If(IsDate(sDateTaken), CObj(CDate(sDateTaken)), DBNull.Value))
 			End If
 			If Len(sReportingDate) = 0 Then
 				.Parameters.AddWithValue("@ReportingDate", DBNull.Value)
 			Else
-				.Parameters.AddWithValue("@ReportingDate", IIf(IsDate(sReportingDate), CDate(sReportingDate), DBNull.Value))
+				.Parameters.AddWithValue("@ReportingDate", If(IsDate(sReportingDate), CObj(CDate(sReportingDate)), DBNull.Value))
 			End If
 			.Parameters.AddWithValue("@Latitude", sLatitude)
 			.Parameters.AddWithValue("@Longitude", sLongitude)
 			.Parameters.AddWithValue("@Notes", sNotes)
 			.Parameters.AddWithValue("@IsCurrent", sIsCurrent)
-			.ExecuteNonQuery()
-
-			Connection.Close()
+			.Parameters.AddWithValue("@SourceFile", If(SourceFile, ""))
+			Try
+				.ExecuteNonQuery()
+			Finally
+				Connection.Close()
+				cmd.Dispose()
+			End Try
 		End With
 	Next
 End Sub
