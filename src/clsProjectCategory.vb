@@ -172,7 +172,7 @@ Public Class clsProjectCategory
     End Function
 
     Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As String)
-        Dim cmd As New SqlServerCe.SqlCeCommand
+        Dim cmd As SqlServerCe.SqlCeCommand
         ' Removes rows tagged with this source file before the new lines are inserted.
         cmd = OpenCommand("delete from [Project_Category] where SourceFile = @SourceFile")
         With cmd
@@ -181,6 +181,7 @@ Public Class clsProjectCategory
             .ExecuteNonQuery()
             SQLCompact.Connection.Close()
         End With
+        cmd.Dispose()
         Dim strFile() As String
         ' Lines must be separated by CR+LF. Text with bare LF becomes a single line.
         strFile = Split(FileData, vbCrLf)
@@ -206,17 +207,19 @@ Public Class clsProjectCategory
                 ' table whose highest ID is 7 gets 8, then 9.
                 ID = CInt(Val(TableMaxValue("Project_Category", "ID", "") + 1))
                 txtoSQL = "INSERT INTO Project_Category " & _
-                          "(ID,Description,Color) " & _
-                           "VALUES (@ID,@Description,@Color)"
+                          "(ID,Description,Color,SourceFile) " & _
+                           "VALUES (@ID,@Description,@Color,@SourceFile)"
                 cmd = OpenCommand(txtoSQL)
                 With cmd
                     .Parameters.Clear()
                     .Parameters.AddWithValue("@ID", ID)
                     .Parameters.AddWithValue("@Description", Description)
                     .Parameters.AddWithValue("@Color", Colour)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     SQLCompact.Connection.Close()
                 End With
+                cmd.Dispose()
             End If
         Next
     End Sub
