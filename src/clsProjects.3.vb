@@ -199,13 +199,11 @@ Partial Public Class clsProjects
             CurColoured, CurIndian, CurMale, CurFemale, CurYouth, CurDisabled, CurJobs As String
         Dim objProject As clsProjects
         Dim iPortfolio As Integer
+        Dim lstProjects As New List(Of clsProjects)
         ' Only the file name part of the path is kept. Two files with the same name in different
         ' folders therefore share their SourceFile rows.
         strSourceFile = Files.File_Token(strList, Files.FileTokenType.Filename, "\", False)
         iPortfolio = clsPortfolio.IDByDescription(strPortfolio)
-
-        'delete all records refering to strSourceFile
-        SQLCompact.RunQuery("delete from [Projects] where SourceFile = '" & Replace(strSourceFile, "'", "''") & "';", True)
 
         arrData = Split(FileData, vbCrLf)
         For iItm = LBound(arrData) To UBound(arrData)
@@ -335,18 +333,24 @@ Partial Public Class clsProjects
                     ' as well.
                     .FieldsToUpdate = "ID,Reference,Wbs,ProjectName,Sponsor,WorkstreamName,WorkstreamID,CategoryName,CategoryID,ReportingDate,PlannedStart,PlannedEnd,Budget,Expenditure,BudgetImage,PercentageProgress,PlannedProgress,PercentageImage,PercentageExpenditure,Black,White,Coloured,Indian,Male,Female,Youth,PWD,Jobs,SourceFile,StatusID,StatusName,StageID,StageName,Other,IsActive,AffectProgress,IsMilestone,IsCriticalPath,ReportingYear,PortfolioID,PortfolioName"
                     .DateFields = "ReportingDate,PlannedStart,PlannedEnd"
-                    .Save()
-                    ' This runs after Save so that the ID assigned there is already set on the
-                    ' object.
-                    .SaveHistory()
                 End With
+                lstProjects.Add(objProject)
                 objProject = Nothing
             End If
+        Next
+
+        'delete all records refering to strSourceFile
+        SQLCompact.RunQuery("delete from [Projects] where SourceFile = '" & Replace(strSourceFile, "'", "''") & "';", True)
+        For Each objProject In lstProjects
+            objProject.Save()
+            ' This runs after Save so that the ID assigned there is already set on the
+            ' object.
+            objProject.SaveHistory()
         Next
     End Sub
 
     Public Sub Save()
-        Dim cmd As New SqlCeCommand
+        Dim cmd As SqlCeCommand = Nothing
         Dim idx As Integer
         Dim strSQL As String
         Dim strValues As String
@@ -377,6 +381,7 @@ Partial Public Class clsProjects
         PercentageImage = PercentageRAG()
         PercentageExpenditure = clsDL.ExpenditurePercentage(Budget, Expenditure, True)
 
+        Try
         cmd = SQLCompact.OpenCommand(strSQL)
         arrFields = Split(FieldsToUpdate, ",")
         iMax = UBound(arrFields)
@@ -403,10 +408,12 @@ Partial Public Class clsProjects
                 End If
             Next
             .ExecuteNonQuery()
+        End With
+        Finally
             ' The shared connection is closed after every statement, so each save opens it again.
             SQLCompact.Connection.Close()
-        End With
-        cmd.Dispose()
+            If cmd IsNot Nothing Then cmd.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -414,7 +421,7 @@ Partial Public Class clsProjects
     ''' the column used in the where clause.
     ''' </summary>
     Public Sub Update(ByVal sPrimKey As String)
-        Dim cmd As New SqlCeCommand
+        Dim cmd As SqlCeCommand = Nothing
         Dim idx As Integer
         Dim strSQL As String
         Dim strValues As String
@@ -429,6 +436,7 @@ Partial Public Class clsProjects
         ' FieldsToUpdate for the parameter to be bound.
         strSQL = clsDL.BuildUpdateCommand("Projects", FieldsToUpdate, sPrimKey, ",")
 
+        Try
         cmd = SQLCompact.OpenCommand(strSQL)
         arrFields = Split(FieldsToUpdate, ",")
         iMax = UBound(arrFields)
@@ -449,9 +457,11 @@ Partial Public Class clsProjects
                 End If
             Next
             .ExecuteNonQuery()
-            SQLCompact.Connection.Close()
         End With
-        cmd.Dispose()
+        Finally
+            SQLCompact.Connection.Close()
+            If cmd IsNot Nothing Then cmd.Dispose()
+        End Try
     End Sub
 
 End Class
