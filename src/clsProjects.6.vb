@@ -26,7 +26,7 @@ Partial Public Class clsProjects
 
         strCat = p.CategoryName
         strTemplate = clsProjectCategory.TemplateFileByDescription(strCat)
-        strColor = clsProjectCategory.ColorByDescription(strCat)
+        strColor = clsDL.MvField(clsProjectCategory.ColorByDescription(strCat), 1, ";")
 
         ' Leaving here keeps ReportDone at "", so a missing template never marks the report as
         ' finished.
