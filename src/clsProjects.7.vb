@@ -479,22 +479,25 @@ Partial Public Class clsProjects
                 ' fields pass their value through unchanged.
                 intPos = clsDL.MvSearch(Me.DateFields, strField, ",")
                 If intPos > 0 Then
-                    If Len(strField) = 0 Then
+                    If Not IsDate(clsDL.PropertyGet(Me, strField)) Then
                         .Parameters.AddWithValue("@" & strField, DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@" & strField, IIf(IsDate(clsDL.PropertyGet(Me, strField)), CDate(clsDL.PropertyGet(Me, strField)), DBNull.Value))
+                        .Parameters.AddWithValue("@" & strField, CDate(clsDL.PropertyGet(Me, strField)))
                     End If
                 Else
                     .Parameters.AddWithValue("@" & strField, clsDL.PropertyGet(Me, strField))
                 End If
             Next
 
-            .ExecuteNonQuery()
-            ' The command runs on the shared SQLCompact connection, which is closed straight after
-            ' the single statement.
-            SQLCompact.Connection.Close()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                ' The command runs on the shared SQLCompact connection, which is closed straight after
+                ' the single statement.
+                SQLCompact.Connection.Close()
+                C.Dispose()
+            End Try
         End With
-        C.Dispose()
 
         Me.ID = Me.ProjectID
         ' Callers receive the composite key, while Me.ID holds the project ID again.
