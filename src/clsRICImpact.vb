@@ -148,7 +148,7 @@ Public Class clsRICImpact
         Dim Data() As String
         Dim Lines() As String
 
-        Call SQLCompact.RunQuery("delete from [RIC_Impact] where SourceFile = ' & SourceFile & ';", True)
+        Call SQLCompact.RunQuery("delete from [RIC_Impact] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
 
         ' Lines split on CR+LF only; a file with bare LF line ends arrives as one line.
         Lines = Split(FileData, vbCrLf)
@@ -214,15 +214,18 @@ Public Class clsRICImpact
         End If
 
         cmd = SQLCompact.OpenCommand(sSQL)
-        With cmd
-            .Parameters.Clear()
-            .Parameters.AddWithValue("@ID", Val(Me.ID))
-            .Parameters.AddWithValue("@Description", Me.Description)
-            .Parameters.AddWithValue("@RAG", Me.RAG)
-            .ExecuteNonQuery()
+        Try
+            With cmd
+                .Parameters.Clear()
+                .Parameters.AddWithValue("@ID", Val(Me.ID))
+                .Parameters.AddWithValue("@Description", Me.Description)
+                .Parameters.AddWithValue("@RAG", Me.RAG)
+                .ExecuteNonQuery()
+            End With
+        Finally
             SQLCompact.Connection.Close()
-        End With
-        cmd.Dispose()
+            cmd.Dispose()
+        End Try
 
     End Sub
 
