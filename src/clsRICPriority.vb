@@ -125,7 +125,7 @@ Public Class clsRICPriority
         Dim Cmd As New SqlServerCe.SqlCeCommand
         Dim Sql As String
 
-        RunQuery("delete from [RIC_Priority] where SourceFile = ' & SourceFile & ';", True)
+        RunQuery("delete from [RIC_Priority] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
 
         ' Only CRLF breaks split lines. A file with bare LF line endings arrives as one line.
         Dim Lines = Split(FileData, vbNewLine)
