@@ -119,10 +119,10 @@ Public Class clsRICProbability
     ''' </summary>
     Public Shared Sub ImportFile(SourceFile As String, FileData As String)
         Dim ID As Integer
-        Dim Cmd As New SqlServerCe.SqlCeCommand
+        Dim Cmd As SqlServerCe.SqlCeCommand
         Dim Sql As String
 
-        RunQuery("delete from [RIC_Probability] where SourceFile = ' & SourceFile & ';", True)
+        RunQuery("delete from [RIC_Probability] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
 
         ' Lines split only on CRLF. Text with bare LF endings is handled as a single line.
         Dim Lines = Split(FileData, vbNewLine)
@@ -137,7 +137,7 @@ Public Class clsRICProbability
 
                 ' Import upper-cases and trims both values. Save does not change them.
                 Dim sDescription As String = Rec(0).Trim.ToUpper
-                Dim sRAG As String = Rec(1).Trim.ToUpper
+                Dim sRAG As String = Trim(Rec(1)).ToUpper
 
                 ' The next ID is max + 1, read again for every line. With a max of 4, two lines
                 ' become 5 and 6.
@@ -152,6 +152,7 @@ Public Class clsRICProbability
                     .ExecuteNonQuery()
                     Connection.Close()
                 End With
+                Cmd.Dispose()
             End If
         Next
     End Sub
