@@ -145,11 +145,11 @@ Public Class clsRICStatus
     End Function
 
     Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As String)
-        Dim cmd As New Data.SqlServerCe.SqlCeCommand
+        Dim cmd As Data.SqlServerCe.SqlCeCommand
         Dim StrSQL As String
         Dim ID As Integer
 
-        Kimmo.SQLCompact.RunQuery("delete from [RIC_Status] where SourceFile = ' & SourceFile & ';", True)
+        Kimmo.SQLCompact.RunQuery("delete from [RIC_Status] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
 
         Dim iRow As Integer
         Dim aColumn() As String
@@ -185,6 +185,7 @@ Public Class clsRICStatus
                     .ExecuteNonQuery()
                     Kimmo.SQLCompact.Connection.Close()
                 End With
+                cmd.Dispose()
             End If
         Next
     End Sub
@@ -205,16 +206,18 @@ Public Class clsRICStatus
         End If
 
         cmd = Kimmo.SQLCompact.OpenCommand(StrSQL)
-        With cmd
-            .Parameters.Clear()
-            .Parameters.AddWithValue("@ID", Val(ID))
-            .Parameters.AddWithValue("@Description", Description)
-            .Parameters.AddWithValue("@RAG", RAG)
-            .ExecuteNonQuery()
+        Try
+            With cmd
+                .Parameters.Clear()
+                .Parameters.AddWithValue("@ID", Val(ID))
+                .Parameters.AddWithValue("@Description", Description)
+                .Parameters.AddWithValue("@RAG", RAG)
+                .ExecuteNonQuery()
+            End With
+        Finally
             Kimmo.SQLCompact.Connection.Close()
-        End With
-
-        cmd.Dispose()
+            cmd.Dispose()
+        End Try
     End Sub
 
     Public Shared Sub ShowGrid(ByRef grdViews As FineUI.Grid, _
