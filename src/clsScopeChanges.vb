@@ -369,7 +369,7 @@ Public Class clsScopeChanges
         ' The old rows for this file are deleted before any new row is read. Inserts then run one
         ' at a time with no transaction, so a failure partway through keeps the rows already
         ' inserted, and the deleted rows stay deleted.
-        SQLCompact.RunQuery("delete from [Scope_Changes] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
+        SQLCompact.RunQuery("delete from [Scope_Changes] where SourceFile = '" & Replace(Trim(SourceFile).ToUpper, "'", "''") & "';", True)
 
         ' Lines are split on CR+LF only. Text with bare LF line endings arrives as a single row.
         Dim MyArr As String() = Split(FileData, vbNewLine)
@@ -414,9 +414,10 @@ Public Class clsScopeChanges
             ' gets 42 and the next gets 43.
             NewID = CInt(Val(SQLCompact.TableMaxValue("Scope_Changes", "ID", "") + 1))
 
-            sSQL = "INSERT INTO Scope_Changes (ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,ReportingDate,Title,Description,ReasonsForScope,RequestedByName,RequestedByID,DateRequested,CostImplications,TimeImplications,Implications,ApprovalStageName,ApprovalStageID,ApprovalDate,Implemented) VALUES (@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@ReportingDate,@Title,@Description,@ReasonsForScope,@RequestedByName,@RequestedByID,@DateRequested,@CostImplications,@TimeImplications,@Implications,@ApprovalStageName,@ApprovalStageID,@ApprovalDate,@Implemented)"
+            sSQL = "INSERT INTO Scope_Changes (ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,ReportingDate,Title,Description,ReasonsForScope,RequestedByName,RequestedByID,DateRequested,CostImplications,TimeImplications,Implications,ApprovalStageName,ApprovalStageID,ApprovalDate,Implemented,SourceFile) VALUES (@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@ReportingDate,@Title,@Description,@ReasonsForScope,@RequestedByName,@RequestedByID,@DateRequested,@CostImplications,@TimeImplications,@Implications,@ApprovalStageName,@ApprovalStageID,@ApprovalDate,@Implemented,@SourceFile)"
 
             cmd = SQLCompact.OpenCommand(sSQL)
+            Try
 
             With cmd
                 .Parameters.Clear()
@@ -456,11 +457,16 @@ Public Class clsScopeChanges
                     .Parameters.AddWithValue("@ApprovalDate", IIf(IsDate(ApprovalDate), CDate(ApprovalDate), DBNull.Value))
                 End If
                 .Parameters.AddWithValue("@Implemented", Implemented)
+                .Parameters.AddWithValue("@SourceFile", FileSource)
                 .ExecuteNonQuery()
                 ' The connection is closed after each row, so every row pays for its own command
                 ' and connection open.
                 SQLCompact.Connection.Close()
             End With
+            Finally
+                SQLCompact.Connection.Close()
+                cmd.Dispose()
+            End Try
         Next
 
     End Sub
@@ -504,6 +510,7 @@ Public Class clsScopeChanges
         End If
 
         cmd = SQLCompact.OpenCommand(Sql)
+        Try
 
         MyArr = Split(FieldsToUpdate, ",")
         I2 = UBound(MyArr)
@@ -526,10 +533,13 @@ Public Class clsScopeChanges
                 End If
             Next
             .ExecuteNonQuery()
+            IsNew = False
             SQLCompact.Connection.Close()
         End With
-
-        cmd.Dispose()
+        Finally
+            SQLCompact.Connection.Close()
+            cmd.Dispose()
+        End Try
     End Sub
     ''' <summary>
     ''' Fixed-column version of Save. It follows the same rule that ID -1 allocates a new ID. The
