@@ -108,6 +108,9 @@ Public Class clsUsers
 
         ReadByUserName(sUserName)
 
+        If Me.IsNew Then
+            lngErrors += 1
+        End If
         If Not Me.Password = sPassword Then
             lngErrors += 1
         End If
@@ -122,6 +125,9 @@ Public Class clsUsers
         Dim rsData As New DataSet
 
         rsData = RecordSeek("Users", "ID", sID, "*", "Long")
+        If rsData Is Nothing OrElse rsData.Tables.Count = 0 OrElse rsData.Tables(0).Rows.Count = 0 Then
+            Exit Sub
+        End If
 
         With rsData.Tables(0).Rows(0)
             Me.ID = Val(.Item("ID").ToString)
@@ -425,6 +431,7 @@ Public Class clsUsers
                     .ExecuteNonQuery()
                     Connection.Close()
                 End With
+                cmd.Dispose()
 
             End If
         Next
