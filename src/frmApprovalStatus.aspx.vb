@@ -205,7 +205,7 @@ Public Class frmApprovalStatus
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", MessageBoxIcon.Information, "")
             Return
         End If
-        clsFineUI.GotoPage("frmApprovalStatus.aspx?action=search&searchfor=" & strText, True)
+        clsFineUI.GotoPage("frmApprovalStatus.aspx?action=search&searchfor=" & System.Web.HttpUtility.UrlEncode(strText), True)
     End Sub
     Private Sub cmdCancelComment_Click(sender As Object, e As EventArgs) Handles cmdCancelComment.Click
         frmComment.Hidden = True
@@ -273,6 +273,10 @@ Public Class frmApprovalStatus
         Dim StrRecordName As String = clsDL.ReadSetting("RecordName")
         Dim StrComment As String = txtAddComment.Text
 
+        If Len(StrRecordID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", MessageBoxIcon.Information, "")
+            Return
+        End If
         clsComments.Comments(StrComment, "Approval_Status", CInt(StrRecordID), StrRecordName, 0, "")
         frmComment.Hidden = True
     End Sub
