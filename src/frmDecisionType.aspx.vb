@@ -234,7 +234,7 @@ Public Class frmDecisionType
             Exit Sub
         End If
 
-        clsFineUI.GotoPage("frmDecisionType.aspx?action=search&searchfor=" & StrSearchFor, True)
+        clsFineUI.GotoPage("frmDecisionType.aspx?action=search&searchfor=" & Server.UrlEncode(StrSearchFor), True)
     End Sub
 
 
@@ -316,7 +316,7 @@ Public Class frmDecisionType
 
         intRecords = alTimes.Count - 1
 
-        If intRecords > 0 Then
+        If intRecords < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Exit Sub
         End If
@@ -361,13 +361,18 @@ Public Class frmDecisionType
         StrID = clsDL.ListToString(alTimes, ";")
 
         clsDL.SaveSetting("RecordID", StrID)
-        clsDL.SaveSetting("RecordName", Me.txtBDescription.Text)
+        clsDL.SaveSetting("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(Me.grdViews, Me.grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
         Me.frmComment.Hidden = False
 
     End Sub
     Private Sub btComment1_Click(sender As Object, e As EventArgs) Handles btComment1.Click
 
         StrID = Me.txtBID.Text
+
+        If Len(StrID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.")
+            Exit Sub
+        End If
 
         clsDL.SaveSetting("RecordID", StrID)
         clsDL.SaveSetting("RecordName", Me.txtBDescription.Text)

@@ -129,6 +129,12 @@ Public Class Grid
     Public Property EnableRowNumber As Boolean
     Public Property DataKeyNames As String()
     Public Property SelectedRowIndexArray As Integer() = New Integer() {}
+    ' The first selected row, -1 when none is.
+    Public ReadOnly Property SelectedRowIndex As Integer
+        Get
+            Return If(SelectedRowIndexArray.Length > 0, SelectedRowIndexArray(0), -1)
+        End Get
+    End Property
 
     Public Event RowCommand As EventHandler(Of GridCommandEventArgs)
     Public Event RowDoubleClick As EventHandler(Of GridRowClickEventArgs)
