@@ -276,6 +276,10 @@ Partial Public Class frmDocumentStatus
         Dim strName As String
 
         strRecordID = clsDL.ReadSetting("RecordID")
+        If Len(strRecordID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.")
+            Exit Sub
+        End If
         strName = clsDL.ReadSetting("RecordName")
         clsComments.Comments(txtAddComment.Text, "Document_Status", CInt(strRecordID), strName)
         frmComment.Hidden = True
