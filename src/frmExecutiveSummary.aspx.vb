@@ -222,6 +222,10 @@ Public Class frmExecutiveSummary
         Dim sID, sName As String
         sID = clsDL.ReadSetting("RecordID")
         sName = clsDL.ReadSetting("RecordName")
+        If Len(sID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", FineUI.MessageBoxIcon.Information, "")
+            Exit Sub
+        End If
         clsComments.Comments(txtAddComment.Text, "Workstream", CInt(sID), sName, 0, "")
         frmComment.Hidden = True
     End Sub
