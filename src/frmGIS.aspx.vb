@@ -229,7 +229,7 @@ Public Class frmGIS
     Private Sub InitialMapSetup(ByRef kMap As Global.Artem.Google.UI.GoogleMap, ByVal clsGISP As clsGISProjects)
         kMap.DisableClear = IIf(clsGISP.DisableClear = "Y", True, False)
         kMap.DisableDefaultUI = IIf(clsGISP.DisableDefaultUI = "Y", True, False)
-        kMap.DisableDoubleClickZoom = IIf(clsGISP.DisableDoubleClickZoom = "Y", False, True)
+        kMap.DisableDoubleClickZoom = IIf(clsGISP.DisableDoubleClickZoom = "Y", True, False)
         kMap.DisableKeyboardShortcuts = IIf(clsGISP.DisableKeyboardShortCuts = "Y", True, False)
         kMap.Draggable = IIf(clsGISP.Draggable = "Y", True, False)
         kMap.EnableMapTypeControl = IIf(clsGISP.EnableMapTypeControl = "Y", True, False)
