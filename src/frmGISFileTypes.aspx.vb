@@ -202,7 +202,7 @@ Partial Public Class frmGISFileTypes
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", FineUI.MessageBoxIcon.Error)
             Return
         End If
-        clsFineUI.GotoPage("frmGISFileTypes.aspx?action=search&searchfor=" & str, True)
+        clsFineUI.GotoPage("frmGISFileTypes.aspx?action=search&searchfor=" & System.Web.HttpUtility.UrlEncode(str), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As EventArgs) Handles cmdCancelComment.Click
@@ -303,6 +303,10 @@ Partial Public Class frmGISFileTypes
 
         StrID = clsDL.GetParameter("RecordID")
         strName = clsDL.GetParameter("RecordName")
+        If Len(StrID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", FineUI.MessageBoxIcon.Error)
+            Return
+        End If
         clsComments.Comments(txtAddComment.Text, "GIS_FileTypes", CInt(StrID), strName)
 
         frmComment.Hidden = True
