@@ -201,7 +201,7 @@ Public Class frmGISItems
             MyMsgBox("Search Error", "Please enter a search string first!")
             Exit Sub
         End If
-        GotoPage("frmGISItems.aspx?action=search&searchfor=" & StrSearchFor, True)
+        GotoPage("frmGISItems.aspx?action=search&searchfor=" & Server.UrlEncode(StrSearchFor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCancelComment.Click
@@ -284,6 +284,10 @@ Public Class frmGISItems
         Dim StrName As String
         StrID = clsDL.GetParameter("RecordID")
         StrName = clsDL.GetParameter("RecordName")
+        If (Len(StrID) = 0) Then
+            MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.")
+            Exit Sub
+        End If
         ' CInt throws if RecordID is empty or not numeric. RecordID was stored by the request that
         ' opened the comment window, not by this one.
         clsComments.Comments(txtAddComment.Text, "GIS_Items", CInt(StrID), StrName, 0, "")
