@@ -172,7 +172,7 @@ Public Class frmGISLayers
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", CType(0, MessageBoxIcon), "")
             Exit Sub
         End If
-        clsFineUI.GotoPage("frmGISLayers.aspx?action=search&searchfor=" & StrSearch, True)
+        clsFineUI.GotoPage("frmGISLayers.aspx?action=search&searchfor=" & Server.UrlEncode(StrSearch), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As EventArgs) Handles cmdCancelComment.Click
@@ -230,7 +230,7 @@ Public Class frmGISLayers
         Dim SelectedList As New List(Of String)
         SelectedList = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         SelectedCount = SelectedList.Count - 1
-        If SelectedCount > 0 Then
+        If SelectedCount < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", CType(0, MessageBoxIcon), "")
             Exit Sub
         End If
@@ -245,6 +245,10 @@ Public Class frmGISLayers
     Private Sub cmdApplyComment_Click(sender As Object, e As EventArgs) Handles cmdApplyComment.Click
         Dim RecID As String = clsDL.GetParameter("RecordID")
         Dim RecName As String = clsDL.GetParameter("RecordName")
+        If Len(RecID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", CType(0, MessageBoxIcon), "")
+            Exit Sub
+        End If
         clsComments.Comments(txtAddComment.Text, "GIS_Layers", CInt(RecID), RecName, 0, "")
         frmComment.Hidden = True
     End Sub
@@ -259,8 +263,9 @@ Public Class frmGISLayers
             Exit Sub
         End If
         StrID = clsDL.ListToString(SelectedList, ";")
+        Dim StrRowData As String = clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True)
         clsDL.SetParameter("RecordID", StrID)
-        clsDL.SetParameter("RecordName", txtBDescription.Text)
+        clsDL.SetParameter("RecordName", clsDL.MvField(StrRowData, 2, clsDL.VM))
         frmComment.Hidden = False
     End Sub
 
