@@ -189,7 +189,7 @@ Partial Public Class frmGISPushpins
         If Len(StrSearchFor) = 0 Then
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!")
         Else
-            clsFineUI.GotoPage("frmGISPushpins.aspx?action=search&searchfor=" & StrSearchFor, True)
+            clsFineUI.GotoPage("frmGISPushpins.aspx?action=search&searchfor=" & Server.UrlEncode(StrSearchFor), True)
         End If
     End Sub
 
@@ -256,7 +256,7 @@ Partial Public Class frmGISPushpins
         SelectedRow = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         intSelections = SelectedRow.Count - 1
 
-        If intSelections > 0 Then
+        If intSelections < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Exit Sub
         End If
@@ -411,8 +411,8 @@ Partial Public Class frmGISPushpins
             Me.txtBpText.Text = .pText.ToString
             Me.txtBLayerID.Text = .LayerID.ToString
             Me.cboLayerName.SelectedValue = .LayerName.ToString
-            Me.txtBLat.Text = clsDL.MakeMoney(.Lat.ToString)
-            Me.txtBLng.Text = clsDL.MakeMoney(.Lng.ToString)
+            Me.txtBLat.Text = .Lat.ToString
+            Me.txtBLng.Text = .Lng.ToString
             Me.txtBpWidth.Text = .pWidth.ToString
             Me.txtBpHeight.Text = .pHeight.ToString
             Me.chkDraggable.Checked = IIf(.Draggable = "Y", True, False)
@@ -462,7 +462,7 @@ Partial Public Class frmGISPushpins
             .TypeName = clsDL.ProperCase(Me.txtBTypeName.Text)
             .Title = clsDL.ProperCase(Me.txtBTitle.Text)
             .LinkText = clsDL.ProperCase(Me.txtBLinkText.Text)
-            .LinkURL = clsDL.ProperCase(Me.txtBLinkURL.Text)
+            .LinkURL = Me.txtBLinkURL.Text
             .ShowInfoBoxOnCLick = IIf(Me.chkShowInfoBoxOnCLick.Checked, "Y", "N")
             .ShowOnTree = IIf(Me.chkShowOnTree.Checked, "Y", "N")
             .IconName = Me.cboIconName.SelectedValue
