@@ -161,16 +161,16 @@ Public Class frmOfficeViewer
             .AddColumn("ID", "", "{0}", FineUI.TextAlign.Left)
             .TableName = "Projects"
             .AddImageText("CategoryImage", "ProjectName", "Project Name", "{0}", FineUI.TextAlign.Left)
-            .AddColumn("PlannedStart", "Planned Start", "dd/MM/yyyy", FineUI.TextAlign.Left)
-            .AddColumn("PlannedEnd", "Planned End", "dd/MM/yyyy", FineUI.TextAlign.Left)
-            .AddColumn("DaysAvailable", "Days Available", "#,##0", FineUI.TextAlign.Right)
-            .AddColumn("BehindAhead", "Behind Ahead", "#,##0", FineUI.TextAlign.Right)
-            .AddColumn("Budget", "Budget", "#,##0.00", FineUI.TextAlign.Right)
-            .AddColumn("Expenditure", "Expenditure", "#,##0.00", FineUI.TextAlign.Right)
-            .AddTextImage("BudgetImage", "PercentageExpenditure", "% Expenditure", "#,##0", FineUI.TextAlign.Right)
-            .AddColumn("ExpectedProgress", "% Expected", "#,##0", FineUI.TextAlign.Right)
-            .AddTextImage("PercentageImage", "PercentageProgress", "% Progress", "#,##0", FineUI.TextAlign.Right)
-            .AddColumn("PlannedProgress", "% Planned", "#,##0", FineUI.TextAlign.Right)
+            .AddColumn("PlannedStart", "Planned Start", "{0:dd/MM/yyyy}", FineUI.TextAlign.Left)
+            .AddColumn("PlannedEnd", "Planned End", "{0:dd/MM/yyyy}", FineUI.TextAlign.Left)
+            .AddColumn("DaysAvailable", "Days Available", "{0:#,##0}", FineUI.TextAlign.Right)
+            .AddColumn("BehindAhead", "Behind Ahead", "{0:#,##0}", FineUI.TextAlign.Right)
+            .AddColumn("Budget", "Budget", "{0:#,##0.00}", FineUI.TextAlign.Right)
+            .AddColumn("Expenditure", "Expenditure", "{0:#,##0.00}", FineUI.TextAlign.Right)
+            .AddTextImage("BudgetImage", "PercentageExpenditure", "% Expenditure", "{0:#,##0}", FineUI.TextAlign.Right)
+            .AddColumn("ExpectedProgress", "% Expected", "{0:#,##0}", FineUI.TextAlign.Right)
+            .AddTextImage("PercentageImage", "PercentageProgress", "% Progress", "{0:#,##0}", FineUI.TextAlign.Right)
+            .AddColumn("PlannedProgress", "% Planned", "{0:#,##0}", FineUI.TextAlign.Right)
             ' Single quotes are doubled inside the literal. For example, A'B becomes portfolioname
             ' = 'A''B'.
             .Filter = "portfolioname = '" & Replace(strPortfolio, "'", "''") & "'"
