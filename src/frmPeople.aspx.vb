@@ -235,7 +235,7 @@ Public Class frmPeople
             Exit Sub
         End If
 
-        clsFineUI.GotoPage("frmPeople.aspx?action=search&searchfor=" & strSearchFor, True)
+        clsFineUI.GotoPage("frmPeople.aspx?action=search&searchfor=" & Server.UrlEncode(strSearchFor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCancelComment.Click
@@ -317,6 +317,10 @@ Public Class frmPeople
 
         RecordID = clsDL.ReadSetting("RecordID")
         RecordName = clsDL.ReadSetting("RecordName")
+        If Len(RecordID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", CType(0, MessageBoxIcon), "")
+            Exit Sub
+        End If
 
         clsComments.Comments(txtAddComment.Text, "People", CInt(RecordID), RecordName, 0, "")
 
