@@ -257,6 +257,10 @@ Partial Public Class frmPortfolio
     End Sub
     Private Sub btComment1_Click(sender As Object, e As EventArgs) Handles btComment1.Click
         Me.StrID = Me.txtBID.Text
+        If Len(StrID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.")
+            Return
+        End If
         clsDL.SaveSetting("RecordID", StrID)
         clsDL.SaveSetting("RecordName", Me.txtBDescription.Text)
         Me.frmComment.Hidden = False
