@@ -265,9 +265,9 @@ Partial Public Class frmProgressReport
         JobsData.Save()
         clsDL.SetParameter("id", JobsData.ID)
         JobsRefresh()
-        ' The form is loaded from the stored "id" setting, not from the "id" parameter set two
+        ' The form is loaded from the new copy's ID, the same value as the "id" parameter set two
         ' lines up.
-        JobsRead(clsDL.ReadSetting("id"))
+        JobsRead(JobsData.ID.ToString)
 
 
     End Sub
