@@ -111,8 +111,8 @@ Partial Public Class frmProgressReport
             strRowDateRecommended = rowID("daterecommended").ToString
 
             strRowRD = Format(CDate(strRowRD), "dd-MMM-yyyy")
-            ' A null recommended date also reaches CDate as an empty string and throws here.
-            strRowDateRecommended = Format(CDate(strRowDateRecommended), "dd-MMM-yyyy")
+            ' A null recommended date reads back as an empty string and is left empty in the text.
+            If Len(strRowDateRecommended) > 0 Then strRowDateRecommended = Format(CDate(strRowDateRecommended), "dd-MMM-yyyy")
 
             nodeRP = Kimmo.clsFineUI.TreeView.NodeFind(treeRecommendations, "rp-" & strRowRD)
 
