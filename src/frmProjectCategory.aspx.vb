@@ -196,7 +196,7 @@ Public Partial Class frmProjectCategory
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", MessageBoxIcon.Information, "")
             Return
         End If
-        clsFineUI.GotoPage("frmProjectCategory.aspx?action=search&searchfor=" & StrSearchFor, True)
+        clsFineUI.GotoPage("frmProjectCategory.aspx?action=search&searchfor=" & System.Web.HttpUtility.UrlEncode(StrSearchFor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As EventArgs) Handles cmdCancelComment.Click
@@ -275,6 +275,10 @@ Public Partial Class frmProjectCategory
         '
         RecordID = clsDL.ReadSetting("RecordID")
         RecordName = clsDL.ReadSetting("RecordName")
+        If Len(RecordID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", MessageBoxIcon.Information, "")
+            Return
+        End If
         clsComments.Comments(txtAddComment.Text, "Project_Category", CInt(RecordID), RecordName, 0, "")
         frmComment.Hidden = True
     End Sub
@@ -290,7 +294,8 @@ Public Partial Class frmProjectCategory
         End If
         StrID = clsDL.ListToString(lstNames, ";")
         clsDL.SaveSetting("RecordID", StrID)
-        clsDL.SaveSetting("RecordName", txtBDescription.Text)
+        Dim strRow As String = clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True)
+        clsDL.SaveSetting("RecordName", clsDL.MvField(strRow, 2, clsDL.VM))
         frmComment.Hidden = False
     End Sub
 
@@ -381,6 +386,8 @@ Public Partial Class frmProjectCategory
         fileUTemplateFile.Text = ""
         txtBAliasName.Text = ""
         fileUTemplateFile.Text = ""
+        txtColorIndex.Text = ""
+        cboAliasColor.SelectedValue = ""
     End Sub
     '
     '--- ADD OR UPDATE
