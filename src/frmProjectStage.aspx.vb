@@ -196,7 +196,7 @@ Partial Public Class frmProjectStage
         If Len(tmp) = 0 Then
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!")
         Else
-            clsFineUI.GotoPage("frmProjectStage.aspx?action=search&searchfor=" & tmp)
+            clsFineUI.GotoPage("frmProjectStage.aspx?action=search&searchfor=" & HttpUtility.UrlEncode(tmp))
         End If
 
     End Sub
@@ -260,7 +260,7 @@ Partial Public Class frmProjectStage
 
         mysl = clsFineUI.Grid.SelectedRowID(grdViews)
         i = mysl.Count - 1
-        If i > 0 Then
+        If i < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Exit Sub
         End If
@@ -300,6 +300,10 @@ Partial Public Class frmProjectStage
 
     Private Sub btComment1_Click(sender As Object, e As System.EventArgs) Handles btComment1.Click
         StrID = txtBID.Text
+        If Len(StrID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.")
+            Exit Sub
+        End If
 
         clsDL.SaveSetting("RecordID", StrID)
         clsDL.SaveSetting("RecordName", txtBDescription.Text)
