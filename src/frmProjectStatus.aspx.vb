@@ -195,7 +195,7 @@ Public Class frmProjectStatus
             MyMsgBox("Search Error", "Please enter a search string first!")
             Exit Sub
         End If
-        GotoPage("frmProjectStatus.aspx?action=search&searchfor=" & strText, True)
+        GotoPage("frmProjectStatus.aspx?action=search&searchfor=" & Server.UrlEncode(strText), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCancelComment.Click
@@ -273,6 +273,10 @@ Public Class frmProjectStatus
         Dim StrName As String
         StrID = clsDL.ReadSetting("RecordID")
         StrName = clsDL.ReadSetting("RecordName")
+        If Len(StrID) = 0 Then
+            MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.")
+            Exit Sub
+        End If
         Call clsComments.Comments(txtAddComment.Text, "Project_Status", CInt(StrID), StrName)
         frmComment.Hidden = True
     End Sub
