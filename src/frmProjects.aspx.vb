@@ -234,7 +234,7 @@ Partial Public Class frmProjects
             Exit Sub
         End If
 
-        clsFineUI.GotoPage("frmProjects.aspx?action=search&searchfor=" & Searchfor, True)
+        clsFineUI.GotoPage("frmProjects.aspx?action=search&searchfor=" & System.Web.HttpUtility.UrlEncode(Searchfor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCancelComment.Click
@@ -300,7 +300,7 @@ Partial Public Class frmProjects
 
         arID = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         i = arID.Count - 1
-        If i > 0 Then
+        If i < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", CType(0, MessageBoxIcon), "")
             Exit Sub
         End If
@@ -321,6 +321,11 @@ Partial Public Class frmProjects
 
         strRecordID = clsDL.ReadSetting("RecordID")
         strRecordName = clsDL.ReadSetting("RecordName")
+
+        If Len(strRecordID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", CType(0, MessageBoxIcon), "")
+            Exit Sub
+        End If
 
         clsComments.Comments(txtAddComment.Text, "Projects", CInt(strRecordID), strRecordName, 0, "")
 
@@ -498,6 +503,7 @@ Partial Public Class frmProjects
 
         txtBWbs.Text = ""
         txtBPredecessor.Text = ""
+        txtBSuccessor.Text = ""
 
         dpkPlannedStart.SelectedDate = Today.Date
         dpkPlannedEnd.SelectedDate = Today.Date
@@ -510,6 +516,11 @@ Partial Public Class frmProjects
         txtBPercentageProgress.Text = ""
         txtBPlannedProgress.Text = ""
         txtBCategoryID.Text = ""
+        txtBPercentageExpenditure.Text = ""
+        chkIsActive.Checked = False
+        chkIsCriticalPath.Checked = False
+        chkIsMilestone.Checked = False
+        chkAffectProgress.Checked = False
     End Sub
 
     Private Sub Read(ByVal strID As String)
@@ -701,6 +712,8 @@ Partial Public Class frmProjects
         Dim count, pos As Integer
         Dim strProject As String
         Dim arProjects As List(Of String)
+
+        If Len(clsDL.ReadSetting("Projects")) = 0 Then Exit Sub
 
         Save(False)
 
