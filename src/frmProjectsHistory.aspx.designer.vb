@@ -1316,7 +1316,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btSave As Global.FineUI.Button
+    Protected WithEvents btSave As Global.FineUI.Button
 
     '''<summary>
     '''btEdit control.
@@ -1325,7 +1325,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btEdit As Global.FineUI.Button
+    Protected WithEvents btEdit As Global.FineUI.Button
 
     '''<summary>
     '''btPrint control.
@@ -1334,7 +1334,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btPrint As Global.FineUI.SplitButton
+    Protected WithEvents btPrint As Global.FineUI.SplitButton
 
     '''<summary>
     '''btLike control.
@@ -1343,7 +1343,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btLike As Global.FineUI.Button
+    Protected WithEvents btLike As Global.FineUI.Button
 
     '''<summary>
     '''btComment control.
@@ -1352,7 +1352,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btComment As Global.FineUI.Button
+    Protected WithEvents btComment As Global.FineUI.Button
 
     '''<summary>
     '''cmdApplyComment control.
@@ -1361,7 +1361,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents cmdApplyComment As Global.FineUI.Button
+    Protected WithEvents cmdApplyComment As Global.FineUI.Button
 
     '''<summary>
     '''cmdCancelComment control.
@@ -1370,7 +1370,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents cmdCancelComment As Global.FineUI.Button
+    Protected WithEvents cmdCancelComment As Global.FineUI.Button
 
     '''<summary>
     '''btBudget control.
@@ -1379,7 +1379,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btBudget As Global.FineUI.Button
+    Protected WithEvents btBudget As Global.FineUI.Button
 
     '''<summary>
     '''btSaveEasyCapture control.
@@ -1388,7 +1388,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btSaveEasyCapture As Global.FineUI.Button
+    Protected WithEvents btSaveEasyCapture As Global.FineUI.Button
 
     '''<summary>
     '''btEasyCapture control.
@@ -1397,7 +1397,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btEasyCapture As Global.FineUI.Button
+    Protected WithEvents btEasyCapture As Global.FineUI.Button
 
     '''<summary>
     '''btCancelEasyCapture control.
@@ -1406,7 +1406,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btCancelEasyCapture As Global.FineUI.Button
+    Protected WithEvents btCancelEasyCapture As Global.FineUI.Button
 
     '''<summary>
     '''btExcel control.
@@ -1415,7 +1415,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btExcel As Global.FineUI.Button
+    Protected WithEvents btExcel As Global.FineUI.Button
 
     '''<summary>
     '''btExpenditure control.
@@ -1424,7 +1424,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btExpenditure As Global.FineUI.Button
+    Protected WithEvents btExpenditure As Global.FineUI.Button
 
     '''<summary>
     '''btRestore control.
@@ -1433,7 +1433,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btRestore As Global.FineUI.Button
+    Protected WithEvents btRestore As Global.FineUI.Button
 
     '''<summary>
     '''cmdApplyUpload control.
@@ -1442,7 +1442,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents cmdApplyUpload As Global.FineUI.Button
+    Protected WithEvents cmdApplyUpload As Global.FineUI.Button
 
     '''<summary>
     '''cmdCancelUpload control.
@@ -1451,7 +1451,7 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents cmdCancelUpload As Global.FineUI.Button
+    Protected WithEvents cmdCancelUpload As Global.FineUI.Button
 
     '''<summary>
     '''btUpload control.
@@ -1460,5 +1460,5 @@ Partial Public Class frmProjectsHistory
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Private WithEvents btUpload As Global.FineUI.Button
+    Protected WithEvents btUpload As Global.FineUI.Button
 End Class
