@@ -182,7 +182,7 @@ Partial Public Class frmRICCategory
             Exit Sub
         End If
 
-        clsFineUI.GotoPage("frmRICCategory.aspx?action=search&searchfor=" & strFilter, True)
+        clsFineUI.GotoPage("frmRICCategory.aspx?action=search&searchfor=" & Server.UrlEncode(strFilter), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As System.EventArgs) Handles cmdCancelComment.Click
@@ -246,7 +246,7 @@ Partial Public Class frmRICCategory
         List = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         NoRecs = List.Count - 1
 
-        If NoRecs > 0 Then
+        If NoRecs < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
@@ -265,6 +265,12 @@ Partial Public Class frmRICCategory
 
         StrID = clsDL.ReadSetting("RecordID")
         strRecordName = clsDL.ReadSetting("RecordName")
+
+        If Len(StrID) = 0 Then
+            frmComment.Hidden = True
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", MessageBoxIcon.Information, "")
+            Exit Sub
+        End If
 
         clsComments.Comments(txtAddComment.Text, "RIC_Category", CInt(StrID), strRecordName, 0, "")
         frmComment.Hidden = True
