@@ -220,7 +220,7 @@ Partial Public Class frmRICImpact
             Exit Sub
         End If
 
-        clsFineUI.GotoPage("frmRICImpact.aspx?action=search&searchfor=" & s, True)
+        clsFineUI.GotoPage("frmRICImpact.aspx?action=search&searchfor=" & System.Web.HttpUtility.UrlEncode(s), True)
 
     End Sub
 
@@ -280,7 +280,7 @@ Partial Public Class frmRICImpact
         Dim LstRecID As New List(Of String)
         LstRecID = clsFineUI.Grid.SelectedRowID(Me.grdViews, ";")
         Dim iCount As Integer = (LstRecID.Count - 1)
-        If iCount > 0 Then
+        If iCount < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
@@ -312,12 +312,17 @@ Partial Public Class frmRICImpact
         End If
         StrID = clsDL.ListToString(LstStrID, ";")
         clsDL.SaveSetting("RecordID", StrID)
-        clsDL.SaveSetting("RecordName", Me.txtBDescription.Text)
+        Dim RowData As String = clsFineUI.Grid.GetRow(Me.grdViews, Me.grdViews.SelectedRowIndex, clsDL.VM, True)
+        clsDL.SaveSetting("RecordName", clsDL.MvField(RowData, 2, clsDL.VM))
         Me.frmComment.Hidden = False
     End Sub
 
     Private Sub btComment1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btComment1.Click
         StrID = Me.txtBID.Text
+        If Len(StrID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", MessageBoxIcon.Information, "")
+            Exit Sub
+        End If
         clsDL.SaveSetting("RecordID", StrID)
         clsDL.SaveSetting("RecordName", Me.txtBDescription.Text)
         Me.frmComment.Hidden = False
