@@ -196,7 +196,7 @@ Public Class frmRICPriority
             Exit Sub
         End If
 
-        clsFineUI.GotoPage("frmRICPriority.aspx?action=search&searchfor=" + StrSearchFor, True)
+        clsFineUI.GotoPage("frmRICPriority.aspx?action=search&searchfor=" + System.Web.HttpUtility.UrlEncode(StrSearchFor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As System.EventArgs) Handles cmdCancelComment.Click
@@ -279,6 +279,11 @@ Public Class frmRICPriority
 
         StrID = clsDL.ReadSetting("RecordID")
         StrName = clsDL.ReadSetting("RecordName")
+
+        If Len(StrID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", MessageBoxIcon.Error, "")
+            Exit Sub
+        End If
 
         clsComments.Comments(Me.txtAddComment.Text, "RIC_Priority", CInt(StrID), StrName, 0, "")
 
