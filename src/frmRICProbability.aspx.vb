@@ -184,7 +184,7 @@ Public Class frmRICProbability
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", MessageBoxIcon.Information, "")
             Return
         End If
-        clsFineUI.GotoPage("frmRICProbability.aspx?action=search&searchfor=" & SearchFor, True)
+        clsFineUI.GotoPage("frmRICProbability.aspx?action=search&searchfor=" & Server.UrlEncode(SearchFor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As EventArgs) Handles cmdCancelComment.Click
