@@ -227,7 +227,7 @@ Public Class frmRICStatus
             Exit Sub
         End If
 
-        clsFineUI.GotoPage("frmRICStatus.aspx?action=search&searchfor=" & StrSearchFor, True)
+        clsFineUI.GotoPage("frmRICStatus.aspx?action=search&searchfor=" & System.Web.HttpUtility.UrlEncode(StrSearchFor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As System.EventArgs) Handles cmdCancelComment.Click
@@ -325,6 +325,10 @@ Public Class frmRICStatus
 
         strRecordID = clsDL.ReadSetting("RecordID")
         strRecordName = clsDL.ReadSetting("RecordName")
+        If Len(strRecordID) = 0 Then
+            frmComment.Hidden = True
+            Exit Sub
+        End If
         clsComments.Comments(txtAddComment.Text, "RIC_Status", CInt(strRecordID), strRecordName)
 
         frmComment.Hidden = True
