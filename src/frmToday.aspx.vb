@@ -42,9 +42,11 @@ Partial Public Class frmToday
             Next
             ' Rows are ordered by description, so this stores the alphabetically first portfolio
             ' as the Portfolio parameter.
-            dr = dt.Rows(0)
-            Kimmo.SQLCompact.SetParameter("Portfolio", dr("Description").ToString)
-            MyPortfolio = dr("Description").ToString
+            If dt.Rows.Count > 0 Then
+                dr = dt.Rows(0)
+                MyPortfolio = dr("Description").ToString
+                Kimmo.SQLCompact.SetParameter("Portfolio", MyPortfolio)
+            End If
         Else
             clsProjects.TreeLoad(MyPortfolio, treeProjects, True, True, "", False, False)
         End If
