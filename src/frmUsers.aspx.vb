@@ -167,7 +167,7 @@ Partial Class frmUsers
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", MessageBoxIcon.Information, "")
             Exit Sub
         End If
-        clsFineUI.GotoPage("frmUsers.aspx?action=search" & "&searchfor=" & strValue, True)
+        clsFineUI.GotoPage("frmUsers.aspx?action=search" & "&searchfor=" & Server.UrlEncode(strValue), True)
     End Sub
 
     Private Sub btDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btDelete.Click
