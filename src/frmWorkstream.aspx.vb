@@ -289,6 +289,10 @@ Partial Class frmWorkstream
     Private Sub cmdApplyComment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdApplyComment.Click
         Dim ID As String = clsDL.ReadSetting("RecordID")
         Dim Description As String = clsDL.ReadSetting("RecordName")
+        If Len(ID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.")
+            Return
+        End If
         clsComments.Comments(txtAddComment.Text, "Workstream", CInt(ID), Description, 0, "")
         frmComment.Hidden = True
     End Sub
