@@ -258,7 +258,7 @@ Partial Public Class frmDocumentStatus
         StrList = clsFineUI.Grid.SelectedRowID(grdViews, ";")
 
         IntCnt = StrList.Count - 1
-        If IntCnt > 0 Then
+        If IntCnt < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Exit Sub
         End If

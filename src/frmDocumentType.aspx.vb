@@ -257,7 +257,7 @@ Public Class frmDocumentType
         A = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         RowCount = A.Count - 1
 
-        If RowCount > 0 Then
+        If RowCount < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", FineUI.MessageBoxIcon.Information, "")
             Exit Sub
         End If

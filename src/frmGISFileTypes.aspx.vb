@@ -279,7 +279,7 @@ Partial Public Class frmGISFileTypes
 
         Lst = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         C = Lst.Count - 1
-        If C > 0 Then
+        If C < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", FineUI.MessageBoxIcon.Error)
             Return
         End If

@@ -298,9 +298,8 @@ Public Class frmGISIcons
         Dim MyList As New List(Of String)
         MyList = Grid.SelectedRowID(grdViews)
         intN = MyList.Count - 1
-        ' Rejects two or more selected rows. With one or none, the joined ID list is passed on as
-        ' it is.
-        If intN > 0 Then
+        ' Rejects an empty selection. One or more selected rows are passed on as the joined ID list.
+        If intN < 0 Then
             MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Exit Sub
         End If

@@ -266,8 +266,8 @@ Public Class frmGISItems
         sIDs = New List(Of String)
         sIDs = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         selCnt = sIDs.Count - 1
-        ' Only more than one selected row is rejected here.
-        If (selCnt > 0) Then
+        ' Only an empty selection is rejected here.
+        If (selCnt < 0) Then
             MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Exit Sub
         End If

@@ -279,7 +279,7 @@ Public Class frmGISProjects
         sl = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         iCount = sl.Count - 1
 
-        If iCount > 0 Then
+        If iCount < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Exit Sub
         End If

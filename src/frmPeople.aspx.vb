@@ -298,7 +298,7 @@ Public Class frmPeople
 
         LIST = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         ITEMS = LIST.Count - 1
-        If ITEMS > 0 Then
+        If ITEMS < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", CType(0, MessageBoxIcon), "")
             Exit Sub
         End If

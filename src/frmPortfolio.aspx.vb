@@ -224,7 +224,7 @@ Partial Public Class frmPortfolio
         Dim count As Integer
         SelectedIDs = clsFineUI.Grid.SelectedRowID(Me.grdViews, ";")
         count = SelectedIDs.Count - 1
-        If count > 0 Then
+        If count < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Return
         End If

@@ -248,7 +248,7 @@ Public Class frmRICProbability
 
         list = (clsFineUI.Grid.SelectedRowID(grdViews, ";"))
         InxLast = list.Count - 1
-        If InxLast > 0 Then
+        If InxLast < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", MessageBoxIcon.Information, "")
             Return
         End If

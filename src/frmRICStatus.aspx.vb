@@ -303,7 +303,7 @@ Public Class frmRICStatus
 
         arrID = clsFineUI.Grid.SelectedRowID(grdViews)
         lngCount = arrID.Count - 1
-        If lngCount > 0 Then
+        If lngCount < 0 Then
             clsFineUI.MyMsgBox("Record Error", _
                                "You have to select at least 1 record to comment on first. Please select a record.", _
                                MessageBoxIcon.Information)

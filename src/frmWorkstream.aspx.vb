@@ -273,7 +273,7 @@ Partial Class frmWorkstream
         l = clsFineUI.Grid.SelectedRowID(grdViews, ";")
 
         row = l.Count - 1
-        If row > 0 Then
+        If row < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Return
         Else
