@@ -190,7 +190,7 @@ Public Class frmExecutiveSummary
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", FineUI.MessageBoxIcon.Information, "")
             Exit Sub
         End If
-        clsFineUI.GotoPage("frmExecutiveSummary.aspx?action=search&searchfor=" & StrSearchFor, True)
+        clsFineUI.GotoPage("frmExecutiveSummary.aspx?action=search&searchfor=" & Server.UrlEncode(StrSearchFor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As EventArgs) Handles cmdCancelComment.Click

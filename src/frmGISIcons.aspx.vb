@@ -225,7 +225,7 @@ Public Class frmGISIcons
             MyMsgBox("Search Error", "Please enter a search string first!")
             Exit Sub
         End If
-        GotoPage("frmGISIcons.aspx?action=search&searchfor=" & StrSearch, True)
+        GotoPage("frmGISIcons.aspx?action=search&searchfor=" & Server.UrlEncode(StrSearch), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancelComment.Click

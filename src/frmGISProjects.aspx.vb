@@ -211,7 +211,7 @@ Public Class frmGISProjects
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", FineUI.MessageBoxIcon.Information, "")
             Exit Sub
         End If
-        clsFineUI.GotoPage("frmGISProjects.aspx?action=search&searchfor=" & X, True)
+        clsFineUI.GotoPage("frmGISProjects.aspx?action=search&searchfor=" & Server.UrlEncode(X), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As EventArgs) Handles cmdCancelComment.Click

@@ -205,7 +205,7 @@ Partial Class frmWorkstream
             Return
         End If
 
-        clsFineUI.GotoPage("frmWorkstream.aspx?action=search&searchfor=" & StrSearchFor, True)
+        clsFineUI.GotoPage("frmWorkstream.aspx?action=search&searchfor=" & Server.UrlEncode(StrSearchFor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancelComment.Click
