@@ -283,7 +283,7 @@ Partial Public Class frmProgressReport
         RiskData.Save()
         clsDL.SetParameter("id", RiskData.ID)
         RisksRefresh()
-        RiskRead(clsDL.ReadSetting("id"))
+        RiskRead(RiskData.ID.ToString)
     End Sub
     Private Sub ObjectiveClone(Optional StrID As String = "")
         clsDL.SaveSetting("action", "clone")
@@ -297,7 +297,7 @@ Partial Public Class frmProgressReport
         ObjectivesData.Save()
         clsDL.SetParameter("id", ObjectivesData.ID)
         ObjectiveRefresh()
-        ObjectiveRead(clsDL.ReadSetting("id"))
+        ObjectiveRead(ObjectivesData.ID.ToString)
 
     End Sub
     Private Sub MeetingClone(Optional StrID As String = "")
@@ -312,7 +312,7 @@ Partial Public Class frmProgressReport
         MeetingsData.Save()
         clsDL.SetParameter("id", MeetingsData.ID)
         MeetingsRefresh()
-        MeetingRead(clsDL.ReadSetting("id"))
+        MeetingRead(MeetingsData.ID.ToString)
     End Sub
     Private Sub SiteVisitClone(Optional StrID As String = "")
         clsDL.SaveSetting("action", "clone")
@@ -326,7 +326,7 @@ Partial Public Class frmProgressReport
         VisitsData.Save()
         clsDL.SetParameter("id", VisitsData.ID)
         SiteVisitRefresh()
-        SiteVisitRead(clsDL.ReadSetting("id"))
+        SiteVisitRead(VisitsData.ID.ToString)
     End Sub
     Private Sub ScopeClone(Optional StrID As String = "")
         clsDL.SaveSetting("action", "clone")
@@ -340,7 +340,7 @@ Partial Public Class frmProgressReport
         ScopesData.Save()
         clsDL.SetParameter("id", ScopesData.ID)
         ScopeRefresh()
-        ScopeRead(clsDL.ReadSetting("id"))
+        ScopeRead(ScopesData.ID.ToString)
     End Sub
     Private Sub PhotoClone(Optional StrID As String = "")
         clsDL.SaveSetting("action", "clone")
@@ -354,7 +354,7 @@ Partial Public Class frmProgressReport
         PhotoData.Save()
         clsDL.SetParameter("id", PhotoData.ID)
         PhotoRefresh()
-        PhotoRead(clsDL.ReadSetting("id"))
+        PhotoRead(PhotoData.ID.ToString)
     End Sub
     Private Sub ChallengesClone(Optional StrID As String = "")
         clsDL.SaveSetting("action", "clone")
@@ -368,7 +368,7 @@ Partial Public Class frmProgressReport
         ChallengesData.Save()
         clsDL.SetParameter("id", ChallengesData.ID)
         ChallengesRefresh()
-        ChallengesRead(clsDL.ReadSetting("id"))
+        ChallengesRead(ChallengesData.ID.ToString)
     End Sub
     ''' <summary>
     ''' Starts a history entry from the project record itself (Read), keeping the project's ID and
@@ -401,7 +401,7 @@ Partial Public Class frmProgressReport
         StrID = r.SaveHistory
         clsDL.SetParameter("id", StrID)
         PIRefresh()
-        PIRead(clsDL.ReadSetting("id"))
+        PIRead(StrID)
     End Sub
     Private Sub ESClone(Optional StrID As String = "")
         clsDL.SaveSetting("action", "clone")
@@ -415,7 +415,7 @@ Partial Public Class frmProgressReport
         SummaryData.Save()
         clsDL.SetParameter("id", SummaryData.ID)
         ESRefresh()
-        ESRead(clsDL.ReadSetting("id"))
+        ESRead(SummaryData.ID.ToString)
     End Sub
     Private Sub RecommendationClone(Optional StrID As String = "")
         clsDL.SaveSetting("action", "clone")
@@ -429,7 +429,7 @@ Partial Public Class frmProgressReport
         recommendationsData.Save()
         clsDL.SetParameter("id", recommendationsData.ID)
         RecommendationRefresh()
-        RecommendationRead(clsDL.ReadSetting("id"))
+        RecommendationRead(recommendationsData.ID.ToString)
     End Sub
     Private Sub JobsClear()
         txtJobsID.Text = ""
