@@ -741,6 +741,7 @@ Partial Public Class frmProjects
         Dim strProject As String
         Dim arProjects As List(Of String)
 
+        If Len(clsDL.ReadSetting("Projects")) = 0 Then Exit Sub
 
         Save(False)
 
