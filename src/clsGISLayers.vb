@@ -71,7 +71,7 @@ Public Class clsGISLayers
     Public Shared Function Count() As Integer
         Dim dsT As New DataSet
         dsT = SQLCompact.OpenDataSet("select count(ID) as Records from [GIS_Layers]")
-        Count = dsT.Tables(0).Rows.Count
+        Count = Val(dsT.Tables(0).Rows(0)("Records").ToString)
         dsT.Dispose()
     End Function
 
