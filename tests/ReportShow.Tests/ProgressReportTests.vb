@@ -35,6 +35,12 @@ Public Class ProgressReportTests
         b.Post(P & "treeES", "__EVENTARGUMENT", "cmd$0_0")
         Assert.Equal("Floods", Browser.Field(b.Html, "txtESProblemStatement"))
         Assert.Equal("01/03/2026", Browser.Field(b.Html, "dpESReportingDate"))
+
+        ' Clone loads the copy, so the next Save changes the copy and not the summary read above.
+        Dim original = Browser.Field(b.Html, "txtESID")
+        b.Post(P & "tblES_Clone2")
+        Assert.NotEqual(original, Browser.Field(b.Html, "txtESID"))
+        Assert.Equal("Floods", Browser.Field(b.Html, "txtESProblemStatement"))
     End Sub
 
     <Fact>
