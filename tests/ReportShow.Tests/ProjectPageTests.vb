@@ -69,4 +69,21 @@ Public Class ProjectPageTests
         Assert.Matches("(?s)>Weir C</a>(?:(?!</ul>).)*>2026-May<", b.Html)
     End Sub
 
+    <Fact>
+    Public Sub Project_import_keeps_the_imported_rows_when_a_reimport_of_the_file_fails_on_a_bad_date()
+        Const Header = "Id;Wbs;Name;Project Sponsor;Work Stream;Category;Reporting Date;Planned Start;Planned End;Budget;Expenditure;% Complete;Black;White;Coloured;Indian;Male;Female;Youth;Disabled;Jobs"
+        Dim b = Open("frmProjects.aspx")
+        b.Post(P & "btUpload")
+        b.PostFile(P & "cmdApplyUpload", P & "fuFile", "dams.csv", Header & vbCrLf & "1;1.1;Old Dam;S;Roads;;01/03/2026;;;100;10;5;0;0;0;0;0;0;0;0;0", P & "cboImportPortfolioName", "Portfolio 1")
+        b.Post(P & "btUpload")
+        Try
+            b.PostFile(P & "cmdApplyUpload", P & "fuFile", "dams.csv", Header & vbCrLf & "1;1.1;New Dam;S;Roads;;01/03/2026;;;100;10;5;0;0;0;0;0;0;0;0;0" & vbCrLf &
+                       "2;1.2;Bad Dam;S;Roads;;32/13/2026;;;100;10;5;0;0;0;0;0;0;0;0;0", P & "cboImportPortfolioName", "Portfolio 1")
+        Catch ex As WebException
+        End Try
+        b.Get(Site.Url("frmProjects.aspx?action=search&searchfor=dam"))
+        Assert.Contains("Old Dam<", b.Html)
+        Assert.DoesNotContain("New Dam<", b.Html)
+    End Sub
+
 End Class

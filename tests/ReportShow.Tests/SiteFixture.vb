@@ -121,18 +121,15 @@ Public Class Browser
 
     ''' <summary>Posts the current page back with its hidden fields, the given fields and the event target.</summary>
     Public Function Post(ByVal target As String, ByVal ParamArray fields() As String) As String
-        Dim values = HiddenFields(target)
-        For i = 0 To fields.Length - 2 Step 2
-            values(fields(i)) = fields(i + 1)
-        Next
+        Dim values = FormFields(target, fields)
         Html = Text.Encoding.UTF8.GetString(UploadValues(Address, values))
         Return Html
     End Function
 
-    ''' <summary>Posts the current page back as multipart form data with its hidden fields, the event target and one file.</summary>
-    Public Function PostFile(ByVal target As String, ByVal upload As String, ByVal fileName As String, ByVal content As String) As String
+    ''' <summary>Posts the current page back as multipart form data with its hidden fields, the given fields, the event target and one file.</summary>
+    Public Function PostFile(ByVal target As String, ByVal upload As String, ByVal fileName As String, ByVal content As String, ByVal ParamArray values() As String) As String
         Dim boundary = "----" & Guid.NewGuid().ToString("N")
-        Dim fields = HiddenFields(target)
+        Dim fields = FormFields(target, values)
         Dim body As New Text.StringBuilder
         For Each key As String In fields
             body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & key & """" & vbCrLf & vbCrLf & fields(key) & vbCrLf)
@@ -144,11 +141,14 @@ Public Class Browser
         Return Html
     End Function
 
-    ' The page's hidden fields, as the browser posts them back, and the event target.
-    Private Function HiddenFields(ByVal target As String) As Specialized.NameValueCollection
+    ' The page's hidden fields, as the browser posts them back, the given name/value pairs and the event target.
+    Private Function FormFields(ByVal target As String, ByVal fields() As String) As Specialized.NameValueCollection
         Dim values As New Specialized.NameValueCollection
         For Each m As Match In Regex.Matches(Html, "<input type=""hidden"" name=""([^""]*)""(?: id=""[^""]*"")? value=""([^""]*)""")
             values(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value)
+        Next
+        For i = 0 To fields.Length - 2 Step 2
+            values(fields(i)) = fields(i + 1)
         Next
         values("__EVENTTARGET") = target
         Return values
