@@ -222,7 +222,7 @@ Public Class clsComments
     Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As String)
         Dim cmdCe As New SqlCeCommand()
 
-        SQLCompact.RunQuery("delete from [Comments] where SourceFile = ' & SourceFile & ';", True)
+        SQLCompact.RunQuery("delete from [Comments] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
 
         Dim SQL As String
         Dim irows As Integer, i As Integer

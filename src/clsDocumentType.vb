@@ -90,7 +90,7 @@ Public Class clsDocumentType
         Dim Flds() As String
         Dim sVal As String
         Dim sRow As String
-        SQLCompact.RunQuery("delete from [Document_Type] where SourceFile = ' & SourceFile & ';", True)
+        SQLCompact.RunQuery("delete from [Document_Type] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
         Dim sRows() As String
         Dim iLBound As Integer
         Dim iUBound As Integer

@@ -113,7 +113,7 @@ Public Class clsGISItems
     Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As String)
         Dim cmdText As String
         Dim Cmd As New SqlCeCommand
-        SQLCompact.RunQuery("delete from [GIS_Items] where SourceFile = ' & SourceFile & ';", True)
+        SQLCompact.RunQuery("delete from [GIS_Items] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
         Dim StrID As Integer
 
         Dim FileCells() As String

@@ -753,7 +753,7 @@ Public Class clsGISProjects
         Dim strLatitude As String
         Dim strLongitude As String
         Dim strAPIVersion As String
-        SQLCompact.RunQuery("delete from [GIS_Projects] where SourceFile = ' & SourceFile & ';", True)
+        SQLCompact.RunQuery("delete from [GIS_Projects] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
         ' Split on a string with no CR+LF returns one element, so the loop still runs once.
         Dim Lines() As String = Split(FileData, vbCrLf)
         iLower = LBound(Lines)

@@ -524,7 +524,7 @@ Public Class clsPeople
         Dim I As Integer
         Dim Li As Integer
         ' Every line of the import goes through this delete first, then is inserted.
-        RunQuery("delete from [People] where SourceFile = ' & SourceFile & ';", True)
+        RunQuery("delete from [People] where SourceFile = '" & Replace(strList, "'", "''") & "';", True)
         Dim arr() As String
         For I = LBound(Lines) To UBound(Lines)
             str = Lines(I).Trim

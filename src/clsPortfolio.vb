@@ -390,7 +390,7 @@ Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As Strin
      Dim Value As String
      Dim Rslt As Integer
      Dim CurChar As String
-     Rslt = SQLCompact.RunQuery("delete from [Portfolio] where SourceFile = ' & SourceFile & ';", True)
+     Rslt = SQLCompact.RunQuery("delete from [Portfolio] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
      ' Rows are split on CR LF only, and each row is trimmed, with blank rows skipped.
      Dim lines() As String = Split(FileData, vbNewLine)
      lc = LBound(lines)

@@ -129,7 +129,7 @@ Public Class clsRICCategory
         Dim Data() As String
         Dim Lines() As String
 
-        Call SQLCompact.RunQuery("delete from [RIC_Category] where SourceFile = ' & SourceFile & ';", True)
+        Call SQLCompact.RunQuery("delete from [RIC_Category] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
 
         ' Lines split on CR+LF only; a file with bare LF line ends arrives as one line.
         Lines = Split(FileData, vbCrLf)

@@ -376,7 +376,7 @@ Public Class clsUsers
         Dim strData As String
         Dim strControls() As String
 
-        RunQuery("delete from [Users] where SourceFile = ' & SourceFile & ';", True)
+        RunQuery("delete from [Users] where SourceFile = '" & Replace(strList, "'", "''") & "';", True)
         Dim arrRecords() As String = Split(FileData, vbNewLine)
         lngLo = LBound(arrRecords)
         lngHi = UBound(arrRecords)
