@@ -153,12 +153,13 @@ Public Class clsApprovalStatus
                 ' it. With a current max of 7, three lines get IDs 8, 9 and 10; the first field of
                 ' the line is not used as the key.
                 lID = Val(Kimmo.SQLCompact.TableMaxValue("Approval_Status", "ID", "") + 1)
-                sSQL = "INSERT INTO Approval_Status (ID,Description) VALUES (@ID,@Description)"
+                sSQL = "INSERT INTO Approval_Status (ID,Description,SourceFile) VALUES (@ID,@Description,@SourceFile)"
                 cmd = Kimmo.SQLCompact.OpenCommand(sSQL)
                 With cmd
                     .Parameters.Clear()
                     .Parameters.AddWithValue("@ID", lID)
                     .Parameters.AddWithValue("@Description", sID)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     ' The shared connection is closed after every row, not once at the end of the
                     ' import.

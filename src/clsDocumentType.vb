@@ -115,12 +115,13 @@ Public Class clsDocumentType
             ' The maximum is read again for every row, so each insert sees the one before it. With
             ' a maximum of 4, three rows get IDs 5, 6 and 7.
             z = Val(SQLCompact.TableMaxValue("Document_Type", "ID", "") + 1)
-            ActComd = "INSERT INTO Document_Type (ID,Description) VALUES (@ID,@Description)"
+            ActComd = "INSERT INTO Document_Type (ID,Description,SourceFile) VALUES (@ID,@Description,@SourceFile)"
             CmAdd = SQLCompact.OpenCommand(ActComd)
             With CmAdd
                 .Parameters.Clear()
                 .Parameters.AddWithValue("@ID", z)
                 .Parameters.AddWithValue("@Description", strDescription)
+                .Parameters.AddWithValue("@SourceFile", SourceFile)
                 .ExecuteNonQuery()
                 SQLCompact.Connection.Close()
             End With

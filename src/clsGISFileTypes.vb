@@ -151,13 +151,14 @@ Public Class clsGISFileTypes
             ' The maximum is read again for every line so each insert takes the next number. With
             ' a maximum of 7, three lines get 8, 9 and 10.
             iID = Val(SQLCompact.TableMaxValue("GIS_FileTypes", "ID", "") + 1)
-            sSQL = "INSERT INTO GIS_FileTypes (ID,FileTypeName) VALUES (@ID,@FileTypeName)"
+            sSQL = "INSERT INTO GIS_FileTypes (ID,FileTypeName,SourceFile) VALUES (@ID,@FileTypeName,@SourceFile)"
             oCommand = SQLCompact.OpenCommand(sSQL)
 
             With oCommand
                 .Parameters.Clear()
                 .Parameters.AddWithValue("@ID", iID)
                 .Parameters.AddWithValue("@FileTypeName", uFileTypeName)
+                .Parameters.AddWithValue("@SourceFile", SourceFile)
                 .ExecuteNonQuery()
 
                 ' The shared connection is closed after every imported line.

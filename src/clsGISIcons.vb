@@ -177,7 +177,7 @@ Public Class clsGISIcons
             ' a maximum of 7, three lines get 8, 9 and 10. Each insert must land before the next
             ' maximum is read.
             StrID = CInt(Val(SQLCompact.TableMaxValue("GIS_Icons", "ID", "") + 1))
-            cmdText = "INSERT INTO GIS_Icons (ID,IconName,IconURL) VALUES (@ID,@IconName,@IconURL)"
+            cmdText = "INSERT INTO GIS_Icons (ID,IconName,IconURL,SourceFile) VALUES (@ID,@IconName,@IconURL,@SourceFile)"
 
             Cmd = SQLCompact.OpenCommand(cmdText)
             Try
@@ -186,6 +186,7 @@ Public Class clsGISIcons
                 .Parameters.AddWithValue("@ID", StrID)
                 .Parameters.AddWithValue("@IconName", IconName)
                 .Parameters.AddWithValue("@IconURL", IconURL)
+                .Parameters.AddWithValue("@SourceFile", SourceFile)
                 .ExecuteNonQuery()
             End With
             Finally

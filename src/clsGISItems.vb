@@ -151,13 +151,14 @@ Public Class clsGISItems
             ' Every row takes the current maximum ID plus one. For example, after a maximum of 12,
             ' two lines get 13 and 14.
             StrID = CInt(Val(SQLCompact.TableMaxValue("GIS_Items", "ID", "") + 1))
-            cmdText = "INSERT INTO GIS_Items (ID,ItemName) VALUES (@ID,@ItemName)"
+            cmdText = "INSERT INTO GIS_Items (ID,ItemName,SourceFile) VALUES (@ID,@ItemName,@SourceFile)"
 
             Cmd = SQLCompact.OpenCommand(cmdText)
             With Cmd
                 .Parameters.Clear()
                 .Parameters.AddWithValue("@ID", StrID)
                 .Parameters.AddWithValue("@ItemName", ItemName)
+                .Parameters.AddWithValue("@SourceFile", SourceFile)
                 .ExecuteNonQuery()
                 SQLCompact.Connection.Close()
             End With

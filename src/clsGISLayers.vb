@@ -499,9 +499,9 @@ Public Class clsGISLayers
                 Dim ID As Integer = Val(SQLCompact.TableMaxValue("GIS_Layers", "ID", "") + 1)
 
                 Sql = "INSERT INTO GIS_Layers " &
-                                    "(ID,Description,ProjectID,ProjectName,PortfolioID,PortfolioName,OfTypeID,OfTypeName,Bubble,zIndex,SourceFileTypeID,SourceFileTypeName,DataLatField,DataLngField,DataPushpinIDField,DataIconField,DataDescField,IsVisible,SetToBounds,TitleColour) " &
+                                    "(ID,Description,ProjectID,ProjectName,PortfolioID,PortfolioName,OfTypeID,OfTypeName,Bubble,zIndex,SourceFileTypeID,SourceFileTypeName,DataLatField,DataLngField,DataPushpinIDField,DataIconField,DataDescField,IsVisible,SetToBounds,TitleColour,SourceFile) " &
                                     "VALUES " &
-                                    "(@ID,@Description,@ProjectID,@ProjectName,@PortfolioID,@PortfolioName,@OfTypeID,@OfTypeName,@Bubble,@zIndex,@SourceFileTypeID,@SourceFileTypeName,@DataLatField,@DataLngField,@DataPushpinIDField,@DataIconField,@DataDescField,@IsVisible,@SetToBounds,@TitleColour)"
+                                    "(@ID,@Description,@ProjectID,@ProjectName,@PortfolioID,@PortfolioName,@OfTypeID,@OfTypeName,@Bubble,@zIndex,@SourceFileTypeID,@SourceFileTypeName,@DataLatField,@DataLngField,@DataPushpinIDField,@DataIconField,@DataDescField,@IsVisible,@SetToBounds,@TitleColour,@SourceFile)"
 
                 f = SQLCompact.OpenCommand(Sql)
                 With f
@@ -528,6 +528,7 @@ Public Class clsGISLayers
                     .Parameters.AddWithValue("@IsVisible", IsVisible)
                     .Parameters.AddWithValue("@SetToBounds", SetToBounds)
                     .Parameters.AddWithValue("@TitleColour", TitleColour)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
 
                     .ExecuteNonQuery()
                 End With

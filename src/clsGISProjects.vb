@@ -810,8 +810,8 @@ Public Class clsGISProjects
             ' The maximum is read again before each insert, so the rows of one file get
             ' consecutive IDs after the current highest one.
             newID = Val(SQLCompact.TableMaxValue("GIS_Projects", "ID", "") + 1)
-            strSQL = "INSERT INTO GIS_Projects (ID,ProjectName,MapType,DisableClear,DisableDefaultUI,DisableDoubleClickZoom,DisableKeyboardShortCuts,Draggable,EnableMapTypeControl,MapTypeControlPosition,MapTypeControlStyle,EnableOverviewMapControl,OverviewMapControlOpen,EnablePanControl,PanControlPosition,EnableReverseGeocoding,EnableRotateControl,RotateControlPosition,EnableScaleControl,ScaleControlPosition,ScaleControlStype,EnableScrollWheelZoom,EnableStreetViewControl,StreetViewPosition,EnableZoomControl,ZoomControlPosition,ZoomControlStyle,NavigationControlPosition,NavigationControlStyle,IsSensor,GoogleKey,Zoom,Latitude,Longitude,APIVersion) " &
-                                             "VALUES (@ID,@ProjectName,@MapType,@DisableClear,@DisableDefaultUI,@DisableDoubleClickZoom,@DisableKeyboardShortCuts,@Draggable,@EnableMapTypeControl,@MapTypeControlPosition,@MapTypeControlStyle,@EnableOverviewMapControl,@OverviewMapControlOpen,@EnablePanControl,@PanControlPosition,@EnableReverseGeocoding,@EnableRotateControl,@RotateControlPosition,@EnableScaleControl,@ScaleControlPosition,@ScaleControlStype,@EnableScrollWheelZoom,@EnableStreetViewControl,@StreetViewPosition,@EnableZoomControl,@ZoomControlPosition,@ZoomControlStyle,@NavigationControlPosition,@NavigationControlStyle,@IsSensor,@Key,@Zoom,@Latitude,@Longitude,@APIVersion)"
+            strSQL = "INSERT INTO GIS_Projects (ID,ProjectName,MapType,DisableClear,DisableDefaultUI,DisableDoubleClickZoom,DisableKeyboardShortCuts,Draggable,EnableMapTypeControl,MapTypeControlPosition,MapTypeControlStyle,EnableOverviewMapControl,OverviewMapControlOpen,EnablePanControl,PanControlPosition,EnableReverseGeocoding,EnableRotateControl,RotateControlPosition,EnableScaleControl,ScaleControlPosition,ScaleControlStype,EnableScrollWheelZoom,EnableStreetViewControl,StreetViewPosition,EnableZoomControl,ZoomControlPosition,ZoomControlStyle,NavigationControlPosition,NavigationControlStyle,IsSensor,GoogleKey,Zoom,Latitude,Longitude,APIVersion,SourceFile) " &
+                                             "VALUES (@ID,@ProjectName,@MapType,@DisableClear,@DisableDefaultUI,@DisableDoubleClickZoom,@DisableKeyboardShortCuts,@Draggable,@EnableMapTypeControl,@MapTypeControlPosition,@MapTypeControlStyle,@EnableOverviewMapControl,@OverviewMapControlOpen,@EnablePanControl,@PanControlPosition,@EnableReverseGeocoding,@EnableRotateControl,@RotateControlPosition,@EnableScaleControl,@ScaleControlPosition,@ScaleControlStype,@EnableScrollWheelZoom,@EnableStreetViewControl,@StreetViewPosition,@EnableZoomControl,@ZoomControlPosition,@ZoomControlStyle,@NavigationControlPosition,@NavigationControlStyle,@IsSensor,@Key,@Zoom,@Latitude,@Longitude,@APIVersion,@SourceFile)"
             cmd = SQLCompact.OpenCommand(strSQL)
             With cmd
                 .Parameters.Clear()
@@ -851,6 +851,7 @@ Public Class clsGISProjects
                 .Parameters.AddWithValue("@Latitude", Val(strLatitude))
                 .Parameters.AddWithValue("@Longitude", Val(strLongitude))
                 .Parameters.AddWithValue("@APIVersion", strAPIVersion)
+                .Parameters.AddWithValue("@SourceFile", SourceFile)
                 .ExecuteNonQuery()
                 SQLCompact.Connection.Close()
             End With

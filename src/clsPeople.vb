@@ -563,7 +563,7 @@ Public Class clsPeople
                 ' The maximum is read again for each line, so every insert sees the row added just
                 ' before it, and the IDs run on consecutively, e.g. 42, 43, 44.
                 Li = Val(TableMaxValue("People", "ID", "") + 1)
-                Query = "INSERT INTO People (ID,Title,FirstName,LastName,Role,Institution,Email,Telephone,MobileNo,FaxNo,FaceImage,Website,RatePerHour,OvertimeRatePerHour,Qualifications,Skills,SendNotifications,FullName) VALUES (@ID,@Title,@FirstName,@LastName,@Role,@Institution,@Email,@Telephone,@MobileNo,@FaxNo,@FaceImage,@Website,@RatePerHour,@OvertimeRatePerHour,@Qualifications,@Skills,@SendNotifications,@FullName)"
+                Query = "INSERT INTO People (ID,Title,FirstName,LastName,Role,Institution,Email,Telephone,MobileNo,FaxNo,FaceImage,Website,RatePerHour,OvertimeRatePerHour,Qualifications,Skills,SendNotifications,FullName,SourceFile) VALUES (@ID,@Title,@FirstName,@LastName,@Role,@Institution,@Email,@Telephone,@MobileNo,@FaxNo,@FaceImage,@Website,@RatePerHour,@OvertimeRatePerHour,@Qualifications,@Skills,@SendNotifications,@FullName,@SourceFile)"
                 Cmd = OpenCommand(Query)
                 With Cmd
                     .Parameters.Clear()
@@ -587,6 +587,7 @@ Public Class clsPeople
                     .Parameters.AddWithValue("@Skills", Skills)
                     .Parameters.AddWithValue("@SendNotifications", SendNotifications)
                     .Parameters.AddWithValue("@FullName", FullName)
+                    .Parameters.AddWithValue("@SourceFile", strList)
                     .ExecuteNonQuery()
                     ' The connection is closed after each row, so every insert stands on its own.
                     ' A failure partway leaves the earlier rows in the table.

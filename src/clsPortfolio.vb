@@ -434,9 +434,9 @@ Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As Strin
                nextID = Val(SQLCompact.TableMaxValue("Portfolio", "ID", "") + 1)
                ' The GIS columns are not in this insert, so imported rows get whatever those
                ' columns hold by default.
-               StrQuery = "INSERT INTO Portfolio (ID,ReportingDate,Description,PlannedStart,PlannedEnd,Budget,Expenditure,PercentageExpenditure,ExpectedProgress,ActualProgress,PlannedProgress,BudgetImage,ProgressImage) " _
+               StrQuery = "INSERT INTO Portfolio (ID,ReportingDate,Description,PlannedStart,PlannedEnd,Budget,Expenditure,PercentageExpenditure,ExpectedProgress,ActualProgress,PlannedProgress,BudgetImage,ProgressImage,SourceFile) " _
                     & "VALUES " _
-                    & "(@ID,@ReportingDate,@Description,@PlannedStart,@PlannedEnd,@Budget,@Expenditure,@PercentageExpenditure,@ExpectedProgress,@ActualProgress,@PlannedProgress,@BudgetImage,@ProgressImage)"
+                    & "(@ID,@ReportingDate,@Description,@PlannedStart,@PlannedEnd,@Budget,@Expenditure,@PercentageExpenditure,@ExpectedProgress,@ActualProgress,@PlannedProgress,@BudgetImage,@ProgressImage,@SourceFile)"
                Cmd = SQLCompact.OpenCommand(StrQuery)
                With Cmd
                     .Parameters.Clear()
@@ -468,6 +468,7 @@ Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As Strin
                     .Parameters.AddWithValue("@PlannedProgress", Val(FPlannedProgress))
                     .Parameters.AddWithValue("@BudgetImage", FBudgetImage)
                     .Parameters.AddWithValue("@ProgressImage", FProgressImage)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     ' The shared connection is closed after every row, so each insert opens it
                     ' again through OpenCommand.

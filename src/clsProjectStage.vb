@@ -135,12 +135,13 @@ Public Class clsProjectStage
             ' The maximum is read again for each line, so successive rows get consecutive IDs:
             ' with a maximum of 7, the next lines get 8, then 9.
             ID = Val(SQLCompact.TableMaxValue("Project_Stage", "ID", "") + 1)
-            sSQL = "INSERT INTO Project_Stage (ID,Description) VALUES (@ID,@Description)"
+            sSQL = "INSERT INTO Project_Stage (ID,Description,SourceFile) VALUES (@ID,@Description,@SourceFile)"
             Command = SQLCompact.OpenCommand(sSQL)
             With Command
                 .Parameters.Clear()
                 .Parameters.AddWithValue("@ID", ID)
                 .Parameters.AddWithValue("@Description", Description)
+                .Parameters.AddWithValue("@SourceFile", SourceFile)
                 .ExecuteNonQuery()
                 SQLCompact.Connection.Close()
             End With

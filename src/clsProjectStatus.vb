@@ -171,12 +171,13 @@ Public Class clsProjectStatus
                 ' The next ID is read inside the loop so each insert sees the row added before it.
                 ' If the max ID is 7, the first line gets 8 and the next gets 9.
                 i = Val(TableMaxValue("Project_Status", "ID", "") + 1)
-                sql = "INSERT INTO Project_Status (ID,Description) VALUES (@ID,@Description)"
+                sql = "INSERT INTO Project_Status (ID,Description,SourceFile) VALUES (@ID,@Description,@SourceFile)"
                 cmd = OpenCommand(sql)
                 With cmd
                     .Parameters.Clear()
                     .Parameters.AddWithValue("@ID", i)
                     .Parameters.AddWithValue("@Description", description)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     Kimmo.SQLCompact.Connection.Close()
                 End With

@@ -155,13 +155,14 @@ Public Class clsRICCategory
             ' of 4, three rows get 5, 6 and 7.
             Dim ID As Integer = Val(SQLCompact.TableMaxValue("RIC_Category", "ID", "") + 1)
 
-            strSQL = "INSERT INTO RIC_Category (ID,Description) VALUES (@ID,@Description)"
+            strSQL = "INSERT INTO RIC_Category (ID,Description,SourceFile) VALUES (@ID,@Description,@SourceFile)"
 
             ICmd = SQLCompact.OpenCommand(strSQL)
             With ICmd
                 .Parameters.Clear()
                 .Parameters.AddWithValue("@ID", ID)
                 .Parameters.AddWithValue("@Description", Description)
+                .Parameters.AddWithValue("@SourceFile", SourceFile)
 
                 .ExecuteNonQuery()
                 SQLCompact.Connection.Close()

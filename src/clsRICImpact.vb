@@ -177,7 +177,7 @@ Public Class clsRICImpact
             ' of 4, three rows get 5, 6 and 7.
             Dim ID As Integer = Val(SQLCompact.TableMaxValue("RIC_Impact", "ID", "") + 1)
 
-            strSQL = "INSERT INTO RIC_Impact (ID,Description,RAG) VALUES (@ID,@Description,@RAG)"
+            strSQL = "INSERT INTO RIC_Impact (ID,Description,RAG,SourceFile) VALUES (@ID,@Description,@RAG,@SourceFile)"
 
             ICmd = SQLCompact.OpenCommand(strSQL)
             With ICmd
@@ -185,6 +185,7 @@ Public Class clsRICImpact
                 .Parameters.AddWithValue("@ID", ID)
                 .Parameters.AddWithValue("@Description", Description)
                 .Parameters.AddWithValue("@RAG", RAG)
+                .Parameters.AddWithValue("@SourceFile", SourceFile)
 
                 .ExecuteNonQuery()
                 SQLCompact.Connection.Close()

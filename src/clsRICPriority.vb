@@ -145,13 +145,14 @@ Public Class clsRICPriority
                 ' The maximum is read again for every line, so IDs follow on from the rows already
                 ' inserted. With a max of 7, three lines get 8, 9 and 10.
                 ID = Val(TableMaxValue("RIC_Priority", "ID", "") + 1)
-                Sql = "INSERT INTO RIC_Priority (ID,Description,RAG) VALUES (@ID,@Description,@RAG)"
+                Sql = "INSERT INTO RIC_Priority (ID,Description,RAG,SourceFile) VALUES (@ID,@Description,@RAG,@SourceFile)"
                 Cmd = OpenCommand(Sql)
                 With Cmd
                     .Parameters.Clear()
                     .Parameters.AddWithValue("@ID", ID)
                     .Parameters.AddWithValue("@Description", sDescription)
                     .Parameters.AddWithValue("@RAG", sRAG)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     Connection.Close()
                 End With

@@ -142,13 +142,14 @@ Public Class clsRICProbability
                 ' The next ID is max + 1, read again for every line. With a max of 4, two lines
                 ' become 5 and 6.
                 ID = Val(TableMaxValue("RIC_Probability", "ID", "") + 1)
-                Sql = "INSERT INTO RIC_Probability (ID,Description,RAG) VALUES (@ID,@Description,@RAG)"
+                Sql = "INSERT INTO RIC_Probability (ID,Description,RAG,SourceFile) VALUES (@ID,@Description,@RAG,@SourceFile)"
                 Cmd = OpenCommand(Sql)
                 With Cmd
                     .Parameters.Clear()
                     .Parameters.AddWithValue("@ID", ID)
                     .Parameters.AddWithValue("@Description", sDescription)
                     .Parameters.AddWithValue("@RAG", sRAG)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     Connection.Close()
                 End With

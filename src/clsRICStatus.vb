@@ -175,13 +175,14 @@ Public Class clsRICStatus
 
                 ID = Val(Kimmo.SQLCompact.TableMaxValue("RIC_Status", "ID", "") + 1)
 
-                StrSQL = "INSERT INTO RIC_Status (ID,Description,RAG) VALUES (@ID,@Description,@RAG)"
+                StrSQL = "INSERT INTO RIC_Status (ID,Description,RAG,SourceFile) VALUES (@ID,@Description,@RAG,@SourceFile)"
                 cmd = Kimmo.SQLCompact.OpenCommand(StrSQL)
                 With cmd
                     .Parameters.Clear()
                     .Parameters.AddWithValue("@ID", ID)
                     .Parameters.AddWithValue("@Description", Description)
                     .Parameters.AddWithValue("@RAG", Rag)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     Kimmo.SQLCompact.Connection.Close()
                 End With

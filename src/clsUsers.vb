@@ -403,8 +403,8 @@ Public Class clsUsers
 
                 strQuery = "INSERT INTO Users " &
                 "(ID,UserName,Password,PasswordExpiry,FirstName,LastName,FullName,GroupID,GroupName,Telephone,EmailAddress,Active,PreviousPasswords" &
-                ",RegistrationNo) VALUES (@ID,@UserName,@Password,@PasswordExpiry,@FirstName,@LastName,@FullName,@GroupID,@GroupName,@Telephone,@EmailAddress,@Active,@PreviousPasswords" &
-                ",@RegistrationNo)"
+                ",RegistrationNo,SourceFile) VALUES (@ID,@UserName,@Password,@PasswordExpiry,@FirstName,@LastName,@FullName,@GroupID,@GroupName,@Telephone,@EmailAddress,@Active,@PreviousPasswords" &
+                ",@RegistrationNo,@SourceFile)"
 
                 cmd = OpenCommand(strQuery)
 
@@ -428,6 +428,7 @@ Public Class clsUsers
                     .Parameters.AddWithValue("@Active", Active)
                     .Parameters.AddWithValue("@PreviousPasswords", PreviousPasswords)
                     .Parameters.AddWithValue("@RegistrationNo", RegistrationNo)
+                    .Parameters.AddWithValue("@SourceFile", strList)
                     .ExecuteNonQuery()
                     Connection.Close()
                 End With

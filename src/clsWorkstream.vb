@@ -563,7 +563,7 @@ Public Class clsWorkstream
         ' maximum. For example, with a maximum of 41 the first line gets 42 and the next gets 43.
         ID = Val(Kimmo.SQLCompact.TableMaxValue("Workstream", "ID", "") + 1)
 
-        SQL = "INSERT INTO Workstream (ID,Description,Stakeholder,ProjectType,ReportingDate,ByPersonID,ByPersonName,ForPersonID,ForPersonName,TimeSheets,Expenditure) VALUES (@ID,@Description,@Stakeholder,@ProjectType,@ReportingDate,@ByPersonID,@ByPersonName,@ForPersonID,@ForPersonName,@TimeSheets,@Expenditure)"
+        SQL = "INSERT INTO Workstream (ID,Description,Stakeholder,ProjectType,ReportingDate,ByPersonID,ByPersonName,ForPersonID,ForPersonName,TimeSheets,Expenditure,SourceFile) VALUES (@ID,@Description,@Stakeholder,@ProjectType,@ReportingDate,@ByPersonID,@ByPersonName,@ForPersonID,@ForPersonName,@TimeSheets,@Expenditure,@SourceFile)"
         oCMD = Kimmo.SQLCompact.OpenCommand(SQL)
         With oCMD
           .Parameters.Clear()
@@ -585,6 +585,7 @@ Public Class clsWorkstream
           .Parameters.AddWithValue("@ForPersonName", ForPersonName)
           .Parameters.AddWithValue("@TimeSheets", TimeSheets)
           .Parameters.AddWithValue("@Expenditure", Expenditure)
+          .Parameters.AddWithValue("@SourceFile", SourceFile)
 
           .ExecuteNonQuery()
           ' The shared connection is closed after every row.
