@@ -164,14 +164,14 @@ Public Class clsGISIcons
 
             mv = Split(sCell, ",")
             ' Pads or cuts each line to exactly three fields, and anything past the third field is
-            ' dropped. A line with fewer than two fields leaves Nothing in the URL slot, and its
-            ' Trim call below then throws.
+            ' dropped. A line with fewer than three fields leaves Nothing in the padded slots, which
+            ' are read as empty.
             ReDim Preserve mv(2)
 
             LastField = (mv(UBound(mv)) & "").Trim.ToUpper
             ' Names and URLs are stored upper-cased.
             IconName = mv(0).Trim.ToUpper
-            IconURL = mv(1).Trim.ToUpper
+            IconURL = (mv(1) & "").Trim.ToUpper
 
             ' A fresh ID is taken for every row as the current maximum plus one. For example, with
             ' a maximum of 7, three lines get 8, 9 and 10. Each insert must land before the next

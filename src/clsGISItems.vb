@@ -141,10 +141,10 @@ Public Class clsGISItems
 
             mv = Split(sCell, ",")
             ' Keeps exactly two fields per line, and later fields are dropped. A line with a
-            ' single field leaves Nothing in the second slot, and the Trim below then throws.
+            ' single field leaves Nothing in the second slot, which is read as empty.
             ReDim Preserve mv(1)
 
-            LastField = mv(UBound(mv)).Trim.ToUpper
+            LastField = (mv(UBound(mv)) & "").Trim.ToUpper
             ' Item names are stored upper-cased.
             ItemName = mv(0).Trim.ToUpper
 

@@ -556,35 +556,33 @@ Public Class clsGISPushpins
                 ' shifts every later column by one.
                 Values = Split(sData, ",")
                 ' ReDim Preserve fixes the array at 23 slots, so any fields after the 23rd are
-                ' dropped. The slots it adds hold Nothing, and Trim on them throws
-                ' NullReferenceException, so every non-blank line needs at least 22
-                ' comma-separated fields.
+                ' dropped. The slots it adds hold Nothing, which is read as an empty field.
                 ReDim Preserve Values(22)
                 ' Every text field is upper-cased, including titles, tooltips and link URLs.
                 ' Numeric fields are converted with Val when bound, so a field it cannot read
                 ' becomes 0.
                 pText = Values(0).Trim.ToUpper
-                LayerID = Values(1).Trim.ToUpper
-                LayerName = Values(2).Trim.ToUpper
-                Lat = Values(3).Trim.ToUpper
-                Lng = Values(4).Trim.ToUpper
-                pWidth = Values(5).Trim.ToUpper
-                pHeight = Values(6).Trim.ToUpper
-                Draggable = Values(7).Trim.ToUpper
-                IsVisible = Values(8).Trim.ToUpper
-                TextOffset = Values(9).Trim.ToUpper
-                ShowToolTip = Values(10).Trim.ToUpper
-                ShowText = Values(11).Trim.ToUpper
-                ToolTip = Values(12).Trim.ToUpper
-                MoveTo = Values(13).Trim.ToUpper
-                ZoomLevel = Values(14).Trim.ToUpper
-                Anchor = Values(15).Trim.ToUpper
-                TypeName = Values(16).Trim.ToUpper
-                Title = Values(17).Trim.ToUpper
-                LinkText = Values(18).Trim.ToUpper
-                LinkURL = Values(19).Trim.ToUpper
-                ShowInfoBoxOnCLick = Values(20).Trim.ToUpper
-                ShowOnTree = Values(21).Trim.ToUpper
+                LayerID = (Values(1) & "").Trim.ToUpper
+                LayerName = (Values(2) & "").Trim.ToUpper
+                Lat = (Values(3) & "").Trim.ToUpper
+                Lng = (Values(4) & "").Trim.ToUpper
+                pWidth = (Values(5) & "").Trim.ToUpper
+                pHeight = (Values(6) & "").Trim.ToUpper
+                Draggable = (Values(7) & "").Trim.ToUpper
+                IsVisible = (Values(8) & "").Trim.ToUpper
+                TextOffset = (Values(9) & "").Trim.ToUpper
+                ShowToolTip = (Values(10) & "").Trim.ToUpper
+                ShowText = (Values(11) & "").Trim.ToUpper
+                ToolTip = (Values(12) & "").Trim.ToUpper
+                MoveTo = (Values(13) & "").Trim.ToUpper
+                ZoomLevel = (Values(14) & "").Trim.ToUpper
+                Anchor = (Values(15) & "").Trim.ToUpper
+                TypeName = (Values(16) & "").Trim.ToUpper
+                Title = (Values(17) & "").Trim.ToUpper
+                LinkText = (Values(18) & "").Trim.ToUpper
+                LinkURL = (Values(19) & "").Trim.ToUpper
+                ShowInfoBoxOnCLick = (Values(20) & "").Trim.ToUpper
+                ShowOnTree = (Values(21) & "").Trim.ToUpper
                 ' The next ID is read from the table for every line, after the previous line's
                 ' insert, so imported IDs follow on from each other. With a maximum of 41, the
                 ' first pin gets 42 and the next 43. strID is an Integer, so IDs are limited to

@@ -541,25 +541,25 @@ Public Class clsPeople
                 Dim Title As String = arr(0).Trim.ToUpper
                 ' Every imported text field is stored trimmed and in upper case, including Email,
                 ' Website and FaceImage. Save stores values exactly as given.
-                Dim FirstName As String = arr(1).Trim.ToUpper
-                Dim LastName As String = arr(2).Trim.ToUpper
-                Dim Role As String = arr(3).Trim.ToUpper
-                Dim Institution As String = arr(4).Trim.ToUpper
-                Dim Email As String = arr(5).Trim.ToUpper
-                Dim Telephone As String = arr(6).Trim.ToUpper
-                Dim MobileNo As String = arr(7).Trim.ToUpper
-                Dim FaxNo As String = arr(8).Trim.ToUpper
-                Dim FaceImage As String = arr(9).Trim.ToUpper
-                Dim Website As String = arr(10).Trim.ToUpper
+                Dim FirstName As String = (arr(1) & "").Trim.ToUpper
+                Dim LastName As String = (arr(2) & "").Trim.ToUpper
+                Dim Role As String = (arr(3) & "").Trim.ToUpper
+                Dim Institution As String = (arr(4) & "").Trim.ToUpper
+                Dim Email As String = (arr(5) & "").Trim.ToUpper
+                Dim Telephone As String = (arr(6) & "").Trim.ToUpper
+                Dim MobileNo As String = (arr(7) & "").Trim.ToUpper
+                Dim FaxNo As String = (arr(8) & "").Trim.ToUpper
+                Dim FaceImage As String = (arr(9) & "").Trim.ToUpper
+                Dim Website As String = (arr(10) & "").Trim.ToUpper
                 ' Rates stay text here and go through Val when bound. Val reads leading digits
                 ' with '.' as the decimal mark: "12.5" gives 12.5, "12,5" gives 12, and "" gives
                 ' 0.
-                Dim RatePerHour As String = arr(11).Trim.ToUpper
-                Dim OvertimeRatePerHour As String = arr(12).Trim.ToUpper
-                Dim Qualifications As String = arr(13).Trim.ToUpper
-                Dim Skills As String = arr(14).Trim.ToUpper
-                Dim SendNotifications As String = arr(15).Trim.ToUpper
-                Dim FullName As String = arr(16).Trim.ToUpper
+                Dim RatePerHour As String = (arr(11) & "").Trim.ToUpper
+                Dim OvertimeRatePerHour As String = (arr(12) & "").Trim.ToUpper
+                Dim Qualifications As String = (arr(13) & "").Trim.ToUpper
+                Dim Skills As String = (arr(14) & "").Trim.ToUpper
+                Dim SendNotifications As String = (arr(15) & "").Trim.ToUpper
+                Dim FullName As String = (arr(16) & "").Trim.ToUpper
                 ' The maximum is read again for each line, so every insert sees the row added just
                 ' before it, and the IDs run on consecutively, e.g. 42, 43, 44.
                 Li = Val(TableMaxValue("People", "ID", "") + 1)

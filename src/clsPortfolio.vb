@@ -418,17 +418,17 @@ Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As Strin
                Dim StrQuery As String
                ' All imported text is upper-cased, including the image names and the description.
                FReportingDate = (Flds(0)).Trim.ToUpper
-               FDescription = (Flds(1)).Trim.ToUpper
-               FPlannedStart = (Flds(2)).Trim.ToUpper
-               FPlannedEnd = (Flds(3)).Trim.ToUpper
-               FBudget = (Flds(4)).Trim.ToUpper
-               FExpenditure = (Flds(5)).Trim.ToUpper
-               FPercentageExpenditure = (Flds(6)).Trim.ToUpper
-               FExpectedProgress = (Flds(7)).Trim.ToUpper
-               FActualProgress = (Flds(8)).Trim.ToUpper
-               FPlannedProgress = (Flds(9)).Trim.ToUpper
-               FBudgetImage = (Flds(10)).Trim.ToUpper
-               FProgressImage = (Flds(11)).Trim.ToUpper
+               FDescription = (Flds(1) & "").Trim.ToUpper
+               FPlannedStart = (Flds(2) & "").Trim.ToUpper
+               FPlannedEnd = (Flds(3) & "").Trim.ToUpper
+               FBudget = (Flds(4) & "").Trim.ToUpper
+               FExpenditure = (Flds(5) & "").Trim.ToUpper
+               FPercentageExpenditure = (Flds(6) & "").Trim.ToUpper
+               FExpectedProgress = (Flds(7) & "").Trim.ToUpper
+               FActualProgress = (Flds(8) & "").Trim.ToUpper
+               FPlannedProgress = (Flds(9) & "").Trim.ToUpper
+               FBudgetImage = (Flds(10) & "").Trim.ToUpper
+               FProgressImage = (Flds(11) & "").Trim.ToUpper
                ' The highest ID is read again for every row, so each insert sees the one before
                ' it; with 41 stored, three rows get 42, 43 and 44.
                nextID = Val(SQLCompact.TableMaxValue("Portfolio", "ID", "") + 1)

@@ -202,7 +202,7 @@ Public Class clsProjectCategory
                 ' Description and colour are stored trimmed and upper-cased. For example, " red "
                 ' is stored as "RED".
                 Dim Description As String = row(0).Trim.ToUpper
-                Dim Colour As String = row(1).Trim.ToUpper
+                Dim Colour As String = (row(1) & "").Trim.ToUpper
                 ' The maximum is read again for every line, so each insert gets the next number. A
                 ' table whose highest ID is 7 gets 8, then 9.
                 ID = CInt(Val(TableMaxValue("Project_Category", "ID", "") + 1))

@@ -165,7 +165,7 @@ Public Class clsProjectStatus
                 ' second column ("OPEN" gives {"OPEN", ""}). Any columns after the second are
                 ' dropped.
                 ReDim Preserve sCol(1)
-                Status = sCol(1).Trim.ToUpper
+                Status = (sCol(1) & "").Trim.ToUpper
                 ' Only the first column is stored, in upper case.
                 description = sCol(0).Trim.ToUpper
                 ' The next ID is read inside the loop so each insert sees the row added before it.

@@ -238,29 +238,29 @@ Partial Public Class clsProjects
                 ' Only indices 0 to 21 are kept, so only the first 22 columns can be read. The
                 ' header positions are 1-based, hence the "- 1" below.
                 ReDim Preserve arrTmp(21)
-                CurId = arrTmp(istrId - 1).Trim
-                CurWbs = arrTmp(iWbs - 1).Trim
-                CurProjectName = arrTmp(iProjectName - 1).Trim
-                CurSponsor = arrTmp(iSponsor - 1).Trim
-                CurWorkstream = arrTmp(iWorkstream - 1).Trim
-                CurCategory = arrTmp(iCategory - 1).Trim
-                CurReportingDate = arrTmp(iReportingDate - 1).Trim
-                CurPlannedStart = arrTmp(iPlannedStart - 1).Trim
-                CurPlannedEnd = arrTmp(iPlannedEnd - 1).Trim
+                CurId = (arrTmp(istrId - 1) & "").Trim
+                CurWbs = (arrTmp(iWbs - 1) & "").Trim
+                CurProjectName = (arrTmp(iProjectName - 1) & "").Trim
+                CurSponsor = (arrTmp(iSponsor - 1) & "").Trim
+                CurWorkstream = (arrTmp(iWorkstream - 1) & "").Trim
+                CurCategory = (arrTmp(iCategory - 1) & "").Trim
+                CurReportingDate = (arrTmp(iReportingDate - 1) & "").Trim
+                CurPlannedStart = (arrTmp(iPlannedStart - 1) & "").Trim
+                CurPlannedEnd = (arrTmp(iPlannedEnd - 1) & "").Trim
                 ' Only Budget and Expenditure go through ProperAmount. The other numeric columns
                 ' are read directly with Val below.
-                CurBudget = clsDL.ProperAmount(arrTmp(iBudget - 1).Trim, False)
-                CurExpenditure = clsDL.ProperAmount(arrTmp(iExpenditure - 1).Trim, False)
-                CurPercentComplete = arrTmp(iPercentComplete - 1).Trim
-                CurBlack = arrTmp(iBlack - 1).Trim
-                CurWhite = arrTmp(iWhite - 1).Trim
-                CurColoured = arrTmp(iColoured - 1).Trim
-                CurIndian = arrTmp(iIndian - 1).Trim
-                CurMale = arrTmp(iMale - 1).Trim
-                CurFemale = arrTmp(iFemale - 1).Trim
-                CurYouth = arrTmp(iYouth - 1).Trim
-                CurDisabled = arrTmp(iDisabled - 1).Trim
-                CurJobs = arrTmp(iJobs - 1).Trim
+                CurBudget = clsDL.ProperAmount((arrTmp(iBudget - 1) & "").Trim, False)
+                CurExpenditure = clsDL.ProperAmount((arrTmp(iExpenditure - 1) & "").Trim, False)
+                CurPercentComplete = (arrTmp(iPercentComplete - 1) & "").Trim
+                CurBlack = (arrTmp(iBlack - 1) & "").Trim
+                CurWhite = (arrTmp(iWhite - 1) & "").Trim
+                CurColoured = (arrTmp(iColoured - 1) & "").Trim
+                CurIndian = (arrTmp(iIndian - 1) & "").Trim
+                CurMale = (arrTmp(iMale - 1) & "").Trim
+                CurFemale = (arrTmp(iFemale - 1) & "").Trim
+                CurYouth = (arrTmp(iYouth - 1) & "").Trim
+                CurDisabled = (arrTmp(iDisabled - 1) & "").Trim
+                CurJobs = (arrTmp(iJobs - 1) & "").Trim
 
                 'insert record
                 objProject = New clsProjects

@@ -172,7 +172,7 @@ Public Class clsRICImpact
             Dim Description As String = Data(0).Trim.ToUpper
             ' Both values are stored trimmed and in upper case: " Major , red" gives "MAJOR" and
             ' "RED".
-            Dim RAG As String = Data(1).Trim.ToUpper
+            Dim RAG As String = (Data(1) & "").Trim.ToUpper
             ' The maximum is read again for each row because each insert raises it: with a maximum
             ' of 4, three rows get 5, 6 and 7.
             Dim ID As Integer = Val(SQLCompact.TableMaxValue("RIC_Impact", "ID", "") + 1)

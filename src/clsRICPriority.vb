@@ -140,7 +140,7 @@ Public Class clsRICPriority
 
                 ' Imported values are upper-cased and trimmed. Save stores values as given.
                 Dim sDescription As String = Rec(0).Trim.ToUpper
-                Dim sRAG As String = Rec(1).Trim.ToUpper
+                Dim sRAG As String = (Rec(1) & "").Trim.ToUpper
 
                 ' The maximum is read again for every line, so IDs follow on from the rows already
                 ' inserted. With a max of 7, three lines get 8, 9 and 10.

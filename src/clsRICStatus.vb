@@ -169,9 +169,9 @@ Public Class clsRICStatus
                 aColumn = Split(Row, ",")
                 ReDim Preserve aColumn(2)
 
-                Status = aColumn(2).Trim.ToUpper
+                Status = (aColumn(2) & "").Trim.ToUpper
                 Description = aColumn(0).Trim.ToUpper
-                Rag = aColumn(1).Trim.ToUpper
+                Rag = (aColumn(1) & "").Trim.ToUpper
 
                 ID = Val(Kimmo.SQLCompact.TableMaxValue("RIC_Status", "ID", "") + 1)
 

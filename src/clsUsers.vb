@@ -387,18 +387,18 @@ Public Class clsUsers
                 Dim arrFields() As String = Split(strRecord, ",")
                 ReDim Preserve arrFields(13)
                 Dim UserName As String = arrFields(0).Trim
-                Dim Password As String = arrFields(1).Trim
-                Dim PasswordExpiry As String = arrFields(2).Trim
-                Dim FirstName As String = arrFields(3).Trim
-                Dim LastName As String = arrFields(4).Trim
-                Dim FullName As String = arrFields(5).Trim
-                Dim GroupID As String = arrFields(6).Trim
-                Dim GroupName As String = arrFields(7).Trim
-                Dim Telephone As String = arrFields(8).Trim
-                Dim EmailAddress As String = arrFields(9).Trim
-                Dim Active As String = arrFields(10).Trim
-                Dim PreviousPasswords As String = arrFields(11).Trim
-                Dim RegistrationNo As String = arrFields(12).Trim
+                Dim Password As String = (arrFields(1) & "").Trim
+                Dim PasswordExpiry As String = (arrFields(2) & "").Trim
+                Dim FirstName As String = (arrFields(3) & "").Trim
+                Dim LastName As String = (arrFields(4) & "").Trim
+                Dim FullName As String = (arrFields(5) & "").Trim
+                Dim GroupID As String = (arrFields(6) & "").Trim
+                Dim GroupName As String = (arrFields(7) & "").Trim
+                Dim Telephone As String = (arrFields(8) & "").Trim
+                Dim EmailAddress As String = (arrFields(9) & "").Trim
+                Dim Active As String = (arrFields(10) & "").Trim
+                Dim PreviousPasswords As String = (arrFields(11) & "").Trim
+                Dim RegistrationNo As String = (arrFields(12) & "").Trim
                 lngID = Val(TableMaxValue("Users", "ID", "") + 1)
 
                 strQuery = "INSERT INTO Users " &

@@ -549,15 +549,15 @@ Public Class clsWorkstream
         ReDim Preserve LineData(10)
         ' All imported text is trimmed and upper-cased before it is stored.
         Description = LineData(0).Trim.ToUpper
-        Stakeholder = LineData(1).Trim.ToUpper
-        ProjectType = LineData(2).Trim.ToUpper
-        ReportingDate = LineData(3).Trim.ToUpper
-        ByPersonID = LineData(4).Trim.ToUpper
-        ByPersonName = LineData(5).Trim.ToUpper
-        ForPersonID = LineData(6).Trim.ToUpper
-        ForPersonName = LineData(7).Trim.ToUpper
-        TimeSheets = LineData(8).Trim.ToUpper
-        Expenditure = LineData(9).Trim.ToUpper
+        Stakeholder = (LineData(1) & "").Trim.ToUpper
+        ProjectType = (LineData(2) & "").Trim.ToUpper
+        ReportingDate = (LineData(3) & "").Trim.ToUpper
+        ByPersonID = (LineData(4) & "").Trim.ToUpper
+        ByPersonName = (LineData(5) & "").Trim.ToUpper
+        ForPersonID = (LineData(6) & "").Trim.ToUpper
+        ForPersonName = (LineData(7) & "").Trim.ToUpper
+        TimeSheets = (LineData(8) & "").Trim.ToUpper
+        Expenditure = (LineData(9) & "").Trim.ToUpper
 
         ' The next ID is looked up again for each line, because every insert raises the table
         ' maximum. For example, with a maximum of 41 the first line gets 42 and the next gets 43.
