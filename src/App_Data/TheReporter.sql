@@ -76,7 +76,8 @@ CREATE TABLE [Workstream] (
     TotalExpenditure FLOAT,
     PercentageExpenditure FLOAT,
     PercentageProgress FLOAT,
-    PlannedProgress FLOAT
+    PlannedProgress FLOAT,
+    SourceFile TEXT COLLATE NOCASE
 );
 
 CREATE TABLE [Projects] (
