@@ -445,18 +445,18 @@ Public Shared Sub ImportFile(ByVal SourceFile As String, ByVal FileData As Strin
                     If Len(FReportingDate) = 0 Then
                          .Parameters.AddWithValue("@ReportingDate", DBNull.Value)
                     Else
-                         .Parameters.AddWithValue("@ReportingDate", IIf(IsDate(FReportingDate), CDate(FReportingDate), DBNull.Value))
+                         .Parameters.AddWithValue("@ReportingDate", If(IsDate(FReportingDate), CObj(CDate(FReportingDate)), DBNull.Value))
                     End If
                     .Parameters.AddWithValue("@Description", FDescription)
                     If Len(FPlannedStart) = 0 Then
                          .Parameters.AddWithValue("@PlannedStart", DBNull.Value)
                     Else
-                         .Parameters.AddWithValue("@PlannedStart", IIf(IsDate(FPlannedStart), CDate(FPlannedStart), DBNull.Value))
+                         .Parameters.AddWithValue("@PlannedStart", If(IsDate(FPlannedStart), CObj(CDate(FPlannedStart)), DBNull.Value))
                     End If
                     If Len(FPlannedEnd) = 0 Then
                          .Parameters.AddWithValue("@PlannedEnd", DBNull.Value)
                     Else
-                         .Parameters.AddWithValue("@PlannedEnd", IIf(IsDate(FPlannedEnd), CDate(FPlannedEnd), DBNull.Value))
+                         .Parameters.AddWithValue("@PlannedEnd", If(IsDate(FPlannedEnd), CObj(CDate(FPlannedEnd)), DBNull.Value))
                     End If
                     ' Val reads the leading number of the text, so an empty or non-numeric field
                     ' is stored as 0 and "12abc" as 12.

@@ -575,7 +575,7 @@ Public Class clsWorkstream
           If Len(ReportingDate) = 0 Then
             .Parameters.AddWithValue("@ReportingDate", DBNull.Value)
           Else
-            .Parameters.AddWithValue("@ReportingDate", IIf(IsDate(ReportingDate), CDate(ReportingDate), DBNull.Value))
+            .Parameters.AddWithValue("@ReportingDate", If(IsDate(ReportingDate), CObj(CDate(ReportingDate)), DBNull.Value))
           End If
           ' The person IDs go through Val, so text without leading digits is stored as 0. For
           ' example, "12abc" becomes 12.
