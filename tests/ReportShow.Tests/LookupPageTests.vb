@@ -46,6 +46,10 @@ Public Class LookupPageTests
         b.PostFile("btUpload", "FileToUpload", "types.csv", "approve,1" & vbCrLf & " reject ,2" & vbCrLf)
 
         Assert.Equal({"1 APPROVE", "2 REJECT"}, Rows(b.Html))
+
+        ' The same file again replaces its rows, and a line holding only a description is read as well.
+        b.PostFile("btUpload", "FileToUpload", "types.csv", "approve,1" & vbCrLf & " reject ,2" & vbCrLf & "defer" & vbCrLf)
+        Assert.Equal({"1 APPROVE", "3 DEFER", "2 REJECT"}, Rows(b.Html))
     End Sub
 
 End Class
