@@ -301,6 +301,10 @@ Public Class frmDocumentType
         Dim RecordID As String = ReadSetting("RecordID")
         Dim RecordName As String = ReadSetting("RecordName")
 
+        If Len(RecordID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", FineUI.MessageBoxIcon.Information, "")
+            Exit Sub
+        End If
         clsComments.Comments(txtAddComment.Text, "Document_Type", RecordID, RecordName, 0, "")
         frmComment.Hidden = True
     End Sub

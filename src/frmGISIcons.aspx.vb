@@ -316,6 +316,10 @@ Public Class frmGISIcons
         Dim RecordID, RecordName As String
         RecordID = clsDL.GetParameter("RecordID")
         RecordName = clsDL.GetParameter("RecordName")
+        If Len(RecordID) = 0 Then
+            MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.")
+            Exit Sub
+        End If
         ' RecordID must have been stored by a comment button or the grid comment command first.
         ' CInt throws on an empty or non-numeric value.
         clsComments.Comments(txtAddComment.Text, "GIS_Icons", CInt(RecordID), RecordName, 0)

@@ -298,6 +298,10 @@ Public Class frmGISProjects
 
         RecordID = clsDL.ReadSetting("RecordID")
         RecordName = clsDL.ReadSetting("RecordName")
+        If Len(RecordID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.")
+            Exit Sub
+        End If
         clsComments.Comments(txtAddComment.Text _
             , "GIS_Projects" _
             , CInt(RecordID) _

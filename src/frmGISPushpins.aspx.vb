@@ -272,6 +272,10 @@ Partial Public Class frmGISPushpins
     Private Sub cmdApplyComment_Click(sender As Object, e As EventArgs) Handles cmdApplyComment.Click
         Dim strRecordID As String = clsDL.GetParameter("RecordID")
         Dim strRecordName As String = clsDL.GetParameter("RecordName")
+        If Len(strRecordID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.")
+            Exit Sub
+        End If
         clsComments.Comments(Me.txtAddComment.Text, "GIS_Pushpins", strRecordID, strRecordName)
         Me.frmComment.Hidden = True
 

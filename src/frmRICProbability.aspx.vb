@@ -264,6 +264,10 @@ Public Class frmRICProbability
         Dim RecordID As String = clsDL.ReadSetting("RecordID")
         Dim RecordName As String = clsDL.ReadSetting("RecordName")
 
+        If Len(RecordID) = 0 Then
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", MessageBoxIcon.Information, "")
+            Return
+        End If
         clsComments.Comments(txtAddComment.Text, "RIC_Probability", RecordID, RecordName, 0, "")
 
         frmComment.Hidden = True
