@@ -292,7 +292,7 @@ Public Class frmApprovalStatus
         End If
         StrID = clsDL.ListToString(lstItems, ";")
         clsDL.SaveSetting("RecordID", StrID)
-        clsDL.SaveSetting("RecordName", txtBDescription.Text)
+        clsDL.SaveSetting("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
         frmComment.Hidden = False
     End Sub
     Private Sub btComment1_Click(sender As Object, e As EventArgs) Handles btComment1.Click

@@ -298,7 +298,7 @@ Partial Public Class frmDocumentStatus
 
         StrID = clsDL.ListToString(StrList, ";")
         clsDL.SaveSetting("RecordID", StrID)
-        clsDL.SaveSetting("RecordName", txtBDescription.Text)
+        clsDL.SaveSetting("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
         frmComment.Hidden = False
     End Sub
 

@@ -323,7 +323,7 @@ Public Class frmDocumentType
 
         StrID = clsDL.ListToString(A, ";")
         SaveSetting("RecordID", StrID)
-        SaveSetting("RecordName", txtBDescription.Text)
+        SaveSetting("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
         frmComment.Hidden = False
     End Sub
 

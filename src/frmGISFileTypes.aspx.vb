@@ -327,7 +327,7 @@ Partial Public Class frmGISFileTypes
         StrID = clsDL.ListToString(Lst)
 
         clsDL.SetParameter("RecordID", StrID)
-        clsDL.SetParameter("RecordName", txtBFileTypeName.Text)
+        clsDL.SetParameter("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
         frmComment.Hidden = False
 
 

@@ -331,8 +331,7 @@ Public Class frmGISIcons
         Dim MyList As New List(Of String)
         MyList = Grid.SelectedRowID(grdViews)
         intN = MyList.Count - 1
-        ' Exactly one row must be selected. The record name comes from the detail form, not from
-        ' the selected grid row.
+        ' Exactly one row must be selected.
         If intN <> 0 Then
             MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Exit Sub
@@ -340,7 +339,7 @@ Public Class frmGISIcons
 
         StrID = clsDL.ListToString(MyList)
         clsDL.SetParameter("RecordID", StrID)
-        clsDL.SetParameter("RecordName", txtBIconName.Text)
+        clsDL.SetParameter("RecordName", clsDL.MvField(Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
         frmComment.Hidden = False
     End Sub
 

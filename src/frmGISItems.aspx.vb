@@ -308,7 +308,7 @@ Public Class frmGISItems
         End If
         StrID = clsDL.ListToString(sIDs, ";")
         clsDL.SetParameter("RecordID", StrID)
-        clsDL.SetParameter("RecordName", txtBItemName.Text)
+        clsDL.SetParameter("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
         frmComment.Hidden = False
     End Sub
 

@@ -326,7 +326,7 @@ Public Class frmGISProjects
 
         StrID = clsDL.ListToString(sl, ";")
         clsDL.SaveSetting("RecordID", StrID)
-        clsDL.SaveSetting("RecordName", txtBProjectName.Text)
+        clsDL.SaveSetting("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
         frmComment.Hidden = False
     End Sub
 

@@ -295,7 +295,7 @@ Partial Public Class frmGISPushpins
 
         StrID = clsDL.ListToString(SelectedRow)
         clsDL.SetParameter("RecordID", StrID)
-        clsDL.SetParameter("RecordName", txtBpText.Text)
+        clsDL.SetParameter("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
         Me.frmComment.Hidden = False
     End Sub
 

@@ -340,7 +340,7 @@ Public Class frmPeople
 
         StrID = clsDL.ListToString(LIST, ";")
         clsDL.SaveSetting("RecordID", StrID)
-        clsDL.SaveSetting("RecordName", txtBFullName.Text)
+        clsDL.SaveSetting("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True), 3, clsDL.VM))
         frmComment.Hidden = False
     End Sub
 

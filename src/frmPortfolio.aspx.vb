@@ -252,7 +252,7 @@ Partial Public Class frmPortfolio
         End If
         Me.StrID = clsDL.ListToString(SelectedIDs)
         clsDL.SaveSetting("RecordID", StrID)
-        clsDL.SaveSetting("RecordName", Me.txtBDescription.Text)
+        clsDL.SaveSetting("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(Me.grdViews, Me.grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
         Me.frmComment.Hidden = False
     End Sub
     Private Sub btComment1_Click(sender As Object, e As EventArgs) Handles btComment1.Click

@@ -293,7 +293,7 @@ Partial Public Class frmProjectStage
         End If
         StrID = clsDL.ListToString(mysl)
         clsDL.SaveSetting("RecordID", StrID)
-        clsDL.SaveSetting("RecordName", txtBDescription.Text)
+        clsDL.SaveSetting("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
 
         frmComment.Hidden = False
     End Sub

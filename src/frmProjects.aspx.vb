@@ -345,7 +345,7 @@ Partial Public Class frmProjects
         StrID = clsDL.ListToString(arID, ";")
 
         clsDL.SaveSetting("RecordID", StrID)
-        clsDL.SaveSetting("RecordName", txtBProjectName.Text)
+        clsDL.SaveSetting("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True), 3, clsDL.VM))
 
         frmComment.Hidden = False
     End Sub

@@ -304,7 +304,7 @@ Public Class frmRICPriority
         StrID = clsDL.ListToString(MyList, ";")
 
         clsDL.SaveSetting("RecordID", StrID)
-        clsDL.SaveSetting("RecordName", Me.txtBDescription.Text)
+        clsDL.SaveSetting("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(Me.grdViews, Me.grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
         frmComment.Hidden = False
     End Sub
 

@@ -309,7 +309,7 @@ Partial Class frmWorkstream
         Else
             StrID = clsDL.ListToString(l, ";")
             clsDL.SaveSetting("RecordID", StrID)
-            clsDL.SaveSetting("RecordName", txtBDescription.Text)
+            clsDL.SaveSetting("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True), 3, clsDL.VM))
             frmComment.Hidden = False
         End If
     End Sub
