@@ -12,24 +12,24 @@ Public Class frmGISLayers
     Dim cancelScript As String
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        cmdApplyComment = Kimmo.clsFineUI.ToolBar.AddButton(tblComment, "cmdApplyComment", "Add Comment", CType(1, Icon), "", "Add a comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        cmdCancelComment = Kimmo.clsFineUI.ToolBar.AddButton(tblComment, "cmdCancelComment", "Cancel", CType(283, Icon), "", "Cancel the comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        cmdApplyComment = Kimmo.clsFineUI.ToolBar.AddButton(tblComment, "cmdApplyComment", "Add Comment", Icon.Accept, "", "Add a comment", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        cmdCancelComment = Kimmo.clsFineUI.ToolBar.AddButton(tblComment, "cmdCancelComment", "Cancel", Icon.Cancel, "", "Cancel the comment", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
 
-        btNew = Kimmo.clsFineUI.ToolBar.AddButton(tblLeft, "buttNew", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btEdit = Kimmo.clsFineUI.ToolBar.AddButton(tblLeft, "buttEdit", "Edit", Icon.None, "~/images/edit16.gif", "Edit record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btClone = Kimmo.clsFineUI.ToolBar.AddButton(tblLeft, "buttClone", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btDelete = Kimmo.clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttDelete", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btReport = Kimmo.clsFineUI.ToolBar.AddButton(tblLeft, "buttReport", "Report", Icon.None, "~/images/report16.gif", "View all records", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btPrint = Kimmo.clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttPrint", "Print", Icon.None, "~/images/print.gif", "Print All Records", "frmReports.aspx?report=gislayers", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btNew = Kimmo.clsFineUI.ToolBar.AddButton(tblLeft, "buttNew", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btEdit = Kimmo.clsFineUI.ToolBar.AddButton(tblLeft, "buttEdit", "Edit", Icon.None, "~/images/edit16.gif", "Edit record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btClone = Kimmo.clsFineUI.ToolBar.AddButton(tblLeft, "buttClone", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btDelete = Kimmo.clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttDelete", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btReport = Kimmo.clsFineUI.ToolBar.AddButton(tblLeft, "buttReport", "Report", Icon.None, "~/images/report16.gif", "View all records", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btPrint = Kimmo.clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttPrint", "Print", Icon.None, "~/images/print.gif", "Print All Records", "frmReports.aspx?report=gislayers", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
         Kimmo.clsFineUI.ToolBar.AddFill(tblLeft)
-        btSearch = Kimmo.clsFineUI.ToolBar.AddTriggerBox(tblLeft, "btSearch", "Search", "", CType(1, TriggerIcon), "Search for records", 300)
+        btSearch = Kimmo.clsFineUI.ToolBar.AddTriggerBox(tblLeft, "btSearch", "Search", "", TriggerIcon.Search, "Search for records", 300)
 
-        btNew1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "buttNew1", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btSave = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "buttSave", "Save", Icon.None, "~/images/save16.gif", "Save record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btClone1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "buttClone1", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btDelete1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "buttDelete1", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btLike1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "btLike1", "", Icon.None, "~/images/like.gif", "I like", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btComment1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "btComment1", "", Icon.None, "~/images/commentt16.gif", "Add a comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btNew1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "buttNew1", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btSave = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "buttSave", "Save", Icon.None, "~/images/save16.gif", "Save record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btClone1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "buttClone1", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btDelete1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "buttDelete1", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btLike1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "btLike1", "", Icon.None, "~/images/like.gif", "I like", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btComment1 = Kimmo.clsFineUI.ToolBar.AddButton(tblCenter, "btComment1", "", Icon.None, "~/images/commentt16.gif", "Add a comment", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
 
         btSave.ValidateForms = {"SimpleForm1"}
 
@@ -169,7 +169,7 @@ Public Class frmGISLayers
     Private Sub btSearch_TriggerClick(sender As Object, e As EventArgs) Handles btSearch.TriggerClick
         Dim StrSearch As String = Trim(btSearch.Text)
         If Len(StrSearch) = 0 Then
-            clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", MessageBoxIcon.Information, "")
             Exit Sub
         End If
         clsFineUI.GotoPage("frmGISLayers.aspx?action=search&searchfor=" & Server.UrlEncode(StrSearch), True)
@@ -186,7 +186,7 @@ Public Class frmGISLayers
         SelectedList = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         SelectedCount = SelectedList.Count - 1
         If SelectedCount < 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to delete first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to delete first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
         StrIDs = clsDL.ListToString(SelectedList, ";")
@@ -201,7 +201,7 @@ Public Class frmGISLayers
         SelectedList = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         SelectedCount = SelectedList.Count - 1
         If SelectedCount <> 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to edit first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to edit first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
         StrID = SelectedList(0).ToString()
@@ -211,7 +211,7 @@ Public Class frmGISLayers
     Private Sub btDelete1_Click(sender As Object, e As EventArgs) Handles btDelete1.Click
         StrID = txtBID.Text
         If Len(StrID) = 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to delete it. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to delete it. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
         Delete(StrID)
@@ -231,7 +231,7 @@ Public Class frmGISLayers
         SelectedList = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         SelectedCount = SelectedList.Count - 1
         If SelectedCount < 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
         StrID = clsDL.ListToString(SelectedList, ";")
@@ -246,7 +246,7 @@ Public Class frmGISLayers
         Dim RecID As String = clsDL.GetParameter("RecordID")
         Dim RecName As String = clsDL.GetParameter("RecordName")
         If Len(RecID) = 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
         clsComments.Comments(txtAddComment.Text, "GIS_Layers", CInt(RecID), RecName, 0, "")
@@ -259,7 +259,7 @@ Public Class frmGISLayers
         SelectedList = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         SelectedCount = SelectedList.Count - 1
         If SelectedCount <> 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
         StrID = clsDL.ListToString(SelectedList, ";")
@@ -282,7 +282,7 @@ Public Class frmGISLayers
         SelectedList = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         SelectedCount = SelectedList.Count - 1
         If SelectedCount <> 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to clone first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to clone first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
         StrID = SelectedList(0).ToString()

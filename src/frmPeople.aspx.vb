@@ -41,16 +41,16 @@ Public Class frmPeople
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim LIST As List(Of String)
 
-        cmdApplyComment = clsFineUI.ToolBar.AddButton(tblComment, "cmdApplyComment", "Add Comment", Icon.Accept, "", "Add a comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        cmdCancelComment = clsFineUI.ToolBar.AddButton(tblComment, "cmdCancelComment", "Cancel", CType(283, Icon), "", "Cancel the comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        cmdApplyComment = clsFineUI.ToolBar.AddButton(tblComment, "cmdApplyComment", "Add Comment", Icon.Accept, "", "Add a comment", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        cmdCancelComment = clsFineUI.ToolBar.AddButton(tblComment, "cmdCancelComment", "Cancel", Icon.Cancel, "", "Cancel the comment", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
 
         'On the left pane toolbar
-        btNew = clsFineUI.ToolBar.AddButton(tblLeft, "buttNew", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btEdit = clsFineUI.ToolBar.AddButton(tblLeft, "buttEdit", "Edit", Icon.None, "~/images/edit16.gif", "Edit record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btClone = clsFineUI.ToolBar.AddButton(tblLeft, "buttClone", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btDelete = clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttDelete", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btReport = clsFineUI.ToolBar.AddButton(tblLeft, "buttReport", "Report", Icon.None, "~/images/report16.gif", "View all records", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btPrint = clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttPrint", "Print", Icon.None, "~/images/print.gif", "Print All Records", "frmReports.aspx?report=people", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btNew = clsFineUI.ToolBar.AddButton(tblLeft, "buttNew", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btEdit = clsFineUI.ToolBar.AddButton(tblLeft, "buttEdit", "Edit", Icon.None, "~/images/edit16.gif", "Edit record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btClone = clsFineUI.ToolBar.AddButton(tblLeft, "buttClone", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btDelete = clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttDelete", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btReport = clsFineUI.ToolBar.AddButton(tblLeft, "buttReport", "Report", Icon.None, "~/images/report16.gif", "View all records", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btPrint = clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttPrint", "Print", Icon.None, "~/images/print.gif", "Print All Records", "frmReports.aspx?report=people", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
 
         clsFineUI.ToolBar.AddFill(tblLeft)
         LIST = SQLCompact.TableDistinctList("People", "Institution", "{0}", False, False, ";")
@@ -61,12 +61,12 @@ Public Class frmPeople
 
 
         'On the centre pane toolbar
-        btNew1 = clsFineUI.ToolBar.AddButton(tblCenter, "buttNew1", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btSave = clsFineUI.ToolBar.AddButton(tblCenter, "buttSave", "Save", Icon.None, "~/images/save16.gif", "Save record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btClone1 = clsFineUI.ToolBar.AddButton(tblCenter, "buttClone1", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btDelete1 = clsFineUI.ToolBar.AddButton(tblCenter, "buttDelete1", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btLike1 = clsFineUI.ToolBar.AddButton(tblCenter, "btLike1", "", Icon.None, "~/images/like.gif", "I like", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btComment1 = clsFineUI.ToolBar.AddButton(tblCenter, "btComment1", "", Icon.None, "~/images/commentt16.gif", "Add a comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btNew1 = clsFineUI.ToolBar.AddButton(tblCenter, "buttNew1", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btSave = clsFineUI.ToolBar.AddButton(tblCenter, "buttSave", "Save", Icon.None, "~/images/save16.gif", "Save record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btClone1 = clsFineUI.ToolBar.AddButton(tblCenter, "buttClone1", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btDelete1 = clsFineUI.ToolBar.AddButton(tblCenter, "buttDelete1", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btLike1 = clsFineUI.ToolBar.AddButton(tblCenter, "btLike1", "", Icon.None, "~/images/like.gif", "I like", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btComment1 = clsFineUI.ToolBar.AddButton(tblCenter, "btComment1", "", Icon.None, "~/images/commentt16.gif", "Add a comment", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
 
         clsFineUI.ToolBar.AddFill(tblBottom)
         clsFineUI.ToolBar.AddSeparator(tblBottom)
@@ -74,7 +74,7 @@ Public Class frmPeople
         cboList = clsFineUI.ToolBar.AddDropDownList(tblBottom, "cboList", "Institution", False, 150, False, True)
         clsFineUI.ComboBox.BindToList(cboList, LIST, True)
         FileToUpload = clsFineUI.ToolBar.AddFileUpload(tblBottom, "FileToUpload", "Import People file", 200)
-        btUpload = clsFineUI.ToolBar.AddButton(tblBottom, "btUpload", "Upload", CType(884, Icon), "", "Upload file", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btUpload = clsFineUI.ToolBar.AddButton(tblBottom, "btUpload", "Upload", Icon.FolderAdd, "", "Upload file", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
 
 
         btSave.ValidateForms = {"SimpleForm1"}
@@ -231,7 +231,7 @@ Public Class frmPeople
 
         strSearchFor = Trim(btSearch.Text)
         If Len(strSearchFor) = 0 Then
-            clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 
@@ -250,7 +250,7 @@ Public Class frmPeople
         LIST = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         ITEMS = LIST.Count - 1
         If ITEMS < 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to delete first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to delete first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
         toDelete = clsDL.ListToString(LIST, ";")
@@ -266,7 +266,7 @@ Public Class frmPeople
         LIST = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         ITEMS = LIST.Count - 1
         If ITEMS <> 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to edit first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to edit first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 
@@ -277,7 +277,7 @@ Public Class frmPeople
     Private Sub btDelete1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btDelete1.Click
         StrID = txtBID.Text
         If Len(StrID) = 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to delete it. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to delete it. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 
@@ -299,7 +299,7 @@ Public Class frmPeople
         LIST = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         ITEMS = LIST.Count - 1
         If ITEMS < 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 
@@ -318,7 +318,7 @@ Public Class frmPeople
         RecordID = clsDL.ReadSetting("RecordID")
         RecordName = clsDL.ReadSetting("RecordName")
         If Len(RecordID) = 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 
@@ -334,7 +334,7 @@ Public Class frmPeople
         LIST = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         ITEMS = LIST.Count - 1
         If ITEMS <> 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 
@@ -358,7 +358,7 @@ Public Class frmPeople
         LIST = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         ITEMS = LIST.Count - 1
         If ITEMS <> 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to clone first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to clone first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 

@@ -80,7 +80,7 @@ Partial Public Class frmProgressReport
 
             nodeRP = New FineUI.TreeNode
             nodeRP.Text = strRD
-            nodeRP.Icon = CType(883, FineUI.Icon)
+            nodeRP.Icon = FineUI.Icon.Folder
             nodeRP.SingleClickExpand = True
             nodeRP.NodeID = "rp-" & strRD
             ' Parent IDs are stored in lower case, so a reporting date of 5 March 2024 becomes
@@ -121,7 +121,7 @@ Partial Public Class frmProgressReport
             If TypeName(nodeRP) <> "Nothing" Then
                 nodeID = New FineUI.TreeNode
                 nodeID.Text = strRowDateRecommended & ": " & strRowTitle
-                nodeID.Icon = CType(883, FineUI.Icon)
+                nodeID.Icon = FineUI.Icon.Folder
                 nodeID.SingleClickExpand = True
                 ' The "id-" prefix keeps row IDs apart from the "rp-" date IDs in the same tree.
                 nodeID.NodeID = "id-" & strRowID
@@ -200,7 +200,7 @@ Partial Public Class frmProgressReport
 
             nodeRP = New FineUI.TreeNode
             nodeRP.Text = strRD
-            nodeRP.Icon = CType(883, FineUI.Icon)
+            nodeRP.Icon = FineUI.Icon.Folder
             nodeRP.SingleClickExpand = True
             nodeRP.NodeID = "rp-" & strRD
             nodeRP.NodeID = nodeRP.NodeID.ToLower
@@ -235,7 +235,7 @@ Partial Public Class frmProgressReport
             If TypeName(nodeRP) <> "Nothing" Then
                 nodeID = New FineUI.TreeNode
                 nodeID.Text = strRowDateRecommended & ": " & strRowTitle
-                nodeID.Icon = CType(883, FineUI.Icon)
+                nodeID.Icon = FineUI.Icon.Folder
                 nodeID.SingleClickExpand = True
                 nodeID.NodeID = "id-" & strRowID
                 nodeID.AutoPostBack = True
@@ -310,7 +310,7 @@ Partial Public Class frmProgressReport
 
             nodeRP = New FineUI.TreeNode
             nodeRP.Text = strRD
-            nodeRP.Icon = CType(883, FineUI.Icon)
+            nodeRP.Icon = FineUI.Icon.Folder
             nodeRP.SingleClickExpand = True
             nodeRP.NodeID = "rp-" & strRD
             nodeRP.NodeID = nodeRP.NodeID.ToLower
@@ -344,7 +344,7 @@ Partial Public Class frmProgressReport
             If TypeName(nodeRP) <> "Nothing" Then
                 nodeID = New FineUI.TreeNode
                 nodeID.Text = strRowDateRecommended & ": " & strRowTitle
-                nodeID.Icon = CType(883, FineUI.Icon)
+                nodeID.Icon = FineUI.Icon.Folder
                 nodeID.SingleClickExpand = True
                 nodeID.NodeID = "id-" & strRowID
                 nodeID.AutoPostBack = True
@@ -428,7 +428,7 @@ Partial Public Class frmProgressReport
             ' The text is only the date, so two entries on the same day look alike.
             ' CommandArgument still tells them apart.
             nodeID.Text = strRowReportingDate
-            nodeID.Icon = CType(883, FineUI.Icon)
+            nodeID.Icon = FineUI.Icon.Folder
             nodeID.AutoPostBack = True
             nodeID.EnablePostBack = True
             nodeID.CommandArgument = strRowID
@@ -503,7 +503,7 @@ Partial Public Class frmProgressReport
 
             nodeRP = New FineUI.TreeNode
             nodeRP.Text = strRD
-            nodeRP.Icon = CType(883, FineUI.Icon)
+            nodeRP.Icon = FineUI.Icon.Folder
             nodeRP.SingleClickExpand = True
             nodeRP.NodeID = "rp-" & strRD
             ' Same lower-case ID rule as the other trees; the lookup below depends on it.
@@ -537,7 +537,7 @@ Partial Public Class frmProgressReport
                 nodeID = New FineUI.TreeNode
                 ' Risks have no second date, so the child text leads with the row ID.
                 nodeID.Text = strRowID & ": " & strRowTitle
-                nodeID.Icon = CType(883, FineUI.Icon)
+                nodeID.Icon = FineUI.Icon.Folder
                 nodeID.SingleClickExpand = True
                 nodeID.NodeID = "id-" & strRowID
                 nodeID.AutoPostBack = True
@@ -613,7 +613,7 @@ Partial Public Class frmProgressReport
 
             nodeRP = New FineUI.TreeNode
             nodeRP.Text = strRD
-            nodeRP.Icon = CType(883, FineUI.Icon)
+            nodeRP.Icon = FineUI.Icon.Folder
             nodeRP.SingleClickExpand = True
             nodeRP.NodeID = "rp-" & strRD
             ' Same lower-case ID rule; NodeFind below must match it.
@@ -647,7 +647,7 @@ Partial Public Class frmProgressReport
             If TypeName(nodeRP) <> "Nothing" Then
                 nodeID = New FineUI.TreeNode
                 nodeID.Text = strRowID & ": " & strRowTitle
-                nodeID.Icon = CType(883, FineUI.Icon)
+                nodeID.Icon = FineUI.Icon.Folder
                 nodeID.SingleClickExpand = True
                 nodeID.NodeID = "id-" & strRowID
                 nodeID.AutoPostBack = True

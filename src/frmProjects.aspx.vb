@@ -32,22 +32,22 @@ Partial Public Class frmProjects
         Dim arData As List(Of String)
 
         'Comments toolbar
-        cmdApplyComment = clsFineUI.ToolBar.AddButton(tblComment, "cmdApplyComment", "Add Comment", CType(1, Icon), "", "Add a comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        cmdCancelComment = clsFineUI.ToolBar.AddButton(tblComment, "cmdCancelComment", "Cancel", CType(283, Icon), "", "Cancel the comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        cmdApplyComment = clsFineUI.ToolBar.AddButton(tblComment, "cmdApplyComment", "Add Comment", Icon.Accept, "", "Add a comment", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        cmdCancelComment = clsFineUI.ToolBar.AddButton(tblComment, "cmdCancelComment", "Cancel", Icon.Cancel, "", "Cancel the comment", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
 
         clsFineUI.ToolBar.AddFill(Me.tblImport)
         'Upload toolbar
-        cmdApplyUpload = clsFineUI.ToolBar.AddButton(tblImport, "cmdApplyUpload", "Upload", CType(1, Icon), "", "Upload File", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        cmdCancelUpload = clsFineUI.ToolBar.AddButton(tblImport, "cmdCancelUpload", "Cancel", CType(283, Icon), "", "Cancel upload", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        cmdApplyUpload = clsFineUI.ToolBar.AddButton(tblImport, "cmdApplyUpload", "Upload", Icon.Accept, "", "Upload File", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        cmdCancelUpload = clsFineUI.ToolBar.AddButton(tblImport, "cmdCancelUpload", "Cancel", Icon.Cancel, "", "Cancel upload", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
 
 
         'Central region left hand toolbar
-        btNew = clsFineUI.ToolBar.AddButton(tblLeft, "buttNew", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btEdit = clsFineUI.ToolBar.AddButton(tblLeft, "buttEdit", "Edit", Icon.None, "~/images/edit16.gif", "Edit record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btClone = clsFineUI.ToolBar.AddButton(tblLeft, "buttClone", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btDelete = clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttDelete", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btReport = clsFineUI.ToolBar.AddButton(tblLeft, "buttReport", "Report", Icon.None, "~/images/report16.gif", "View all records", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btUpload = clsFineUI.ToolBar.AddButton(tblLeft, "btUpload", "Upload", CType(884, Icon), "", "Upload file", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btNew = clsFineUI.ToolBar.AddButton(tblLeft, "buttNew", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btEdit = clsFineUI.ToolBar.AddButton(tblLeft, "buttEdit", "Edit", Icon.None, "~/images/edit16.gif", "Edit record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btClone = clsFineUI.ToolBar.AddButton(tblLeft, "buttClone", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btDelete = clsFineUI.ToolBar.AddSplitButton(tblLeft, "buttDelete", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btReport = clsFineUI.ToolBar.AddButton(tblLeft, "buttReport", "Report", Icon.None, "~/images/report16.gif", "View all records", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btUpload = clsFineUI.ToolBar.AddButton(tblLeft, "btUpload", "Upload", Icon.FolderAdd, "", "Upload file", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
         clsFineUI.ToolBar.AddFill(tblLeft)
 
         strPortfolio = SQLCompact.GetParameter("Portfolio")
@@ -60,15 +60,15 @@ Partial Public Class frmProjects
         clsFineUI.ComboBox.AddList(cboGroupFilter, arData, True, True)
 
         'Centre region top hand toolbar
-        btNew1 = clsFineUI.ToolBar.AddButton(tblCenter, "buttNew1", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btSave = clsFineUI.ToolBar.AddButton(tblCenter, "buttSave", "Save", Icon.None, "~/images/save16.gif", "Save record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btClone1 = clsFineUI.ToolBar.AddButton(tblCenter, "buttClone1", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btDelete1 = clsFineUI.ToolBar.AddButton(tblCenter, "buttDelete1", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btLike1 = clsFineUI.ToolBar.AddButton(tblCenter, "btLike1", "", Icon.None, "~/images/like.gif", "I like", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btComment1 = clsFineUI.ToolBar.AddButton(tblCenter, "btComment1", "", Icon.None, "~/images/commentt16.gif", "Add a comment", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btNew1 = clsFineUI.ToolBar.AddButton(tblCenter, "buttNew1", "New", Icon.None, "~/images/newsomething16.gif", "Add a new record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btSave = clsFineUI.ToolBar.AddButton(tblCenter, "buttSave", "Save", Icon.None, "~/images/save16.gif", "Save record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btClone1 = clsFineUI.ToolBar.AddButton(tblCenter, "buttClone1", "Clone", Icon.None, "~/images/taborder16.gif", "Clone record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btDelete1 = clsFineUI.ToolBar.AddButton(tblCenter, "buttDelete1", "Delete", Icon.None, "~/images/deletex16.gif", "Delete record", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btLike1 = clsFineUI.ToolBar.AddButton(tblCenter, "btLike1", "", Icon.None, "~/images/like.gif", "I like", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btComment1 = clsFineUI.ToolBar.AddButton(tblCenter, "btComment1", "", Icon.None, "~/images/commentt16.gif", "Add a comment", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
         clsFineUI.ToolBar.AddFill(tblCenter)
-        btPreviousProject = clsFineUI.ToolBar.AddButton(tblCenter, "btPreviousProject", "", CType(1300, Icon), "", "View previous project", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
-        btNextProject = clsFineUI.ToolBar.AddButton(tblCenter, "btNextProject", "", CType(1116, Icon), "", "View next project", "", "", CType(3, IconAlign), CType(0, ButtonSize), CType(0, ArrowAlign))
+        btPreviousProject = clsFineUI.ToolBar.AddButton(tblCenter, "btPreviousProject", "", Icon.PreviousGreen, "", "View previous project", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
+        btNextProject = clsFineUI.ToolBar.AddButton(tblCenter, "btNextProject", "", Icon.NextGreen, "", "View next project", "", "", IconAlign.Left, ButtonSize.Small, ArrowAlign.Right)
 
         btSave.ValidateForms = {"SimpleForm1"}
 
@@ -230,7 +230,7 @@ Partial Public Class frmProjects
 
         Searchfor = Trim(btSearch.Text)
         If Len(Searchfor) = 0 Then
-            clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 
@@ -250,7 +250,7 @@ Partial Public Class frmProjects
         arID = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         i = arID.Count - 1
         If i < 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to delete first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to delete first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 
@@ -268,7 +268,7 @@ Partial Public Class frmProjects
         arID = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         i = arID.Count - 1
         If i <> 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to edit first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to edit first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 
@@ -279,7 +279,7 @@ Partial Public Class frmProjects
     Private Sub btDelete1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btDelete1.Click
         StrID = txtBID.Text
         If Len(StrID) = 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to delete it. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to delete it. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
         Delete(StrID)
@@ -301,7 +301,7 @@ Partial Public Class frmProjects
         arID = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         i = arID.Count - 1
         If i < 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 
@@ -323,7 +323,7 @@ Partial Public Class frmProjects
         strRecordName = clsDL.ReadSetting("RecordName")
 
         If Len(strRecordID) = 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select a record first to comment on it. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 
@@ -338,7 +338,7 @@ Partial Public Class frmProjects
         arID = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         i = arID.Count - 1
         If i <> 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 
@@ -366,7 +366,7 @@ Partial Public Class frmProjects
         arID = clsFineUI.Grid.SelectedRowID(grdViews, ";")
         i = arID.Count - 1
         If i <> 0 Then
-            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to clone first. Please select a record.", CType(0, MessageBoxIcon), "")
+            clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to clone first. Please select a record.", MessageBoxIcon.Information, "")
             Exit Sub
         End If
 

@@ -38,7 +38,7 @@ Partial Public Class frmRICImpact
         clsFineUI.ToolBar.AddSeparator(tblBottom)
         clsFineUI.ToolBar.AddText(tblBottom, "txtImport", "Import")
         FileToUpload = clsFineUI.ToolBar.AddFileUpload(tblBottom, "FileToUpload", "Import RIC Impact file", 200)
-        btUpload = clsFineUI.ToolBar.AddButton(tblBottom, "btUpload", "Upload", CType(884, Icon), "", "Upload file", "", "", IconAlign.Top, ButtonSize.Small, ArrowAlign.Right)
+        btUpload = clsFineUI.ToolBar.AddButton(tblBottom, "btUpload", "Upload", Icon.FolderAdd, "", "Upload file", "", "", IconAlign.Top, ButtonSize.Small, ArrowAlign.Right)
 
 
         Me.btSave.ValidateForms = New String() {"SimpleForm1"}

@@ -33,8 +33,8 @@ Partial Class frmWorkstream
     Private WithEvents btNextWorkstream As FineUI.Button
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        cmdApplyComment = clsFineUI.ToolBar.AddButton(tblComment, "cmdApplyComment", "Add Comment", CType(1, FineUI.Icon), "", "Add a comment")
-        cmdCancelComment = clsFineUI.ToolBar.AddButton(tblComment, "cmdCancelComment", "Cancel", CType(283, FineUI.Icon), "", "Cancel the comment")
+        cmdApplyComment = clsFineUI.ToolBar.AddButton(tblComment, "cmdApplyComment", "Add Comment", FineUI.Icon.Accept, "", "Add a comment")
+        cmdCancelComment = clsFineUI.ToolBar.AddButton(tblComment, "cmdCancelComment", "Cancel", FineUI.Icon.Cancel, "", "Cancel the comment")
 
         btNew = clsFineUI.ToolBar.AddButton(tblLeft, "buttNew", "New", , "~/images/newsomething16.gif", "Add a new record")
         btEdit = clsFineUI.ToolBar.AddButton(tblLeft, "buttEdit", "Edit", , "~/images/edit16.gif", "Edit record")
@@ -55,8 +55,8 @@ Partial Class frmWorkstream
         btLike1 = clsFineUI.ToolBar.AddButton(tblCenter, "btLike1", "", , "~/images/like.gif", "I like")
         btComment1 = clsFineUI.ToolBar.AddButton(tblCenter, "btComment1", "", , "~/images/commentt16.gif", "Add a comment")
         clsFineUI.ToolBar.AddFill(tblCenter)
-        btPreviousWorkstream = clsFineUI.ToolBar.AddButton(tblCenter, "btPreviousProject", "", CType(1300, FineUI.Icon), "", "View previous work stream")
-        btNextWorkstream = clsFineUI.ToolBar.AddButton(tblCenter, "btNextProject", "", CType(1116, FineUI.Icon), "", "View next work stream")
+        btPreviousWorkstream = clsFineUI.ToolBar.AddButton(tblCenter, "btPreviousProject", "", FineUI.Icon.PreviousGreen, "", "View previous work stream")
+        btNextWorkstream = clsFineUI.ToolBar.AddButton(tblCenter, "btNextProject", "", FineUI.Icon.NextGreen, "", "View next work stream")
 
         btSave.ValidateForms = New String() {"SimpleForm1"}
         StrAction = LCase(WebSite.GetQueryValue("action"))
