@@ -205,7 +205,7 @@ Public Class frmApprovalStatus
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", MessageBoxIcon.Information, "")
             Return
         End If
-        clsFineUI.GotoPage("frmApprovalStatus.aspx?action=search&searchfor=" & System.Web.HttpUtility.UrlEncode(strText), True)
+        clsFineUI.GotoPage("frmApprovalStatus.aspx?action=search&searchfor=" & Server.UrlEncode(strText), True)
     End Sub
     Private Sub cmdCancelComment_Click(sender As Object, e As EventArgs) Handles cmdCancelComment.Click
         frmComment.Hidden = True

@@ -187,7 +187,7 @@ Public Class frmDocumentType
             Exit Sub
         End If
 
-        clsFineUI.GotoPage("frmDocumentType.aspx?action=search&searchfor=" & Uri.EscapeDataString(StrSearchFor), True)
+        clsFineUI.GotoPage("frmDocumentType.aspx?action=search&searchfor=" & Server.UrlEncode(StrSearchFor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As EventArgs) Handles cmdCancelComment.Click

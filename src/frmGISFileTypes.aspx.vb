@@ -202,7 +202,7 @@ Partial Public Class frmGISFileTypes
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", FineUI.MessageBoxIcon.Error)
             Return
         End If
-        clsFineUI.GotoPage("frmGISFileTypes.aspx?action=search&searchfor=" & System.Web.HttpUtility.UrlEncode(str), True)
+        clsFineUI.GotoPage("frmGISFileTypes.aspx?action=search&searchfor=" & Server.UrlEncode(str), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As EventArgs) Handles cmdCancelComment.Click

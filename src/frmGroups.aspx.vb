@@ -129,7 +129,7 @@ Partial Public Class frmGroups
             Return
         End If
 
-        clsFineUI.GotoPage("frmGroups.aspx?action=search&searchfor=" & Uri.EscapeDataString(StrSearch))
+        clsFineUI.GotoPage("frmGroups.aspx?action=search&searchfor=" & Server.UrlEncode(StrSearch))
     End Sub
 
     Private Sub btDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btDelete.Click

@@ -196,7 +196,7 @@ Public Partial Class frmProjectCategory
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!", MessageBoxIcon.Information, "")
             Return
         End If
-        clsFineUI.GotoPage("frmProjectCategory.aspx?action=search&searchfor=" & System.Web.HttpUtility.UrlEncode(StrSearchFor), True)
+        clsFineUI.GotoPage("frmProjectCategory.aspx?action=search&searchfor=" & Server.UrlEncode(StrSearchFor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As EventArgs) Handles cmdCancelComment.Click

@@ -196,7 +196,7 @@ Partial Public Class frmProjectStage
         If Len(tmp) = 0 Then
             clsFineUI.MyMsgBox("Search Error", "Please enter a search string first!")
         Else
-            clsFineUI.GotoPage("frmProjectStage.aspx?action=search&searchfor=" & HttpUtility.UrlEncode(tmp))
+            clsFineUI.GotoPage("frmProjectStage.aspx?action=search&searchfor=" & Server.UrlEncode(tmp))
         End If
 
     End Sub

@@ -234,7 +234,7 @@ Partial Public Class frmProjects
             Exit Sub
         End If
 
-        clsFineUI.GotoPage("frmProjects.aspx?action=search&searchfor=" & System.Web.HttpUtility.UrlEncode(Searchfor), True)
+        clsFineUI.GotoPage("frmProjects.aspx?action=search&searchfor=" & Server.UrlEncode(Searchfor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCancelComment.Click

@@ -220,7 +220,7 @@ Partial Public Class frmRICImpact
             Exit Sub
         End If
 
-        clsFineUI.GotoPage("frmRICImpact.aspx?action=search&searchfor=" & System.Web.HttpUtility.UrlEncode(s), True)
+        clsFineUI.GotoPage("frmRICImpact.aspx?action=search&searchfor=" & Server.UrlEncode(s), True)
 
     End Sub
 

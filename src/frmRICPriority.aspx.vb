@@ -196,7 +196,7 @@ Public Class frmRICPriority
             Exit Sub
         End If
 
-        clsFineUI.GotoPage("frmRICPriority.aspx?action=search&searchfor=" + System.Web.HttpUtility.UrlEncode(StrSearchFor), True)
+        clsFineUI.GotoPage("frmRICPriority.aspx?action=search&searchfor=" + Server.UrlEncode(StrSearchFor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As System.EventArgs) Handles cmdCancelComment.Click

@@ -227,7 +227,7 @@ Public Class frmRICStatus
             Exit Sub
         End If
 
-        clsFineUI.GotoPage("frmRICStatus.aspx?action=search&searchfor=" & System.Web.HttpUtility.UrlEncode(StrSearchFor), True)
+        clsFineUI.GotoPage("frmRICStatus.aspx?action=search&searchfor=" & Server.UrlEncode(StrSearchFor), True)
     End Sub
 
     Private Sub cmdCancelComment_Click(sender As Object, e As System.EventArgs) Handles cmdCancelComment.Click
