@@ -247,19 +247,19 @@ Public Class frmDecisionType
 
         Dim StrList As String
 
-        Dim alTimes As New List(Of String)
+        Dim alSelectedIDs As New List(Of String)
         Dim intRecords As Integer
 
-        alTimes = clsFineUI.Grid.SelectedRowID(Me.grdViews, ";")
+        alSelectedIDs = clsFineUI.Grid.SelectedRowID(Me.grdViews, ";")
 
-        intRecords = alTimes.Count - 1
+        intRecords = alSelectedIDs.Count - 1
 
         If intRecords < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to delete first. Please select a record.")
             Exit Sub
         End If
 
-        StrList = clsDL.ListToString(alTimes, ";")
+        StrList = clsDL.ListToString(alSelectedIDs, ";")
 
         clsDL.SaveSetting("action", "deleterecord")
         clsDL.SaveSetting("id", StrList)
@@ -268,19 +268,19 @@ Public Class frmDecisionType
     End Sub
 
     Private Sub btEdit_Click(sender As Object, e As EventArgs) Handles btEdit.Click
-        Dim alTimes As New List(Of String)
+        Dim alSelectedIDs As New List(Of String)
         Dim intRecords As Integer
 
-        alTimes = clsFineUI.Grid.SelectedRowID(Me.grdViews, ";")
+        alSelectedIDs = clsFineUI.Grid.SelectedRowID(Me.grdViews, ";")
 
-        intRecords = alTimes.Count - 1
+        intRecords = alSelectedIDs.Count - 1
 
         If intRecords <> 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to edit first. Please select a record.")
             Exit Sub
         End If
 
-        StrID = alTimes(0).ToString
+        StrID = alSelectedIDs(0).ToString
 
         Edit(StrID)
     End Sub
@@ -309,19 +309,19 @@ Public Class frmDecisionType
 
     Private Sub btLike_Click(sender As Object, e As EventArgs) Handles btLike.Click
 
-        Dim alTimes As New List(Of String)
+        Dim alSelectedIDs As New List(Of String)
         Dim intRecords As Integer
 
-        alTimes = clsFineUI.Grid.SelectedRowID(Me.grdViews, ";")
+        alSelectedIDs = clsFineUI.Grid.SelectedRowID(Me.grdViews, ";")
 
-        intRecords = alTimes.Count - 1
+        intRecords = alSelectedIDs.Count - 1
 
         If intRecords < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Exit Sub
         End If
 
-        StrID = clsDL.ListToString(alTimes, ";")
+        StrID = clsDL.ListToString(alSelectedIDs, ";")
 
         clsLikes.Likes(StrID, ";", "Decision Type", "", 0, "")
     End Sub
@@ -346,19 +346,19 @@ Public Class frmDecisionType
 
     Private Sub btComment_Click(sender As Object, e As EventArgs) Handles btComment.Click
 
-        Dim alTimes As New List(Of String)
+        Dim alSelectedIDs As New List(Of String)
         Dim intRecords As Integer
 
-        alTimes = clsFineUI.Grid.SelectedRowID(Me.grdViews, ";")
+        alSelectedIDs = clsFineUI.Grid.SelectedRowID(Me.grdViews, ";")
 
-        intRecords = alTimes.Count - 1
+        intRecords = alSelectedIDs.Count - 1
 
         If intRecords <> 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Exit Sub
         End If
 
-        StrID = clsDL.ListToString(alTimes, ";")
+        StrID = clsDL.ListToString(alSelectedIDs, ";")
 
         clsDL.SaveSetting("RecordID", StrID)
         clsDL.SaveSetting("RecordName", clsDL.MvField(clsFineUI.Grid.GetRow(Me.grdViews, Me.grdViews.SelectedRowIndex, clsDL.VM, True), 2, clsDL.VM))
@@ -381,19 +381,19 @@ Public Class frmDecisionType
     End Sub
     Private Sub btClone_Click(sender As Object, e As EventArgs) Handles btClone.Click
 
-        Dim alTimes As New List(Of String)
+        Dim alSelectedIDs As New List(Of String)
         Dim intRecords As Integer
 
-        alTimes = clsFineUI.Grid.SelectedRowID(Me.grdViews, ";")
+        alSelectedIDs = clsFineUI.Grid.SelectedRowID(Me.grdViews, ";")
 
-        intRecords = alTimes.Count - 1
+        intRecords = alSelectedIDs.Count - 1
 
         If intRecords <> 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to clone first. Please select a record.")
             Exit Sub
         End If
 
-        StrID = alTimes(0).ToString
+        StrID = alSelectedIDs(0).ToString
         Clone(StrID)
     End Sub
 

@@ -160,14 +160,14 @@ Partial Public Class frmDocumentStatus
     End Sub
 
     Sub DeleteRecords()
-        Dim strActioner, StrID As String
+        Dim strDeleteAction, StrID As String
         Dim intCnt, intRecords As Integer
         Dim aryIDs(-1) As String
 
-        strActioner = clsDL.ReadSetting("Action")
+        strDeleteAction = clsDL.ReadSetting("Action")
         StrID = clsDL.ReadSetting("ID")
 
-        Select Case strActioner
+        Select Case strDeleteAction
             Case "delete"
                 clsDocumentStatus.DeleteByID(StrID)
             Case "deleterecords"

@@ -98,21 +98,21 @@ Partial Public Class frmGroups
     Private Sub DeleteRecords()
         Dim i As Integer
         Dim StrValue As String
-        Dim StrDelID As String = clsDL.ReadSetting("Action")
+        Dim StrDeleteAction As String = clsDL.ReadSetting("Action")
         Dim StrIDs As String = clsDL.ReadSetting("ID")
 
-        Dim intPosition As Integer
-        Dim arrScreens(-1) As String
+        Dim intCount As Integer
+        Dim arrIDs(-1) As String
 
-        Select Case StrDelID
+        Select Case StrDeleteAction
             Case "delete"
                 clsGroups.DeleteByID(StrIDs)
             Case "deletefile"
                 clsGroups.DeleteForFile(StrIDs)
             Case "deleterecords"
-                intPosition = clsDL.StrParse(arrScreens, StrIDs, ";")
-                For i = 1 To intPosition
-                    StrValue = arrScreens(i)
+                intCount = clsDL.StrParse(arrIDs, StrIDs, ";")
+                For i = 1 To intCount
+                    StrValue = arrIDs(i)
                     clsGroups.DeleteByID(StrValue)
                 Next
         End Select

@@ -204,30 +204,30 @@ Public Partial Class frmProjectCategory
     End Sub
 
     Private Sub btDelete_Click(sender As Object, e As EventArgs) Handles btDelete.Click
-        Dim range As Integer
-        Dim lstNames As List(Of String) = New List(Of String)
-        lstNames = clsFineUI.Grid.SelectedRowID(grdViews, ";")
-        range = lstNames.Count - 1
-        If range < 0 Then
+        Dim lastIndex As Integer
+        Dim lstIDs As List(Of String) = New List(Of String)
+        lstIDs = clsFineUI.Grid.SelectedRowID(grdViews, ";")
+        lastIndex = lstIDs.Count - 1
+        If lastIndex < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to delete first. Please select a record.", MessageBoxIcon.Information, "")
             Return
         End If
-        Dim strNames As String = clsDL.ListToString(lstNames, ";")
+        Dim strIDs As String = clsDL.ListToString(lstIDs, ";")
         clsDL.SaveSetting("action", "deleterecord")
-        clsDL.SaveSetting("id", strNames)
-        clsFineUI.GotoPage("frmProjectCategory.aspx?action=deleterecords&id=" & strNames, True)
+        clsDL.SaveSetting("id", strIDs)
+        clsFineUI.GotoPage("frmProjectCategory.aspx?action=deleterecords&id=" & strIDs, True)
     End Sub
 
     Private Sub btEdit_Click(sender As Object, e As EventArgs) Handles btEdit.Click
-        Dim range As Integer
-        Dim lstNames As List(Of String) = New List(Of String)
-        lstNames = clsFineUI.Grid.SelectedRowID(grdViews, ";")
-        range = lstNames.Count - 1
-        If range <> 0 Then
+        Dim lastIndex As Integer
+        Dim lstIDs As List(Of String) = New List(Of String)
+        lstIDs = clsFineUI.Grid.SelectedRowID(grdViews, ";")
+        lastIndex = lstIDs.Count - 1
+        If lastIndex <> 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to edit first. Please select a record.", MessageBoxIcon.Information, "")
             Return
         End If
-        StrID = lstNames.Item(0).ToString
+        StrID = lstIDs.Item(0).ToString
         Edit(StrID)
     End Sub
 
@@ -249,15 +249,15 @@ Public Partial Class frmProjectCategory
     End Sub
 
     Private Sub btLike_Click(sender As Object, e As EventArgs) Handles btLike.Click
-        Dim range As Integer
-        Dim lstNames As List(Of String) = New List(Of String)
-        lstNames = clsFineUI.Grid.SelectedRowID(grdViews, ";")
-        range = lstNames.Count - 1
-        If range <> 0 Then
+        Dim lastIndex As Integer
+        Dim lstIDs As List(Of String) = New List(Of String)
+        lstIDs = clsFineUI.Grid.SelectedRowID(grdViews, ";")
+        lastIndex = lstIDs.Count - 1
+        If lastIndex <> 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", MessageBoxIcon.Information, "")
             Return
         End If
-        StrID = clsDL.ListToString(lstNames, ";")
+        StrID = clsDL.ListToString(lstIDs, ";")
         clsLikes.Likes(StrID, ";", "Project Category", "", 0, "")
     End Sub
 
@@ -284,15 +284,15 @@ Public Partial Class frmProjectCategory
     End Sub
 
     Private Sub btComment_Click(sender As Object, e As EventArgs) Handles btComment.Click
-        Dim range As Integer
-        Dim lstNames As List(Of String) = New List(Of String)
-        lstNames = clsFineUI.Grid.SelectedRowID(grdViews, ";")
-        range = lstNames.Count - 1
-        If range <> 0 Then
+        Dim lastIndex As Integer
+        Dim lstIDs As List(Of String) = New List(Of String)
+        lstIDs = clsFineUI.Grid.SelectedRowID(grdViews, ";")
+        lastIndex = lstIDs.Count - 1
+        If lastIndex <> 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.", MessageBoxIcon.Information, "")
             Return
         End If
-        StrID = clsDL.ListToString(lstNames, ";")
+        StrID = clsDL.ListToString(lstIDs, ";")
         clsDL.SaveSetting("RecordID", StrID)
         Dim strRow As String = clsFineUI.Grid.GetRow(grdViews, grdViews.SelectedRowIndex, clsDL.VM, True)
         clsDL.SaveSetting("RecordName", clsDL.MvField(strRow, 2, clsDL.VM))
@@ -307,15 +307,15 @@ Public Partial Class frmProjectCategory
     End Sub
 
     Private Sub btClone_Click(sender As Object, e As EventArgs) Handles btClone.Click
-        Dim range As Integer
-        Dim lstNames As List(Of String) = New List(Of String)
-        lstNames = clsFineUI.Grid.SelectedRowID(grdViews, ";")
-        range = lstNames.Count - 1
-        If range <> 0 Then
+        Dim lastIndex As Integer
+        Dim lstIDs As List(Of String) = New List(Of String)
+        lstIDs = clsFineUI.Grid.SelectedRowID(grdViews, ";")
+        lastIndex = lstIDs.Count - 1
+        If lastIndex <> 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to clone first. Please select a record.", MessageBoxIcon.Information, "")
             Return
         End If
-        StrID = lstNames.Item(0).ToString
+        StrID = lstIDs.Item(0).ToString
         Clone(StrID)
     End Sub
 

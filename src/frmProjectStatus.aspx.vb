@@ -205,11 +205,11 @@ Public Class frmProjectStatus
     Private Sub btDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btDelete.Click
         Dim IDList As New List(Of String)
         Dim IDString As String
-        Dim EndRow As Integer
+        Dim LastIndex As Integer
 
         IDList = clsFineUI.Grid.SelectedRowID(grdViews, ";")
-        EndRow = IDList.Count - 1
-        If EndRow < 0 Then
+        LastIndex = IDList.Count - 1
+        If LastIndex < 0 Then
             MyMsgBox("Record Error", "You have to select at least 1 record to delete first. Please select a record.")
             Exit Sub
         End If
@@ -221,11 +221,11 @@ Public Class frmProjectStatus
 
     Private Sub btEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btEdit.Click
         Dim IDs As New List(Of String)
-        Dim EndRow As Integer
+        Dim LastIndex As Integer
 
         IDs = clsFineUI.Grid.SelectedRowID(grdViews, ";")
-        EndRow = IDs.Count - 1
-        If EndRow <> 0 Then
+        LastIndex = IDs.Count - 1
+        If LastIndex <> 0 Then
             MyMsgBox("Record Error", "You have to select at least 1 record to edit first. Please select a record.")
             Exit Sub
         End If
@@ -252,11 +252,11 @@ Public Class frmProjectStatus
 
     Private Sub btLike_Click(sender As Object, e As EventArgs) Handles btLike.Click
         Dim IDs As New List(Of String)
-        Dim EndRow As Integer
+        Dim LastIndex As Integer
 
         IDs = clsFineUI.Grid.SelectedRowID(grdViews, ";")
-        EndRow = IDs.Count - 1
-        If EndRow <> 0 Then
+        LastIndex = IDs.Count - 1
+        If LastIndex <> 0 Then
             MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Exit Sub
         End If
@@ -283,11 +283,11 @@ Public Class frmProjectStatus
 
     Private Sub btComment_Click(sender As Object, e As EventArgs) Handles btComment.Click
         Dim IDs As New List(Of String)
-        Dim EndRow As Integer
+        Dim LastIndex As Integer
 
         IDs = clsFineUI.Grid.SelectedRowID(grdViews, ";")
-        EndRow = IDs.Count - 1
-        If EndRow <> 0 Then
+        LastIndex = IDs.Count - 1
+        If LastIndex <> 0 Then
             MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Exit Sub
         End If
@@ -306,11 +306,11 @@ Public Class frmProjectStatus
 
     Private Sub btClone_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btClone.Click
         Dim IDs As New List(Of String)
-        Dim EndRow As Integer
+        Dim LastIndex As Integer
 
         IDs = clsFineUI.Grid.SelectedRowID(grdViews, ";")
-        EndRow = IDs.Count - 1
-        If EndRow <> 0 Then
+        LastIndex = IDs.Count - 1
+        If LastIndex <> 0 Then
             MyMsgBox("Record Error", "You have to select at least 1 record to clone first. Please select a record.")
             Exit Sub
         End If

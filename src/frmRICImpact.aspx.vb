@@ -182,16 +182,16 @@ Partial Public Class frmRICImpact
 #Region "Report Commands.."
 
     Public Sub DeleteRecords()
-        Dim StrIDs As String
+        Dim StrDeleteAction As String
         Dim StrID As String
         Dim Count As Integer
         Dim IDs() As String
 
-        StrIDs = clsDL.ReadSetting("Action")
+        StrDeleteAction = clsDL.ReadSetting("Action")
         StrID = clsDL.ReadSetting("ID")
         ReDim IDs(-1)
 
-        Select Case StrIDs
+        Select Case StrDeleteAction
             Case "delete"
                 clsRICImpact.DeleteByID(StrID)
 

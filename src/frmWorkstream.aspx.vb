@@ -214,14 +214,14 @@ Partial Class frmWorkstream
     End Sub
 
     Private Sub btDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btDelete.Click
-        Dim row As Integer
+        Dim lastIndex As Integer
         Dim strAllID As String
         Dim l As New List(Of String)
         l = clsFineUI.Grid.SelectedRowID(grdViews, ";")
 
-        row = l.Count - 1
+        lastIndex = l.Count - 1
 
-        If row < 0 Then
+        If lastIndex < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to delete first. Please select a record.")
             Return
         Else
@@ -234,13 +234,13 @@ Partial Class frmWorkstream
     End Sub
 
     Private Sub btEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btEdit.Click
-        Dim row As Integer
+        Dim lastIndex As Integer
         Dim l As New List(Of String)
         l = clsFineUI.Grid.SelectedRowID(grdViews, ";")
 
-        row = l.Count - 1
+        lastIndex = l.Count - 1
 
-        If row <> 0 Then
+        If lastIndex <> 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to edit first. Please select a record.")
             Return
         Else
@@ -268,12 +268,12 @@ Partial Class frmWorkstream
     End Sub
 
     Private Sub btLike_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btLike.Click
-        Dim row As Integer
+        Dim lastIndex As Integer
         Dim l As New List(Of String)
         l = clsFineUI.Grid.SelectedRowID(grdViews, ";")
 
-        row = l.Count - 1
-        If row < 0 Then
+        lastIndex = l.Count - 1
+        If lastIndex < 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Return
         Else
@@ -298,12 +298,12 @@ Partial Class frmWorkstream
     End Sub
 
     Private Sub btComment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btComment.Click
-        Dim row As Integer
+        Dim lastIndex As Integer
         Dim l As New List(Of String)
         l = clsFineUI.Grid.SelectedRowID(grdViews, ";")
 
-        row = l.Count - 1
-        If row <> 0 Then
+        lastIndex = l.Count - 1
+        If lastIndex <> 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to comment on first. Please select a record.")
             Return
         Else
@@ -321,12 +321,12 @@ Partial Class frmWorkstream
         frmComment.Hidden = False
     End Sub
     Private Sub btClone_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btClone.Click
-        Dim row As Integer
+        Dim lastIndex As Integer
         Dim l As New List(Of String)
         l = clsFineUI.Grid.SelectedRowID(grdViews, ";")
 
-        row = l.Count - 1
-        If row <> 0 Then
+        lastIndex = l.Count - 1
+        If lastIndex <> 0 Then
             clsFineUI.MyMsgBox("Record Error", "You have to select at least 1 record to clone first. Please select a record.")
             Return
         Else
