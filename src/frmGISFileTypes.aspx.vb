@@ -371,13 +371,13 @@ Partial Public Class frmGISFileTypes
     Protected Sub grdViews_RowCommand(sender As Object, e As FineUI.GridCommandEventArgs) Handles grdViews.RowCommand
         Dim strCommand As String = e.CommandName
         Dim StrID As String
-        Dim StrBy As String
+        Dim StrRecordID As String
         Dim StrRecordName As String
         Dim strActualRow As String
 
         StrID = clsFineUI.Grid.RowID(grdViews, e.RowIndex)
         strActualRow = clsFineUI.Grid.GetRow(grdViews, e.RowIndex)
-        StrBy = ""
+        StrRecordID = ""
         StrRecordName = ""
 
         Select Case strCommand.ToLower
@@ -388,13 +388,13 @@ Partial Public Class frmGISFileTypes
             Case "delete"
                 Me.Delete(StrID)
             Case "like"
-                StrBy = clsDL.MvField(strActualRow, 1)
+                StrRecordID = clsDL.MvField(strActualRow, 1)
                 StrRecordName = clsDL.MvField(strActualRow, 2)
-                clsLikes.Likes(StrBy, ";", "GIS FileTypes", StrRecordName)
+                clsLikes.Likes(StrRecordID, ";", "GIS FileTypes", StrRecordName)
             Case "comment"
-                StrBy = clsDL.MvField(strActualRow, 1)
+                StrRecordID = clsDL.MvField(strActualRow, 1)
                 StrRecordName = clsDL.MvField(strActualRow, 2)
-                clsDL.SetParameter("RecordID", StrBy)
+                clsDL.SetParameter("RecordID", StrRecordID)
                 clsDL.SetParameter("RecordName", StrRecordName)
                 frmComment.Hidden = False
             Case "dislike"

@@ -367,16 +367,16 @@ Public Class frmGISProjects
         Dim sCmd As String = e.CommandName
 
         Dim RecordID As String
-        Dim UserName As String
+        Dim ItemName As String
 
         Dim Rec As String
-        Dim UserID As String
+        Dim ItemID As String
 
         RecordID = clsFineUI.Grid.RowID(grdViews, e.RowIndex)
         Rec = clsFineUI.Grid.GetRow(grdViews, e.RowIndex, clsDL.VM, True)
 
-        UserID = ""
-        UserName = ""
+        ItemID = ""
+        ItemName = ""
 
         Select Case sCmd.ToLower()
             Case "edit"
@@ -389,16 +389,16 @@ Public Class frmGISProjects
                 Delete(RecordID)
 
             Case "like"
-                UserID = clsDL.MvField(Rec, 1)
-                UserName = clsDL.MvField(Rec, 2)
-                clsLikes.Likes(UserID, ";", "GIS Projects", UserName)
+                ItemID = clsDL.MvField(Rec, 1)
+                ItemName = clsDL.MvField(Rec, 2)
+                clsLikes.Likes(ItemID, ";", "GIS Projects", ItemName)
 
             Case "comment"
-                UserID = clsDL.MvField(Rec, 1)
-                UserName = clsDL.MvField(Rec, 2)
+                ItemID = clsDL.MvField(Rec, 1)
+                ItemName = clsDL.MvField(Rec, 2)
 
-                clsDL.SaveSetting("RecordID", UserID)
-                clsDL.SaveSetting("RecordName", UserName)
+                clsDL.SaveSetting("RecordID", ItemID)
+                clsDL.SaveSetting("RecordName", ItemName)
                 frmComment.Hidden = False
 
             Case "dislike"

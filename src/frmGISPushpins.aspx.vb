@@ -335,13 +335,13 @@ Partial Public Class frmGISPushpins
         Dim strRow As String
         Dim strCMD As String = e.CommandName
         Dim strID As String
-        Dim strUserID As String
-        Dim strUserName As String
+        Dim strRecordID As String
+        Dim strRecordName As String
         'show selected row data
         strID = clsFineUI.Grid.RowID(grdViews, e.RowIndex, 0)
         strRow = clsFineUI.Grid.GetRow(grdViews, e.RowIndex)
-        strUserID = ""
-        strUserName = ""
+        strRecordID = ""
+        strRecordName = ""
 
         Select Case strCMD.ToLower
             Case "edit"
@@ -351,14 +351,14 @@ Partial Public Class frmGISPushpins
             Case "delete"
                 Delete(strID)
             Case "like"
-                strUserID = clsDL.MvField(strRow, 1, clsDL.VM)
-                strUserName = clsDL.MvField(strRow, 2, clsDL.VM)
-                clsLikes.Likes(strUserID, ";", "GIS Pushpins", strUserName)
+                strRecordID = clsDL.MvField(strRow, 1, clsDL.VM)
+                strRecordName = clsDL.MvField(strRow, 2, clsDL.VM)
+                clsLikes.Likes(strRecordID, ";", "GIS Pushpins", strRecordName)
             Case "comment"
-                strUserID = clsDL.MvField(strRow, 1, clsDL.VM)
-                strUserName = clsDL.MvField(strRow, 2, clsDL.VM)
-                clsDL.SetParameter("RecordID", strUserID)
-                clsDL.SetParameter("RecordName", strUserName)
+                strRecordID = clsDL.MvField(strRow, 1, clsDL.VM)
+                strRecordName = clsDL.MvField(strRow, 2, clsDL.VM)
+                clsDL.SetParameter("RecordID", strRecordID)
+                clsDL.SetParameter("RecordName", strRecordName)
                 Me.frmComment.Hidden = False
             Case "dislike"
         End Select

@@ -285,20 +285,20 @@ Partial Public Class frmPortfolio
     End Sub
 
     Protected Sub grdViews_RowCommand(ByVal sender As Object, ByVal e As GridCommandEventArgs) Handles grdViews.RowCommand
-        Dim Strxid As String = e.CommandName
+        Dim StrCommand As String = e.CommandName
         Dim StrID As String = clsFineUI.Grid.RowID(Me.grdViews, e.RowIndex, 0)
         Dim Row As String
-        Dim UserID, UserName As String
+        Dim StrRecordID, StrRecordName As String
         Row = clsFineUI.Grid.GetRow(Me.grdViews, e.RowIndex, clsDL.VM, True)
 
-        UserID = ""
-        UserName = ""
+        StrRecordID = ""
+        StrRecordName = ""
 
-        Select Case Strxid.ToLower
+        Select Case StrCommand.ToLower
             Case "workingon"
-                UserID = clsDL.MvField(Row, 1, clsDL.VM)
-                UserName = clsDL.MvField(Row, 2, clsDL.VM)
-                SQLCompact.SetParameter("Portfolio", UserName)
+                StrRecordID = clsDL.MvField(Row, 1, clsDL.VM)
+                StrRecordName = clsDL.MvField(Row, 2, clsDL.VM)
+                SQLCompact.SetParameter("Portfolio", StrRecordName)
             Case "edit"
                 Edit(StrID)
             Case "clone"
@@ -306,14 +306,14 @@ Partial Public Class frmPortfolio
             Case "delete"
                 Delete(StrID)
             Case "like"
-                UserID = clsDL.MvField(Row, 1, clsDL.VM)
-                UserName = clsDL.MvField(Row, 2, clsDL.VM)
-                clsLikes.Likes(UserID, ";", "Portfolio", UserName)
+                StrRecordID = clsDL.MvField(Row, 1, clsDL.VM)
+                StrRecordName = clsDL.MvField(Row, 2, clsDL.VM)
+                clsLikes.Likes(StrRecordID, ";", "Portfolio", StrRecordName)
             Case "comment"
-                UserID = clsDL.MvField(Row, 1, clsDL.VM)
-                UserName = clsDL.MvField(Row, 2, clsDL.VM)
-                clsDL.SaveSetting("RecordID", UserID)
-                clsDL.SaveSetting("RecordName", UserName)
+                StrRecordID = clsDL.MvField(Row, 1, clsDL.VM)
+                StrRecordName = clsDL.MvField(Row, 2, clsDL.VM)
+                clsDL.SaveSetting("RecordID", StrRecordID)
+                clsDL.SaveSetting("RecordName", StrRecordName)
                 Me.frmComment.Hidden = False
             Case "dislike"
         End Select

@@ -330,12 +330,12 @@ Public Class frmProjectStatus
         Dim commandName As String = e.CommandName
         Dim StrID As String
         Dim StrRow As String
-        Dim StrASPNET As String
-        Dim StrFile As String
+        Dim StrRecordID As String
+        Dim StrRecordName As String
         StrID = clsFineUI.Grid.RowID(grdViews, e.RowIndex, 0)
         StrRow = clsFineUI.Grid.GetRow(grdViews, e.RowIndex, clsDL.VM, True)
-        StrASPNET = ""
-        StrFile = ""
+        StrRecordID = ""
+        StrRecordName = ""
         Select Case commandName.ToLower()
             Case "edit"
                 Edit(StrID)
@@ -344,14 +344,14 @@ Public Class frmProjectStatus
             Case "delete"
                 Delete(StrID)
             Case "like"
-                StrASPNET = clsDL.MvField(StrRow, 1, clsDL.VM)
-                StrFile = clsDL.MvField(StrRow, 2, clsDL.VM)
-                clsLikes.Likes(StrASPNET, ";", "Project Status", StrFile)
+                StrRecordID = clsDL.MvField(StrRow, 1, clsDL.VM)
+                StrRecordName = clsDL.MvField(StrRow, 2, clsDL.VM)
+                clsLikes.Likes(StrRecordID, ";", "Project Status", StrRecordName)
             Case "comment"
-                StrASPNET = clsDL.MvField(StrRow, 1, clsDL.VM)
-                StrFile = clsDL.MvField(StrRow, 2, clsDL.VM)
-                clsDL.SaveSetting("RecordID", StrASPNET)
-                clsDL.SaveSetting("RecordName", StrFile)
+                StrRecordID = clsDL.MvField(StrRow, 1, clsDL.VM)
+                StrRecordName = clsDL.MvField(StrRow, 2, clsDL.VM)
+                clsDL.SaveSetting("RecordID", StrRecordID)
+                clsDL.SaveSetting("RecordName", StrRecordName)
                 frmComment.Hidden = False
             Case "dislike"
         End Select

@@ -330,14 +330,14 @@ Partial Public Class frmRICCategory
     Protected Sub grdViews_RowCommand(sender As Object, e As GridCommandEventArgs) Handles grdViews.RowCommand
         Dim strCommand As String
         Dim StrID As String
-        Dim strEmpID As String
+        Dim strRecordID As String
         Dim strRecordName As String
         Dim strRow As String
 
         strCommand = e.CommandName
         StrID = clsFineUI.Grid.RowID(grdViews, e.RowIndex, 0)
         strRow = clsFineUI.Grid.GetRow(grdViews, e.RowIndex, clsDL.VM, True)
-        strEmpID = ""
+        strRecordID = ""
         strRecordName = ""
 
         Select Case strCommand.ToLower
@@ -351,14 +351,14 @@ Partial Public Class frmRICCategory
                 Call Delete(StrID)
 
             Case "like"
-                strEmpID = clsDL.MvField(strRow, 1, clsDL.VM)
+                strRecordID = clsDL.MvField(strRow, 1, clsDL.VM)
                 strRecordName = clsDL.MvField(strRow, 2, clsDL.VM)
-                Call clsLikes.Likes(strEmpID, ";", "RIC Category", strRecordName, 0, "")
+                Call clsLikes.Likes(strRecordID, ";", "RIC Category", strRecordName, 0, "")
 
             Case "comment"
-                strEmpID = clsDL.MvField(strRow, 1, clsDL.VM)
+                strRecordID = clsDL.MvField(strRow, 1, clsDL.VM)
                 strRecordName = clsDL.MvField(strRow, 2, clsDL.VM)
-                clsDL.SaveSetting("RecordID", strEmpID)
+                clsDL.SaveSetting("RecordID", strRecordID)
                 clsDL.SaveSetting("RecordName", strRecordName)
                 frmComment.Hidden = False
 

@@ -341,13 +341,13 @@ Public Class frmRICPriority
     Protected Sub grdViews_RowCommand(ByVal sender As Object, ByVal e As GridCommandEventArgs) Handles grdViews.RowCommand
         Dim RowID As String
         Dim StrCommand As String = e.CommandName
-        Dim StrName As String
+        Dim StrRecordID As String
         Dim StrDescription As String
         Dim StrRow As String
 
         RowID = clsFineUI.Grid.RowID(Me.grdViews, e.RowIndex, 0)
         StrRow = clsFineUI.Grid.GetRow(Me.grdViews, e.RowIndex, clsDL.VM, True)
-        StrName = ""
+        StrRecordID = ""
         StrDescription = ""
         Select Case StrCommand.ToLower
             Case "edit"
@@ -357,13 +357,13 @@ Public Class frmRICPriority
             Case "delete"
                 Delete(RowID)
             Case "like"
-                StrName = clsDL.MvField(StrRow, 1, clsDL.VM)
+                StrRecordID = clsDL.MvField(StrRow, 1, clsDL.VM)
                 StrDescription = clsDL.MvField(StrRow, 2, clsDL.VM)
-                clsLikes.Likes(StrName, ";", "RIC Priority", StrDescription, 0, "")
+                clsLikes.Likes(StrRecordID, ";", "RIC Priority", StrDescription, 0, "")
             Case "comment"
-                StrName = clsDL.MvField(StrRow, 1, clsDL.VM)
+                StrRecordID = clsDL.MvField(StrRow, 1, clsDL.VM)
                 StrDescription = clsDL.MvField(StrRow, 2, clsDL.VM)
-                clsDL.SaveSetting("RecordID", StrName)
+                clsDL.SaveSetting("RecordID", StrRecordID)
                 clsDL.SaveSetting("RecordName", StrDescription)
                 frmComment.Hidden = False
             Case "dislike"
