@@ -126,8 +126,8 @@ Public Class clsApprovalStatus
         Dim TestLine As String
         Dim aLines() As String
         Dim aTestLine() As String
-        Dim sID As String
         Dim sDescription As String
+        Dim sSecondField As String
         Dim sSQL As String
         Dim lID As Integer
 
@@ -147,8 +147,8 @@ Public Class clsApprovalStatus
                 ' "5,Open,x" gives ("5","Open"). Index 1 can then be read even when a line has no
                 ' comma.
                 ReDim Preserve aTestLine(1)
-                sDescription = Trim(aTestLine(1)).ToUpper
-                sID = aTestLine(0).Trim.ToUpper
+                sSecondField = Trim(aTestLine(1)).ToUpper
+                sDescription = aTestLine(0).Trim.ToUpper
                 ' The ID is read again as max+1 for every line, so each insert sees the one before
                 ' it. With a current max of 7, three lines get IDs 8, 9 and 10; the first field of
                 ' the line is not used as the key.
@@ -158,7 +158,7 @@ Public Class clsApprovalStatus
                 With cmd
                     .Parameters.Clear()
                     .Parameters.AddWithValue("@ID", lID)
-                    .Parameters.AddWithValue("@Description", sID)
+                    .Parameters.AddWithValue("@Description", sDescription)
                     .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     ' The shared connection is closed after every row, not once at the end of the

@@ -225,7 +225,7 @@ Public Class clsComments
         SQLCompact.RunQuery("delete from [Comments] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
 
         Dim SQL As String
-        Dim irows As Integer, i As Integer
+        Dim NewID As Integer, i As Integer
         Dim rowstr As String
         Dim imin As Integer, imax As Integer
         Dim celldata() As String
@@ -254,12 +254,12 @@ Public Class clsComments
             c8 = celldata(7).Trim()
             ' The ID is recomputed per row, so each insert sees the one before. With a current
             ' maximum of 10, three rows get 11, 12 and 13.
-            irows = Val(SQLCompact.TableMaxValue("Comments", "ID", "") + 1)
+            NewID = Val(SQLCompact.TableMaxValue("Comments", "ID", "") + 1)
             SQL = "INSERT INTO Comments (ID,ParentFile,ParentID,ParentName,Comment,CommentDate,CommentByID,CommentByName,Age) VALUES (@ID,@ParentFile,@ParentID,@ParentName,@Comment,@CommentDate,@CommentByID,@CommentByName,@Age)"
             cmdCe = SQLCompact.OpenCommand(SQL)
             With cmdCe
                 .Parameters.Clear()
-                .Parameters.AddWithValue("@ID", irows)
+                .Parameters.AddWithValue("@ID", NewID)
                 .Parameters.AddWithValue("@ParentFile", c1)
                 .Parameters.AddWithValue("@ParentID", Val(c2))
                 .Parameters.AddWithValue("@ParentName", c3)

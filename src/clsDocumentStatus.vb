@@ -104,8 +104,8 @@ Public Class clsDocumentStatus
             ' At most two fields are kept; anything after the second comma is dropped.
             ReDim Preserve Flds(1)
             Dim strDescription As String
-            Dim Str_ID As String
-            Str_ID = Trim(Flds(1)).ToUpper
+            Dim strSecondField As String
+            strSecondField = Trim(Flds(1)).ToUpper
             ' Only the first field is stored, trimmed and upper-cased.
             strDescription = Flds(0).Trim.ToUpper
             ' The maximum is read again for every row, so each insert sees the one before it. With

@@ -108,8 +108,8 @@ Public Class clsDocumentType
             ' At most two fields are kept; anything after the second comma is dropped.
             ReDim Preserve Flds(1)
             Dim strDescription As String
-            Dim Str_ID As String
-            Str_ID = (Flds(1) & "").Trim.ToUpper
+            Dim strSecondField As String
+            strSecondField = (Flds(1) & "").Trim.ToUpper
             ' Only the first field is stored, trimmed and upper-cased.
             strDescription = Flds(0).Trim.ToUpper
             ' The maximum is read again for every row, so each insert sees the one before it. With

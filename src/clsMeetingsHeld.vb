@@ -261,7 +261,7 @@ Public Class clsMeetingsHeld
     End Function
 
     Shared Sub ImportFile(SourceFile As String, FileData As String)
-        Dim rc As Integer
+        Dim NewID As Integer
         Dim Cmd As New SqlCeCommand
         Dim SQLCmd As String
         '
@@ -271,8 +271,8 @@ Public Class clsMeetingsHeld
         Dim sSplit() As String
         ' Rows from an earlier import of the same SourceFile are removed first, so importing that
         ' file again replaces its rows instead of adding to them.
-        Dim bSQL As String = "delete from [Meetings_Held] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';"
-        SQLCompact.RunQuery(bSQL, True)
+        Dim sDeleteSQL As String = "delete from [Meetings_Held] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';"
+        SQLCompact.RunQuery(sDeleteSQL, True)
         ' Lines are split on CR+LF only. Data with bare LF line endings arrives as a single line.
         Dim sLines() As String = Split(FileData, vbCrLf)
         For I As Integer = LBound(sLines) To UBound(sLines)
@@ -311,12 +311,12 @@ Public Class clsMeetingsHeld
             ' The next ID is taken as the current maximum plus one for every row. Each insert
             ' raises the maximum, so the query has to be repeated per row. For example, a maximum
             ' of 40 gives the next rows 41, 42 and so on.
-            rc = Val(SQLCompact.TableMaxValue("Meetings_Held", "ID", "") + 1)
+            NewID = Val(SQLCompact.TableMaxValue("Meetings_Held", "ID", "") + 1)
             SQLCmd = "INSERT INTO Meetings_Held (ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,MeetingName,MeetingDate,ReportingDate,Location,MeetingHeld,PostponedTo) VALUES (@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@MeetingName,@MeetingDate,@ReportingDate,@Location,@MeetingHeld,@PostponedTo)"
             Cmd = SQLCompact.OpenCommand(SQLCmd)
             With Cmd
                 .Parameters.Clear()
-                .Parameters.AddWithValue("@ID", rc)
+                .Parameters.AddWithValue("@ID", NewID)
                 ' Val reads leading digits and gives 0 when there are none. For example, "12A"
                 ' gives 12 and "ABC" gives 0.
                 .Parameters.AddWithValue("@PortfolioID", Val(vPortfolioID))

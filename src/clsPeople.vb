@@ -513,7 +513,7 @@ Public Class clsPeople
                                Optional ByVal FldDelim As String = ";") As List(Of String)
         Return SQLCompact.TableDistinctList("People", "FullName", "{0}", bAddNone, bIsDate, FldDelim)
     End Function
-    Public Shared Sub ImportFile(ByVal strList As String,
+    Public Shared Sub ImportFile(ByVal SourceFile As String,
                                   ByVal FileData As String)
 
         Dim Cmd As New SqlCeCommand
@@ -522,9 +522,9 @@ Public Class clsPeople
         Dim Lines() As String = Split(FileData, vbCrLf)
         Dim str As String
         Dim I As Integer
-        Dim Li As Integer
+        Dim NewID As Integer
         ' Every line of the import goes through this delete first, then is inserted.
-        RunQuery("delete from [People] where SourceFile = '" & Replace(strList, "'", "''") & "';", True)
+        RunQuery("delete from [People] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
         Dim arr() As String
         For I = LBound(Lines) To UBound(Lines)
             str = Lines(I).Trim
@@ -562,14 +562,14 @@ Public Class clsPeople
                 Dim FullName As String = (arr(16) & "").Trim.ToUpper
                 ' The maximum is read again for each line, so every insert sees the row added just
                 ' before it, and the IDs run on consecutively, e.g. 42, 43, 44.
-                Li = Val(TableMaxValue("People", "ID", "") + 1)
+                NewID = Val(TableMaxValue("People", "ID", "") + 1)
                 Query = "INSERT INTO People (ID,Title,FirstName,LastName,Role,Institution,Email,Telephone,MobileNo,FaxNo,FaceImage,Website,RatePerHour,OvertimeRatePerHour,Qualifications,Skills,SendNotifications,FullName,SourceFile) VALUES (@ID,@Title,@FirstName,@LastName,@Role,@Institution,@Email,@Telephone,@MobileNo,@FaxNo,@FaceImage,@Website,@RatePerHour,@OvertimeRatePerHour,@Qualifications,@Skills,@SendNotifications,@FullName,@SourceFile)"
                 Cmd = OpenCommand(Query)
                 With Cmd
                     .Parameters.Clear()
                     ' The ID is not taken from the file. The 17 file fields map in order to the
                     ' columns after ID.
-                    .Parameters.AddWithValue("@ID", Li)
+                    .Parameters.AddWithValue("@ID", NewID)
                     .Parameters.AddWithValue("@Title", Title)
                     .Parameters.AddWithValue("@FirstName", FirstName)
                     .Parameters.AddWithValue("@LastName", LastName)
@@ -587,7 +587,7 @@ Public Class clsPeople
                     .Parameters.AddWithValue("@Skills", Skills)
                     .Parameters.AddWithValue("@SendNotifications", SendNotifications)
                     .Parameters.AddWithValue("@FullName", FullName)
-                    .Parameters.AddWithValue("@SourceFile", strList)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     ' The connection is closed after each row, so every insert stands on its own.
                     ' A failure partway leaves the earlier rows in the table.

@@ -185,7 +185,7 @@ Public Class clsProjectCategory
         Dim strFile() As String
         ' Lines must be separated by CR+LF. Text with bare LF becomes a single line.
         strFile = Split(FileData, vbCrLf)
-        Dim txtoSQL As String
+        Dim strSQL As String
         Dim ID As Integer
         Dim i As Integer
         Dim strLine As String
@@ -206,10 +206,10 @@ Public Class clsProjectCategory
                 ' The maximum is read again for every line, so each insert gets the next number. A
                 ' table whose highest ID is 7 gets 8, then 9.
                 ID = CInt(Val(TableMaxValue("Project_Category", "ID", "") + 1))
-                txtoSQL = "INSERT INTO Project_Category " & _
+                strSQL = "INSERT INTO Project_Category " & _
                           "(ID,Description,Color,SourceFile) " & _
                            "VALUES (@ID,@Description,@Color,@SourceFile)"
-                cmd = OpenCommand(txtoSQL)
+                cmd = OpenCommand(strSQL)
                 With cmd
                     .Parameters.Clear()
                     .Parameters.AddWithValue("@ID", ID)

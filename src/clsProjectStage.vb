@@ -114,7 +114,7 @@ Public Class clsProjectStage
         Dim First As Int32
         Dim Last As Int32
         Dim Description As String
-        Dim ReportingYear As String
+        Dim sSecondField As String
 
         ' First, remove any data imported from this source file
         Call SQLCompact.RunQuery("delete from [Project_Stage] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
@@ -129,7 +129,7 @@ Public Class clsProjectStage
             mvData = Split(S, ",")
             ' Makes index 1 exist when a line has no comma. Fields after the second are dropped.
             ReDim Preserve mvData(1)
-            ReportingYear = Trim(mvData(1)).ToUpper
+            sSecondField = Trim(mvData(1)).ToUpper
             ' Descriptions are stored in upper case.
             Description = mvData(0).Trim.ToUpper
             ' The maximum is read again for each line, so successive rows get consecutive IDs:

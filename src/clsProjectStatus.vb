@@ -145,7 +145,7 @@ Public Class clsProjectStatus
         Dim u As Integer
         Dim sData As String
         Dim Lines() As String
-        Dim Status As String
+        Dim sSecondField As String
         Dim description As String
 
         'Remove data from the same file
@@ -165,7 +165,7 @@ Public Class clsProjectStatus
                 ' second column ("OPEN" gives {"OPEN", ""}). Any columns after the second are
                 ' dropped.
                 ReDim Preserve sCol(1)
-                Status = (sCol(1) & "").Trim.ToUpper
+                sSecondField = (sCol(1) & "").Trim.ToUpper
                 ' Only the first column is stored, in upper case.
                 description = sCol(0).Trim.ToUpper
                 ' The next ID is read inside the loop so each insert sees the row added before it.

@@ -182,7 +182,7 @@ Partial Public Class clsProjects
         Next
     End Sub
 
-    Public Shared Sub ImportFile(ByVal strList As String, ByVal strPortfolio As String, ByVal FileData As String)
+    Public Shared Sub ImportFile(ByVal strFilePath As String, ByVal strPortfolio As String, ByVal FileData As String)
         Dim arrData As String()
         Dim strLine As String
         Dim iItm As Integer
@@ -202,7 +202,7 @@ Partial Public Class clsProjects
         Dim lstProjects As New List(Of clsProjects)
         ' Only the file name part of the path is kept. Two files with the same name in different
         ' folders therefore share their SourceFile rows.
-        strSourceFile = Files.File_Token(strList, Files.FileTokenType.Filename, "\", False)
+        strSourceFile = Files.File_Token(strFilePath, Files.FileTokenType.Filename, "\", False)
         iPortfolio = clsPortfolio.IDByDescription(strPortfolio)
 
         arrData = Split(FileData, vbCrLf)

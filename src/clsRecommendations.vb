@@ -363,7 +363,7 @@ Public Class clsRecommendations
         Dim Flds() As String
         Dim LBnd As Integer
         Dim UBnd As Integer
-        Dim RowCount As Integer
+        Dim LineNo As Integer
         Dim ID As Integer
         Dim SQLText As String
         Dim PortfolioID As String
@@ -390,8 +390,8 @@ Public Class clsRecommendations
 
         ' Blank and whitespace-only lines are skipped, so a trailing CR LF at the end of the file
         ' adds no row.
-        For RowCount = LBnd To UBnd
-            FileLine = FileLines(RowCount).Trim
+        For LineNo = LBnd To UBnd
+            FileLine = FileLines(LineNo).Trim
             If Len(FileLine) = 0 Then
                 ' Nothing to do
             Else

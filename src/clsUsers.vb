@@ -364,7 +364,7 @@ Public Class clsUsers
         Return TableDistinctList("Users", "RegistrationNo", "{0}", bAddNone, bIsDate, FldDelim)
     End Function
 
-    Public Shared Sub ImportFile(strList As String, FileData As String)
+    Public Shared Sub ImportFile(SourceFile As String, FileData As String)
 
         Dim lngLoop As Integer
         Dim strQuery As String
@@ -376,7 +376,7 @@ Public Class clsUsers
         Dim strData As String
         Dim strControls() As String
 
-        RunQuery("delete from [Users] where SourceFile = '" & Replace(strList, "'", "''") & "';", True)
+        RunQuery("delete from [Users] where SourceFile = '" & Replace(SourceFile, "'", "''") & "';", True)
         Dim arrRecords() As String = Split(FileData, vbNewLine)
         lngLo = LBound(arrRecords)
         lngHi = UBound(arrRecords)
@@ -428,7 +428,7 @@ Public Class clsUsers
                     .Parameters.AddWithValue("@Active", Active)
                     .Parameters.AddWithValue("@PreviousPasswords", PreviousPasswords)
                     .Parameters.AddWithValue("@RegistrationNo", RegistrationNo)
-                    .Parameters.AddWithValue("@SourceFile", strList)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     Connection.Close()
                 End With

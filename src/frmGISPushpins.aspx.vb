@@ -480,7 +480,7 @@ Partial Public Class frmGISPushpins
     End Sub
     Private Sub btUpload_Click(sender As Object, e As EventArgs) Handles btUpload.Click
         Dim FilePath As String = ""
-        Dim StrTempID As String
+        Dim StrSourceFile As String
         Dim StrFileData As String
 
         If Not FileToUpload.HasFile Then
@@ -490,8 +490,8 @@ Partial Public Class frmGISPushpins
         FilePath = FileToUpload.PostedFile.FileName
         clsFineUI.MyAlert("Import Gis Pushpins File", "You have selected to import a file." & vbCrLf & "Please ensure that this file meets the import requirements." & vbCrLf & vbCrLf & "File Name: " & FilePath)
         StrFileData = Kimmo.Files.File_Data(FileToUpload)
-        StrTempID = Kimmo.Files.File_Token(FilePath, Kimmo.Files.FileTokenType.ttStripExtensionAndPath)
-        clsGISPushpins.ImportFile(StrTempID, StrFileData)
+        StrSourceFile = Kimmo.Files.File_Token(FilePath, Kimmo.Files.FileTokenType.ttStripExtensionAndPath)
+        clsGISPushpins.ImportFile(StrSourceFile, StrFileData)
         Report()
         Exit Sub
     End Sub

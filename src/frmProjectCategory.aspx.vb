@@ -444,20 +444,20 @@ Public Partial Class frmProjectCategory
     End Sub
     '------------------
     Private Sub btUpload_Click(sender As Object, e As EventArgs) Handles btUpload.Click
-        Dim strFile As String
-        Dim strData As String = ""
+        Dim strData As String
+        Dim strFileName As String = ""
         'Get and check the file exists!
         If Not FileToUpload.HasFile Then
             clsFineUI.MyAlert("File Error", "The file to import has not been selected. Please select one from the list.", "")
             Return
         Else
-            strData = FileToUpload.PostedFile.FileName
+            strFileName = FileToUpload.PostedFile.FileName
         End If
-        clsFineUI.MyAlert("Import Project Category File", "You have selected to import a file." & vbCrLf & "Please ensure that this file meets the import requirements." & vbCrLf & vbCrLf & "File Name: " & System.Web.HttpUtility.HtmlEncode(strData), "")
+        clsFineUI.MyAlert("Import Project Category File", "You have selected to import a file." & vbCrLf & "Please ensure that this file meets the import requirements." & vbCrLf & vbCrLf & "File Name: " & System.Web.HttpUtility.HtmlEncode(strFileName), "")
         'Saves the file
-        strFile = Files.File_Data(FileToUpload)
+        strData = Files.File_Data(FileToUpload)
 
-        clsProjectCategory.ImportFile(Files.File_Token(strData, Files.FileTokenType.FileName, "\", False), strFile)
+        clsProjectCategory.ImportFile(Files.File_Token(strFileName, Files.FileTokenType.FileName, "\", False), strData)
         Report()
     End Sub
     Private Sub Clone(Optional ByVal StrID As String = "")

@@ -346,8 +346,8 @@ Partial Class frmUsers
     Private WithEvents FileToUpload As FileUpload
     Private WithEvents btUpload As Button
     Private Sub btUpload_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btUpload.Click
-        Dim fnFullName, strContents, strGroupName As String
-        fnFullName = ""
+        Dim strFileName, strContents, strGroupName As String
+        strFileName = ""
         strGroupName = cboList.SelectedText
         If Len(strGroupName) = 0 Then
             clsFineUI.MyAlert("GroupName Error", "The GroupName has not been specified. Please select one from the list.", "")
@@ -359,11 +359,11 @@ Partial Class frmUsers
             Exit Sub
         End If
 
-        fnFullName = FileToUpload.PostedFile.FileName
+        strFileName = FileToUpload.PostedFile.FileName
 
         clsFineUI.MyAlert("Import Users File", "You have selected to import a file." & vbCrLf & _
         "Please ensure that this file meets the import requirements." & vbCrLf & vbCrLf & _
-        "File Name: " & fnFullName, "")
+        "File Name: " & strFileName, "")
 
         strContents = Files.File_Data(FileToUpload)
 
