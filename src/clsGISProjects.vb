@@ -145,10 +145,10 @@ Public Class clsGISProjects
     ''' "12abc" deletes ID 12, and text with no leading number becomes 0 and targets ID 0.
     ''' </summary>
     Public Shared Sub Delete(ByRef Records As List(Of String))
-        Dim RecordID As Integer
+        Dim i As Integer
         Dim strID As String
-        For RecordID = 0 To Records.Count - 1
-            strID = Records(RecordID).ToString
+        For i = 0 To Records.Count - 1
+            strID = Records(i).ToString
             SQLCompact.RunQuery("delete from GIS_Projects where ID = " & Val(strID), True)
         Next
     End Sub

@@ -613,7 +613,7 @@ LineLoop:
 	Public Sub Save()
         'Checks to see if auto increment is selected if the value is auto increment the field is populated from the max value from the table
         'If no auto increment value is present field data physical is used to update.
-        Dim sConnection As String = "Jobs"
+        Dim sTable As String = "Jobs"
         Dim sKey As String = "ID"
         Dim cmd As New SqlCeCommand
         Dim sParameters As String
@@ -626,13 +626,13 @@ LineLoop:
 
         '@ Check for key field
         If Me.ID = -1 Then
-            Me.ID = TableMaxValue(sConnection, sKey, "") + 1
+            Me.ID = TableMaxValue(sTable, sKey, "") + 1
             Me.IsNew = True
         End If
 
         '@If no fields are listed then load from fieldlist
         If Me.FieldsToUpdate = "*" Then
-            Me.FieldsToUpdate = Table_FieldNames(sConnection, False, ",")
+            Me.FieldsToUpdate = Table_FieldNames(sTable, False, ",")
         End If
 
         '@ Create parameter list
@@ -640,9 +640,9 @@ LineLoop:
 
         '@ Create the SQL Command structure
         If Me.IsNew = True Then
-            sSQL = BuildInsertCommand(sConnection, Me.FieldsToUpdate, ",")
+            sSQL = BuildInsertCommand(sTable, Me.FieldsToUpdate, ",")
         Else
-            sSQL = BuildUpdateCommand(sConnection, Me.FieldsToUpdate, sKey, ",")
+            sSQL = BuildUpdateCommand(sTable, Me.FieldsToUpdate, sKey, ",")
         End If
         cmd = OpenCommand(sSQL)
 

@@ -96,8 +96,8 @@ Public Class clsLikes
 	''' <summary>count records</summary>
 	Public Shared Function Count() As Integer
 		Dim s As New DataSet
-		Dim tt As String = "select count(ID) as Records from [Likes]"
-		s = OpenDataSet(tt)
+		Dim StrSql As String = "select count(ID) as Records from [Likes]"
+		s = OpenDataSet(StrSql)
 		Count = Val(s.Tables(0).Rows(0)("Records").ToString)
 		s.Dispose()
 	End Function 'Count

@@ -39,16 +39,16 @@ Public Class clsObjectives
 
     '- This code deletes a Record with a given key
     Public Shared Sub Delete(ByRef Records As List(Of String))
-        Dim sVariable As String
+        Dim sID As String
         Dim i As Integer
 
         '    Delete a record for each selected "check box"
         For i = 0 To Records.Count - 1
-            sVariable = Records(i).ToString
+            sID = Records(i).ToString
             ' CInt accepts only keys in the Integer range. A non-numeric or too-large entry throws
             ' and stops the loop, and the rows before it are already deleted. Fractional text is
             ' rounded, so "2.5" gives 2. An empty list deletes nothing.
-            SQLCompact.RunQuery("delete from Objectives where ID = " & CInt(sVariable), True)
+            SQLCompact.RunQuery("delete from Objectives where ID = " & CInt(sID), True)
         Next i
     End Sub
 

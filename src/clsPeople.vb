@@ -241,12 +241,12 @@ Public Class clsPeople
         SQLCompact.RunQuery("delete from [People] where [Institution] = '" & Replace(StrID, "'", "''") & "';", True)
     End Sub
     Public Shared Function Count() As Integer
-        Dim RecCount As New DataSet
-        RecCount = SQLCompact.OpenDataSet("select count(ID) as Records from [People]")
+        Dim ds As New DataSet
+        ds = SQLCompact.OpenDataSet("select count(ID) as Records from [People]")
         ' Val guards the conversion, so a missing or non-numeric count gives 0 rather than an
         ' exception.
-        Dim Records As Integer = CInt(Val(RecCount.Tables(0).Rows(0).Item("Records").ToString))
-        RecCount.Dispose()
+        Dim Records As Integer = CInt(Val(ds.Tables(0).Rows(0).Item("Records").ToString))
+        ds.Dispose()
         Return Records
     End Function
     ''' <summary>

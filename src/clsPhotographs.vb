@@ -388,7 +388,7 @@ Public Sub Save()
 	Dim TableName As String = "Photographs"
 	Dim IDField As String = "ID"
 	Dim cmd As New SqlServerCE.SqlCeCommand
-	Dim FieldNames As String, UseFields As String
+	Dim SqlText As String, UseFields As String
 	Dim Flds As String(), i, x As Integer, FldName As String
 
 	' Only -1 asks for a new ID and forces an insert. A fresh object keeps ID 0 and is inserted
@@ -406,11 +406,11 @@ Public Sub Save()
 
 	' IsNew picks INSERT or UPDATE. Read sets it to False, and the constructor sets it to True.
 	If IsNew Then
-		FieldNames = clsDL.BuildInsertCommand(TableName, FieldsToUpdate, ",")
+		SqlText = clsDL.BuildInsertCommand(TableName, FieldsToUpdate, ",")
 	Else
-		FieldNames = clsDL.BuildUpdateCommand(TableName, FieldsToUpdate, "ID", ",")
+		SqlText = clsDL.BuildUpdateCommand(TableName, FieldsToUpdate, "ID", ",")
 	End If
-	cmd = OpenCommand(FieldNames)
+	cmd = OpenCommand(SqlText)
 
 	Flds = Split(FieldsToUpdate, ",")
 

@@ -51,10 +51,10 @@ Public Class clsProjectStatus
     Public Shared Sub Delete(ByRef Records As List(Of String))
 
         For i As Integer = 0 To Records.Count - 1
-            Dim sql As String = Records(i).ToString
+            Dim sID As String = Records(i).ToString
             ' Val keeps only the leading number, so "12abc" deletes ID 12 and text with no digits
             ' targets ID 0. This also keeps the built SQL numeric.
-            RunQuery("delete from Project_Status where ID = " & Val(sql), True)
+            RunQuery("delete from Project_Status where ID = " & Val(sID), True)
         Next
 
     End Sub

@@ -150,35 +150,35 @@ Partial Public Class clsProjects
                 ' Reset on each row so a blank or non-positive percentage writes 0 instead of the
                 ' previous row's value.
                 dblPercentage = 0
-                Dim str1 = row("projectname").ToString.Trim
-                Dim str2 = row("description").ToString.Trim
-                Dim str9 = clsDL.DateToDDMMYYYY(row("plannedstart").ToString.Trim)
-                Dim str8 = clsDL.DateToDDMMYYYY(row("plannedend").ToString.Trim)
-                Dim str10 = row("progressstatus").ToString.Trim
-                Dim str5 = row("percentageprogress").ToString.Trim
-                Dim str6 = row("percentageimage").ToString.Trim
+                Dim strProjectName = row("projectname").ToString.Trim
+                Dim strDescription = row("description").ToString.Trim
+                Dim strPlannedStart = clsDL.DateToDDMMYYYY(row("plannedstart").ToString.Trim)
+                Dim strPlannedEnd = clsDL.DateToDDMMYYYY(row("plannedend").ToString.Trim)
+                Dim strProgressStatus = row("progressstatus").ToString.Trim
+                Dim strPercentageProgress = row("percentageprogress").ToString.Trim
+                Dim strPercentageImage = row("percentageimage").ToString.Trim
                 ' Val returns 0 for blank or non-numeric text. A stored 75 becomes 0.75, which the
                 ' "0%" format shows as 75%.
-                If Val(str5) > 0 Then
-                    dblPercentage = Val(str5) / 100
+                If Val(strPercentageProgress) > 0 Then
+                    dblPercentage = Val(strPercentageProgress) / 100
                 End If
-                Dim str7 = row("impact").ToString.Trim
-                Dim str3 = row("categoryname").ToString.Trim
-                Dim str4 = row("categoryimage").ToString.Trim
-                Select Case str4.ToLower
+                Dim strImpact = row("impact").ToString.Trim
+                Dim strCategoryName = row("categoryname").ToString.Trim
+                Dim strCategoryImage = row("categoryimage").ToString.Trim
+                Select Case strCategoryImage.ToLower
                     Case "green"
                     Case "orange"
                     Case "gray"
                     Case "blue"
                 End Select
 
-                .SetCellValue(intRow, 1, str1)
-                .SetCellValue(intRow, 2, str2)
-                .SetCellValue(intRow, 3, str7)
-                .SetCellValue(intRow, 4, str9)
-                .SetCellValue(intRow, 5, str8)
+                .SetCellValue(intRow, 1, strProjectName)
+                .SetCellValue(intRow, 2, strDescription)
+                .SetCellValue(intRow, 3, strImpact)
+                .SetCellValue(intRow, 4, strPlannedStart)
+                .SetCellValue(intRow, 5, strPlannedEnd)
                 .SetCellValue(intRow, 6, CStr(dblPercentage), MyExcel.ValueTypes.RightAlignment, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right)
-                .SetCellValue(intRow, 7, str10)
+                .SetCellValue(intRow, 7, strProgressStatus)
                 ' Column letters D, E and F must match column numbers 4, 5 and 6 used above.
                 .SetCellFormat("D" & intRow.ToString, "dd/mm/yyyy")
                 .SetCellFormat("E" & intRow.ToString, "dd/mm/yyyy")
@@ -240,21 +240,21 @@ Partial Public Class clsProjects
             For Each row In dt.Rows
                 intColumn = 0
                 dblPercentage = 0
-                Dim str1 = row("projectname").ToString.Trim
-                Dim str2 = row("budget").ToString.Trim
-                Dim str3 = row("expenditure").ToString.Trim
-                Dim str4 = row("budgetimage").ToString.Trim
-                Dim str5 = row("sponsor").ToString.Trim
-                Dim str6 = row("percentageexpenditure").ToString.Trim
-                Dim str7 = row("shortfall").ToString.Trim
+                Dim strProjectName = row("projectname").ToString.Trim
+                Dim strBudget = row("budget").ToString.Trim
+                Dim strExpenditure = row("expenditure").ToString.Trim
+                Dim strBudgetImage = row("budgetimage").ToString.Trim
+                Dim strSponsor = row("sponsor").ToString.Trim
+                Dim strPercentageExpenditure = row("percentageexpenditure").ToString.Trim
+                Dim strShortFall = row("shortfall").ToString.Trim
                 ' A stored 40 becomes 0.4, which shows as 40% under the "0%" format on column F.
                 ' Blank or non-numeric values give 0.
-                If Val(str6) > 0 Then
-                    dblPercentage = Val(str6) / 100
+                If Val(strPercentageExpenditure) > 0 Then
+                    dblPercentage = Val(strPercentageExpenditure) / 100
                 End If
-                Dim str8 = row("categoryname").ToString.Trim
-                Dim str9 = row("categoryimage").ToString.Trim
-                Select Case str9.ToLower
+                Dim strCategoryName = row("categoryname").ToString.Trim
+                Dim strCategoryImage = row("categoryimage").ToString.Trim
+                Select Case strCategoryImage.ToLower
                     Case "green"
                     Case "orange"
                     Case "gray"
@@ -262,11 +262,11 @@ Partial Public Class clsProjects
                     Case "red"
                 End Select
 
-                .SetCellValue(intRow, 1, str1)
-                .SetCellValue(intRow, 2, str5)
-                .SetCellValue(intRow, 3, clsDL.ProperAmount(str2, False), MyExcel.ValueTypes.RightAlignment, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right)
-                .SetCellValue(intRow, 4, clsDL.ProperAmount(str3, False), MyExcel.ValueTypes.RightAlignment, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right)
-                .SetCellValue(intRow, 5, clsDL.ProperAmount(str7, False), MyExcel.ValueTypes.RightAlignment, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right)
+                .SetCellValue(intRow, 1, strProjectName)
+                .SetCellValue(intRow, 2, strSponsor)
+                .SetCellValue(intRow, 3, clsDL.ProperAmount(strBudget, False), MyExcel.ValueTypes.RightAlignment, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right)
+                .SetCellValue(intRow, 4, clsDL.ProperAmount(strExpenditure, False), MyExcel.ValueTypes.RightAlignment, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right)
+                .SetCellValue(intRow, 5, clsDL.ProperAmount(strShortFall, False), MyExcel.ValueTypes.RightAlignment, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right)
                 .SetCellValue(intRow, 6, CStr(dblPercentage), MyExcel.ValueTypes.RightAlignment, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right)
                 ' Letters C to F must stay aligned with columns 3 to 6, which hold budget,
                 ' expenditure, shortfall and the percentage.
@@ -337,8 +337,8 @@ Partial Public Class clsProjects
                 arr(10) = Val(row("pwd").ToString.Trim)
                 arr(11) = Val(row("jobs").ToString.Trim)
 
-                Dim str9 = row("categoryimage").ToString.Trim
-                Select Case str9.ToLower
+                Dim strCategoryImage = row("categoryimage").ToString.Trim
+                Select Case strCategoryImage.ToLower
                     Case "green"
                     Case "orange"
                     Case "gray"

@@ -15,7 +15,7 @@ Partial Public Class clsProjects
         Dim objExcel As MyExcel
         Dim I As Integer
         Dim sFileName As String
-        Dim cJob As clsProjects
+        Dim cProject As clsProjects
         Dim J As Integer
         Dim CurrentRow As Integer
         Dim CurrentMonth As Integer
@@ -32,16 +32,16 @@ Partial Public Class clsProjects
         ' finished.
         clsDL.SetParameter("ReportDone", "")
 
-        cJob = New clsProjects
+        cProject = New clsProjects
         objExcel = New MyExcel
-        cJob.Read(strID)
+        cProject.Read(strID)
 
         Dim sReportingYear As String
-        sReportingYear = cJob.ReportingYear
+        sReportingYear = cProject.ReportingYear
 
-        sFileName = "~/Files/" & Files.File_CleanName("Project History - " & cJob.WorkstreamName & " - " & cJob.ProjectName) & ".xlsx"
+        sFileName = "~/Files/" & Files.File_CleanName("Project History - " & cProject.WorkstreamName & " - " & cProject.ProjectName) & ".xlsx"
         objExcel.CreateWorkBook(sFileName)
-        objExcel.Title = cJob.WorkstreamName & " - " & cJob.ProjectName
+        objExcel.Title = cProject.WorkstreamName & " - " & cProject.ProjectName
 
         CurrentRow = 0
         CurrentMonth = 0
@@ -61,14 +61,14 @@ With objExcel
                 .AddDate(CurrentRow, 1, "01/" & (CurrentRow - 1).ToString.PadLeft(2, "0"c) & "/" & sReportingYear)
             Next
 
-            sBudget = cJob.PerMonthBudget
-            sAccumulatedExpenditure = cJob.PerMonthAccumulatedExpenditure
-            sPercentageExpenditure = cJob.PerMonthPercentageExpenditure
-            sActualExpenditure = cJob.PerMonthActualExpenditure
-            sPlannedExpenditure = cJob.PerMonthPlannedExpenditure
-            sActualProgress = cJob.PerMonthActualProgress
-            sPlannedProgress = cJob.PerMonthPlannedProgress
-            sExpectedProgress = cJob.PerMonthExpectedProgress
+            sBudget = cProject.PerMonthBudget
+            sAccumulatedExpenditure = cProject.PerMonthAccumulatedExpenditure
+            sPercentageExpenditure = cProject.PerMonthPercentageExpenditure
+            sActualExpenditure = cProject.PerMonthActualExpenditure
+            sPlannedExpenditure = cProject.PerMonthPlannedExpenditure
+            sActualProgress = cProject.PerMonthActualProgress
+            sPlannedProgress = cProject.PerMonthPlannedProgress
+            sExpectedProgress = cProject.PerMonthExpectedProgress
 
             ' Each per-month field is one string holding one value per month, separated by
             ' clsDL.VM. Position in the array is the month.

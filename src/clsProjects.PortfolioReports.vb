@@ -26,12 +26,12 @@ Partial Public Class clsProjects
         Dim strSymbol As String = ""
         Dim strTotalBudget As String
         Dim strTotalExpenditure As String
-        Dim strTotalExpenditurePercentata As String
+        Dim strTotalExpenditurePercentage As String
         Dim strTemp As String = ""
 
         strTotalBudget = ""
         strTotalExpenditure = ""
-        strTotalExpenditurePercentata = ""
+        strTotalExpenditurePercentage = ""
         oObj.Title = strPortfolio
 
 
@@ -44,8 +44,8 @@ Partial Public Class clsProjects
         ' Grand totals are summed straight from Projects rather than added up from the sheet rows.
         strTotalBudget = SQLCompact.TableDistinct("select sum(budget) as budget from projects where portfolioname = '" & Replace(strPortfolio, "'", "''") & "';", "budget", ";")
         strTotalExpenditure = SQLCompact.TableDistinct("select sum(expenditure) as expenditure from projects where portfolioname = '" & Replace(strPortfolio, "'", "''") & "';", "expenditure", ";")
-        strTotalExpenditurePercentata = clsDL.ExpenditurePercentage(strTotalBudget, strTotalExpenditure, True)
-        strTotalExpenditurePercentata = clsDL.Percent(strTotalExpenditurePercentata)
+        strTotalExpenditurePercentage = clsDL.ExpenditurePercentage(strTotalBudget, strTotalExpenditure, True)
+        strTotalExpenditurePercentage = clsDL.Percent(strTotalExpenditurePercentage)
         strTotalBudget = clsDL.ProperAmount(strTotalBudget, False)
         strTotalExpenditure = clsDL.ProperAmount(strTotalExpenditure, False)
 
@@ -110,7 +110,7 @@ Partial Public Class clsProjects
             .SetCellValue(nRowIndex, 1, "Grand Total")
             .SetCellValue(nRowIndex, 2, strTotalBudget, MyExcel.ValueTypes.Number, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right) ' Budget
             .SetCellValue(nRowIndex, 3, strTotalExpenditure, MyExcel.ValueTypes.Number, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right) ' Expenditure
-            .SetCellValue(nRowIndex, 4, strTotalExpenditurePercentata, MyExcel.ValueTypes.Number, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right) ' Percentage Expenditure
+            .SetCellValue(nRowIndex, 4, strTotalExpenditurePercentage, MyExcel.ValueTypes.Number, VerticalAlignmentValues.Top, HorizontalAlignmentValues.Right) ' Percentage Expenditure
             .SetCellFormat(nRowIndex, 2, "#,##0.00")
             .SetCellFormat(nRowIndex, 3, "#,##0.00")
             .SetCellFormat(nRowIndex, 4, "0%")
@@ -151,12 +151,12 @@ Partial Public Class clsProjects
         Dim strSymbol As String = ""
         Dim strTotalBudget As String
         Dim strTotalExpenditure As String
-        Dim strTotalExpenditurePercentata As String
+        Dim strTotalExpenditurePercentage As String
         Dim strTemp As String = ""
 
         strTotalBudget = ""
         strTotalExpenditure = ""
-        strTotalExpenditurePercentata = ""
+        strTotalExpenditurePercentage = ""
         oObj.Title = strPortfolio
 
 

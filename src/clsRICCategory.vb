@@ -30,13 +30,13 @@ Public Class clsRICCategory
     Public Shared Sub Delete(ByRef Records As List(Of String))
 
         Dim iLoop As Integer
-        Dim strField As String
+        Dim strID As String
 
         For iLoop = 0 To (Records.Count - 1)
 
-            strField = Records(iLoop).ToString
+            strID = Records(iLoop).ToString
 
-            Call SQLCompact.RunQuery("delete from RIC_Category where ID = " & Val(strField), True)
+            Call SQLCompact.RunQuery("delete from RIC_Category where ID = " & Val(strID), True)
 
         Next
 

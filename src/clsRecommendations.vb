@@ -455,7 +455,7 @@ Public Class clsRecommendations
     Public Sub Save()
 
         Dim KeyName As String
-        Dim KeyValue As String = "Recommendations"
+        Dim TableName As String = "Recommendations"
         Dim cmdRecommendations As SqlCeCommand = New SqlCeCommand
         Dim SQLText As String
         Dim i As Integer
@@ -471,13 +471,13 @@ Public Class clsRecommendations
         ' An ID of -1 asks for a new key one above the current maximum. A new instance starts with
         ' ID 0 and IsNew True, so unless ID is set to -1 it is inserted with ID 0.
         If ID = -1 Then
-            ID = TableMaxValue(KeyValue, KeyName, "") + 1
+            ID = TableMaxValue(TableName, KeyName, "") + 1
             IsNew = True
         End If
         ' "*" is replaced with the table's column list and the property keeps that list, so later
         ' saves on this instance use every column.
         If FieldsToUpdate = "*" Then
-            FieldsToUpdate = Table_FieldNames(KeyValue, False, ",")
+            FieldsToUpdate = Table_FieldNames(TableName, False, ",")
         End If
 
         ' Build the parameters
@@ -485,10 +485,10 @@ Public Class clsRecommendations
 
         ' Insert or update the record
         If IsNew Then
-            SQLText = clsDL.BuildInsertCommand(KeyValue, FieldsToUpdate, ",")
+            SQLText = clsDL.BuildInsertCommand(TableName, FieldsToUpdate, ",")
         Else
             ' Updates are keyed on ID, so ID must already hold the key of the row being changed.
-            SQLText = clsDL.BuildUpdateCommand(KeyValue, FieldsToUpdate, "ID", ",")
+            SQLText = clsDL.BuildUpdateCommand(TableName, FieldsToUpdate, "ID", ",")
         End If
         cmdRecommendations = OpenCommand(SQLText)
         ' Each listed field name must match a property of this class, because its value is read

@@ -723,7 +723,7 @@ Public Class clsRisks
         sqlCmd = OpenCommand(sqlString)
         Dim ary() As String = Split(FieldsToUpdate, ",")
         Dim intUBound As Integer = UBound(ary)
-        Dim intLen As Integer
+        Dim intDatePos As Integer
         With sqlCmd
             .Parameters.Clear()
             For lngTemp = 0 To intUBound
@@ -731,8 +731,8 @@ Public Class clsRisks
                 ' MvSearch above zero marks a name listed in DateFields. Such a value goes through
                 ' the date path and is written as DBNull when IsDate rejects what is read for it.
                 ' Every other field is passed exactly as read.
-                intLen = clsDL.MvSearch(DateFields, strTemp, ",")
-                If intLen > 0 Then
+                intDatePos = clsDL.MvSearch(DateFields, strTemp, ",")
+                If intDatePos > 0 Then
                     If Len(strTemp) = 0 Then
                         .Parameters.AddWithValue("@" & strTemp, DBNull.Value)
                     Else

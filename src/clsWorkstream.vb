@@ -603,9 +603,9 @@ Public Class clsWorkstream
     Dim oCMD As New SqlServerCe.SqlCeCommand
     Dim iMV As Integer
     Dim FieldName As String
-    Dim LineMax As Integer
-    Dim LineNo As Integer
-    Dim FieldValues() As String
+    Dim LastField As Integer
+    Dim FieldNo As Integer
+    Dim FieldNames() As String
     ' An ID of -1 asks for a new key, the current maximum plus one, and forces an insert even on a
     ' record that was read from the table.
     If Me.ID = -1 Then
@@ -625,12 +625,12 @@ Public Class clsWorkstream
     End If
     oCMD = Kimmo.SQLCompact.OpenCommand(sql)
 
-    FieldValues = Split(Me.FieldsToUpdate, ",")
-    LineMax = UBound(FieldValues)
+    FieldNames = Split(Me.FieldsToUpdate, ",")
+    LastField = UBound(FieldNames)
     With oCMD
       .Parameters.Clear()
-      For LineNo = 0 To LineMax
-        FieldName = FieldValues(LineNo).ToString
+      For FieldNo = 0 To LastField
+        FieldName = FieldNames(FieldNo).ToString
         ' A field counts as a date field only when MvSearch returns a value above zero for it in
         ' DateFields.
         iMV = Kimmo.clsDL.MvSearch(Me.DateFields, FieldName, ",")
