@@ -464,31 +464,31 @@ Public Class frmGISProjects
     End Sub
 
     Private Sub LoadComboBoxes()
-        Dim Fn As New clsGISProjects
+        Dim objGISProject As New clsGISProjects
         Dim Positions As String
 
-        Positions = Fn.Positions
+        Positions = objGISProject.Positions
 
-        clsFineUI.ComboBox.BindToMV(cboMapType, Fn.MapTypes, ",", True)
+        clsFineUI.ComboBox.BindToMV(cboMapType, objGISProject.MapTypes, ",", True)
 
         clsFineUI.ComboBox.BindToMV(cboMapTypeControlPosition, Positions, ",", True)
-        clsFineUI.ComboBox.BindToMV(cboMapTypeControlStyle, Fn.MapTypeControlStyles, ",", True)
+        clsFineUI.ComboBox.BindToMV(cboMapTypeControlStyle, objGISProject.MapTypeControlStyles, ",", True)
         clsFineUI.ComboBox.BindToMV(cboPanControlPosition, Positions, ",", True)
         clsFineUI.ComboBox.BindToMV(cboRotateControlPosition, Positions, ",", True)
         clsFineUI.ComboBox.BindToMV(cboScaleControlPosition, Positions, ",", True)
-        clsFineUI.ComboBox.BindToMV(cboScaleControlStype, Fn.ScaleStyles, ",", True)
+        clsFineUI.ComboBox.BindToMV(cboScaleControlStype, objGISProject.ScaleStyles, ",", True)
         clsFineUI.ComboBox.BindToMV(cboStreetViewPosition, Positions, ",", True)
         clsFineUI.ComboBox.BindToMV(cboZoomControlPosition, Positions, ",", True)
-        clsFineUI.ComboBox.BindToMV(cboZoomControlStyle, Fn.ZoomStyles, ",", True)
+        clsFineUI.ComboBox.BindToMV(cboZoomControlStyle, objGISProject.ZoomStyles, ",", True)
 
         clsFineUI.ComboBox.BindToMV(cboNavigationControlPosition, Positions, ",", True)
-        clsFineUI.ComboBox.BindToMV(cboNavigationControlStyle, Fn.NavigationStyles, ",", True)
+        clsFineUI.ComboBox.BindToMV(cboNavigationControlStyle, objGISProject.NavigationStyles, ",", True)
 
-        Fn = Nothing
+        objGISProject = Nothing
     End Sub
 
     Private Sub Read(ByVal strID As String)
-        Dim Fn As clsGISProjects
+        Dim objGISProject As clsGISProjects
 
         clsDL.SaveSetting("id", strID)
         clsDL.SaveSetting("action", "edit")
@@ -497,10 +497,10 @@ Public Class frmGISProjects
 
         If Len(strID) = 0 Then Exit Sub
 
-        Fn = New clsGISProjects
-        Fn.Read(strID)
+        objGISProject = New clsGISProjects
+        objGISProject.Read(strID)
 
-        With Fn
+        With objGISProject
             txtBID.Text = .ID.ToString
             txtBProjectName.Text = .ProjectName.ToString
             cboMapType.SelectedValue = .MapType.ToString
@@ -544,9 +544,9 @@ Public Class frmGISProjects
 
     Private Sub Save()
         StrAction = LCase(clsDL.ReadSetting("action"))
-        Dim Fn As New clsGISProjects
+        Dim objGISProject As New clsGISProjects
 
-        With Fn
+        With objGISProject
             If StrAction = "edit" Then
                 .IsNew = False
             End If
@@ -592,7 +592,7 @@ Public Class frmGISProjects
             .Save()
         End With
 
-        Edit(Fn.ID)
+        Edit(objGISProject.ID)
         Report()
     End Sub
 
@@ -618,32 +618,32 @@ Public Class frmGISProjects
     End Sub
 
     Private Sub Clone(Optional ByVal StrID As String = "")
-        Dim Fn As clsGISProjects
+        Dim objGISProject As clsGISProjects
         clsDL.SaveSetting("action", "clone")
         If Len(StrID) > 0 Then clsDL.SaveSetting("id", StrID)
 
         StrID = clsDL.ReadSetting("id")
 
-        Fn = New clsGISProjects
-        Fn.Read(StrID)
+        objGISProject = New clsGISProjects
+        objGISProject.Read(StrID)
 
-        Fn.ID = -1
-        Fn.Save()
-        Edit(Fn.ID)
+        objGISProject.ID = -1
+        objGISProject.Save()
+        Edit(objGISProject.ID)
         Report()
 
     End Sub
 
     Private Sub cmdDefault_Click(sender As Object, e As EventArgs) Handles cmdDefault.Click
-        Dim Fn As clsGISProjects
+        Dim objGISProject As clsGISProjects
 
         Save()
 
-        Fn = New clsGISProjects
-        Fn.Read(txtBID.Text)
-        Fn.SetDefaultProperties()
-        Fn.Save()
-        Fn = Nothing
+        objGISProject = New clsGISProjects
+        objGISProject.Read(txtBID.Text)
+        objGISProject.SetDefaultProperties()
+        objGISProject.Save()
+        objGISProject = Nothing
 
         Edit(txtBID.Text)
 

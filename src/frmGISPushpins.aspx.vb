@@ -408,9 +408,9 @@ Partial Public Class frmGISPushpins
         clsDL.SetParameter("action", "edit")
         Clear()
         If Len(strID) = 0 Then Exit Sub
-        Dim clasGISPushpins As New clsGISPushpins
-        clasGISPushpins.Read(strID)
-        With clasGISPushpins
+        Dim objGISPushpin As New clsGISPushpins
+        objGISPushpin.Read(strID)
+        With objGISPushpin
             Me.txtBID.Text = .ID.ToString
             Me.txtBpText.Text = .pText.ToString
             Me.txtBLayerID.Text = .LayerID.ToString
@@ -441,8 +441,8 @@ Partial Public Class frmGISPushpins
 
     Private Sub Save()
         StrAction = LCase(clsDL.GetParameter("action"))
-        Dim clasGISPushpins As New clsGISPushpins
-        With clasGISPushpins
+        Dim objGISPushpin As New clsGISPushpins
+        With objGISPushpin
             If StrAction = "edit" Then
                 .IsNew = False
             End If
@@ -475,7 +475,7 @@ Partial Public Class frmGISPushpins
             .ImageURL = Me.txtBImageURL.Text
             .Save()
         End With
-        Edit(clasGISPushpins.ID)
+        Edit(objGISPushpin.ID)
         Report()
     End Sub
     Private Sub btUpload_Click(sender As Object, e As EventArgs) Handles btUpload.Click
@@ -500,11 +500,11 @@ Partial Public Class frmGISPushpins
         clsDL.SetParameter("action", "clone")
         If Len(StrID) > 0 Then clsDL.SetParameter("id", StrID)
         StrID = clsDL.GetParameter("id")
-        Dim clasGISPushpins As New clsGISPushpins
-        clasGISPushpins.Read(StrID)
-        clasGISPushpins.ID = -1
-        clasGISPushpins.Save()
-        Edit(clasGISPushpins.ID)
+        Dim objGISPushpin As New clsGISPushpins
+        objGISPushpin.Read(StrID)
+        objGISPushpin.ID = -1
+        objGISPushpin.Save()
+        Edit(objGISPushpin.ID)
         Report()
     End Sub
 End Class

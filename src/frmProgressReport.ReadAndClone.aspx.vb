@@ -79,16 +79,16 @@ Partial Public Class frmProgressReport
         Dim strProject = ""
         Dim strWorkstream = ""
         Dim strNodeID As String = e.CommandArgument
-        Dim portExecute As New clsProjects.NodeCommand(e.Node)
-        portExecute.Read()
-        SQLCompact.SetParameter("Portfolio", portExecute.PortfolioName)
-        SQLCompact.SetParameter("Workstream", portExecute.WorkstreamName)
-        SQLCompact.SetParameter("Project", portExecute.ProjectName)
-        SQLCompact.SetParameter("ProjectID", portExecute.ProjectID)
-        SQLCompact.SetParameter("PortfolioID", portExecute.PortfolioID)
-        SQLCompact.SetParameter("WorkstreamID", portExecute.WorkstreamID)
+        Dim nodeCommand As New clsProjects.NodeCommand(e.Node)
+        nodeCommand.Read()
+        SQLCompact.SetParameter("Portfolio", nodeCommand.PortfolioName)
+        SQLCompact.SetParameter("Workstream", nodeCommand.WorkstreamName)
+        SQLCompact.SetParameter("Project", nodeCommand.ProjectName)
+        SQLCompact.SetParameter("ProjectID", nodeCommand.ProjectID)
+        SQLCompact.SetParameter("PortfolioID", nodeCommand.PortfolioID)
+        SQLCompact.SetParameter("WorkstreamID", nodeCommand.WorkstreamID)
 
-        ' Parameters set from portExecute above are defaults. Each case below overwrites only the
+        ' Parameters set from nodeCommand above are defaults. Each case below overwrites only the
         ' levels its node carries. Workstream and Project keep those defaults when a portfolio is
         ' picked.
         Select Case commandName.ToLower

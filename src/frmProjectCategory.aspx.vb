@@ -393,15 +393,15 @@ Public Partial Class frmProjectCategory
     '--- ADD OR UPDATE
     '
     Private Sub Read(ByVal recordID As String)
-        Dim objFile As clsProjectCategory
+        Dim objCategory As clsProjectCategory
         clsDL.SaveSetting("id", recordID)
         clsDL.SaveSetting("action", "edit")
         Clear()
         If (Len(recordID) = 0) Then Return
 
-        objFile = New clsProjectCategory
-        objFile.Read(recordID)
-        With objFile
+        objCategory = New clsProjectCategory
+        objCategory.Read(recordID)
+        With objCategory
             txtBID.Text = .ID.ToString
             txtBDescription.Text = .Description.ToString
             cboColor.SelectedValue = .Color.ToString
@@ -420,11 +420,11 @@ Public Partial Class frmProjectCategory
     '--- ADD OR UPDATE
     '
     Private Sub Save()
-        Dim objFile As clsProjectCategory
+        Dim objCategory As clsProjectCategory
         StrAction = LCase(clsDL.ReadSetting("action"))
 
-        objFile = New clsProjectCategory()
-        With objFile
+        objCategory = New clsProjectCategory()
+        With objCategory
             If StrAction = "edit" Then
                 .IsNew = False          'UPDATE record
             End If
@@ -439,7 +439,7 @@ Public Partial Class frmProjectCategory
             .Save()
         End With
 
-        Edit(CStr(objFile.ID))
+        Edit(CStr(objCategory.ID))
         Report()
     End Sub
     '------------------
@@ -461,7 +461,7 @@ Public Partial Class frmProjectCategory
         Report()
     End Sub
     Private Sub Clone(Optional ByVal StrID As String = "")
-        Dim objFile As clsProjectCategory
+        Dim objCategory As clsProjectCategory
         clsDL.SaveSetting("action", "clone")
         If Len(StrID) > 0 Then     'its not a New Record Being Added
             clsDL.SaveSetting("id", StrID)          'id of the record that is being cloned
@@ -469,12 +469,12 @@ Public Partial Class frmProjectCategory
         StrID = clsDL.ReadSetting("id")     'id of the record to clone
 
         'Get the details of StrID and change it to a new ID and save it.
-        objFile = New clsProjectCategory
-        objFile.Read(StrID)
-        objFile.ID = -1
-        objFile.Save()        ' Save it
+        objCategory = New clsProjectCategory
+        objCategory.Read(StrID)
+        objCategory.ID = -1
+        objCategory.Save()        ' Save it
 
-        Edit(objFile.ID)
+        Edit(objCategory.ID)
         Report()        'Show the grid
     End Sub
     Public Sub fileUTemplateFile_FileSelected(sender As Object, e As EventArgs) Handles fileUTemplateFile.FileSelected
