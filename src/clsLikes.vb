@@ -319,11 +319,10 @@ Public Class clsLikes
 				.Parameters.AddWithValue("@LikeByName", LikeByName)
 				.Parameters.AddWithValue("@Age", Val(Age))
 				.ExecuteNonQuery()
-				' The shared connection is closed after each row, so every insert opens its
-				' own.
-				Connection.Close()
 			End With
 			Finally
+				' The shared connection is closed after each row, so every insert opens its
+				' own.
 				Connection.Close()
 				vComm.Dispose()
 			End Try

@@ -459,11 +459,10 @@ Public Class clsScopeChanges
                 .Parameters.AddWithValue("@Implemented", Implemented)
                 .Parameters.AddWithValue("@SourceFile", FileSource)
                 .ExecuteNonQuery()
-                ' The connection is closed after each row, so every row pays for its own command
-                ' and connection open.
-                SQLCompact.Connection.Close()
             End With
             Finally
+                ' The connection is closed after each row, so every row pays for its own command
+                ' and connection open.
                 SQLCompact.Connection.Close()
                 cmd.Dispose()
             End Try
@@ -534,7 +533,6 @@ Public Class clsScopeChanges
             Next
             .ExecuteNonQuery()
             IsNew = False
-            SQLCompact.Connection.Close()
         End With
         Finally
             SQLCompact.Connection.Close()
