@@ -765,10 +765,10 @@ Public Class clsRisks
 
         'Run Insert
         If IsNew = True Then
-            sqlString = "INSERT INTO Risks (ID,ReportDate,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,CategoryID,CategoryName,Title,Description,ImpactID,ImpactName,ImpactRAG,DateRaised,RaisedByID,RaisedByName,AssignedToID,AssignedToName,DateDue,Recommendations,PriorityID,PriorityName,StatusID,StatusName,PotentialImpact,CostImplications,TimeImplications,Trend,DateClosed,KeyChallenge,Age) VALUES (@ID,@ReportDate,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@CategoryID,@CategoryName,@Title,@Description,@ImpactID,@ImpactName,@ImpactRAG,@DateRaised,@RaisedByID,@RaisedByName,@AssignedToID,@AssignedToName,@DateDue,@Recommendations,@PriorityID,@PriorityName,@StatusID,@StatusName,@PotentialImpact,@CostImplications,@TimeImplications,@Trend,@DateClosed,@KeyChallenge,@Age)"
+            sqlString = "INSERT INTO Risks (ID,ReportDate,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,CategoryID,CategoryName,Title,Description,ImpactID,ImpactName,ImpactRAG,DateRaised,RaisedByID,RaisedByName,AssignedToID,AssignedToName,DateDue,Mitigation,ProbabilityID,ProbabilityName,StatusID,StatusName,CostImplications,TimeImplications,Trend,DateClosed,KeyRisk,Age) VALUES (@ID,@ReportDate,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@CategoryID,@CategoryName,@Title,@Description,@ImpactID,@ImpactName,@ImpactRAG,@DateRaised,@RaisedByID,@RaisedByName,@AssignedToID,@AssignedToName,@DateDue,@Mitigation,@ProbabilityID,@ProbabilityName,@StatusID,@StatusName,@CostImplications,@TimeImplications,@Trend,@DateClosed,@KeyRisk,@Age)"
         Else
             ' ID = @ID appears in both SET and WHERE, so the key itself never changes.
-            sqlString = "UPDATE Risks SET ID = @ID, ReportDate = @ReportDate, PortfolioID = @PortfolioID, PortfolioName = @PortfolioName, WorkstreamID = @WorkstreamID, WorkstreamName = @WorkstreamName, ProjectID = @ProjectID, ProjectName = @ProjectName, CategoryID = @CategoryID, CategoryName = @CategoryName, Title = @Title, Description = @Description, ImpactID = @ImpactID, ImpactName = @ImpactName, ImpactRAG = @ImpactRAG, DateRaised = @DateRaised, RaisedByID = @RaisedByID, RaisedByName = @RaisedByName, AssignedToID = @AssignedToID, AssignedToName = @AssignedToName, DateDue = @DateDue, Recommendations = @Recommendations, PriorityID = @PriorityID, PriorityName = @PriorityName, StatusID = @StatusID, StatusName = @StatusName, PotentialImpact = @PotentialImpact, CostImplications = @CostImplications, TimeImplications = @TimeImplications, Trend = @Trend, DateClosed = @DateClosed, KeyChallenge = @KeyChallenge, Age = @Age WHERE ID = @ID"
+            sqlString = "UPDATE Risks SET ID = @ID, ReportDate = @ReportDate, PortfolioID = @PortfolioID, PortfolioName = @PortfolioName, WorkstreamID = @WorkstreamID, WorkstreamName = @WorkstreamName, ProjectID = @ProjectID, ProjectName = @ProjectName, CategoryID = @CategoryID, CategoryName = @CategoryName, Title = @Title, Description = @Description, ImpactID = @ImpactID, ImpactName = @ImpactName, ImpactRAG = @ImpactRAG, DateRaised = @DateRaised, RaisedByID = @RaisedByID, RaisedByName = @RaisedByName, AssignedToID = @AssignedToID, AssignedToName = @AssignedToName, DateDue = @DateDue, Mitigation = @Mitigation, ProbabilityID = @ProbabilityID, ProbabilityName = @ProbabilityName, StatusID = @StatusID, StatusName = @StatusName, CostImplications = @CostImplications, TimeImplications = @TimeImplications, Trend = @Trend, DateClosed = @DateClosed, KeyRisk = @KeyRisk, Age = @Age WHERE ID = @ID"
         End If
         sqlCmd = OpenCommand(sqlString)
         With sqlCmd
@@ -806,8 +806,8 @@ Public Class clsRisks
             Else
                 .Parameters.AddWithValue("@DateDue", IIf(IsDate(DateDue), CDate(DateDue), DBNull.Value))
             End If
-            .Parameters.AddWithValue("@PriorityID", Val(Me.ProbabilityID))
-            .Parameters.AddWithValue("@PriorityName", Me.ProbabilityName)
+            .Parameters.AddWithValue("@ProbabilityID", Val(Me.ProbabilityID))
+            .Parameters.AddWithValue("@ProbabilityName", Me.ProbabilityName)
             .Parameters.AddWithValue("@StatusID", Val(Me.StatusID))
             .Parameters.AddWithValue("@StatusName", Me.StatusName)
             .Parameters.AddWithValue("@Mitigation", Me.Mitigation)
