@@ -138,7 +138,7 @@ Partial Public Class frmReports
         Dim intLen As Integer = Len(rptID)
         If intLen = 0 Then
             Me.Title = "TheReporter > Reports > Recommendations"
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Recommendations] order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Recommendations] order by Title;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("Recommendations Report")
             RdlcGenerator.GroupByField = "Title"
@@ -147,7 +147,7 @@ Partial Public Class frmReports
             RdlcGenerator.GroupByFieldWidth = "2in"
         Else
             Me.Title = "TheReporter > Reports > Recommendations For " + rptID
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Recommendations] where [Title] = '" & Replace(rptID, "'", "''") & "' order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Recommendations] where [Title] = '" & Replace(rptID, "'", "''") & "' order by Title;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("Recommendations Report For " + rptID)
         End If
@@ -270,7 +270,7 @@ Partial Public Class frmReports
         Dim intLen As Integer = Len(rptID)
         If intLen = 0 Then
             Me.Title = "TheReporter > Reports > Jobs"
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Jobs] order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Jobs] order by ProjectName;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("Jobs Report")
             RdlcGenerator.GroupByField = "ProjectName"
@@ -279,7 +279,7 @@ Partial Public Class frmReports
             RdlcGenerator.GroupByFieldWidth = "2in"
         Else
             Me.Title = "TheReporter > Reports > Jobs For " + rptID
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Jobs] where [ProjectName] = '" & Replace(rptID, "'", "''") & "' order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Jobs] where [ProjectName] = '" & Replace(rptID, "'", "''") & "' order by ProjectName;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("Jobs Report For " + rptID)
         End If
@@ -1426,7 +1426,7 @@ Partial Public Class frmReports
         Dim intLen As Integer = Len(rptID)
         If intLen = 0 Then
             Me.Title = "Report.Show > Reports > Comments"
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Comments] order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Comments] order by Comment;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("Comments Report")
             RdlcGenerator.GroupByField = "Comment"
@@ -1435,7 +1435,7 @@ Partial Public Class frmReports
             RdlcGenerator.GroupByFieldWidth = "2in"
         Else
             Me.Title = "Report.Show > Reports > Comments For " + rptID
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Comments] where [Comment] = '" & Replace(rptID, "'", "''") & "' order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Comments] where [Comment] = '" & Replace(rptID, "'", "''") & "' order by Comment;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("Comments Report For " + rptID)
         End If
@@ -1471,7 +1471,7 @@ Partial Public Class frmReports
         Dim intLen As Integer = Len(rptID)
         If intLen = 0 Then
             Me.Title = "Report.Show > Reports > Likes"
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Likes] order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Likes] order by ParentName;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("Likes Report")
             RdlcGenerator.GroupByField = "ParentName"
@@ -1480,7 +1480,7 @@ Partial Public Class frmReports
             RdlcGenerator.GroupByFieldWidth = "2in"
         Else
             Me.Title = "Report.Show > Reports > Likes For " + rptID
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Likes] where [ParentName] = '" & Replace(rptID, "'", "''") & "' order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Likes] where [ParentName] = '" & Replace(rptID, "'", "''") & "' order by ParentName;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("Likes Report For " + rptID)
         End If
@@ -1564,7 +1564,7 @@ Partial Public Class frmReports
         Dim intLen As Integer = Len(rptID)
         If intLen = 0 Then
             Me.Title = "TheReporter > Reports > Scope Changes"
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Scope_Changes] order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Scope_Changes] order by Title;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("Scope Changes Report")
             RdlcGenerator.GroupByField = "Title"
@@ -1573,7 +1573,7 @@ Partial Public Class frmReports
             RdlcGenerator.GroupByFieldWidth = "2in"
         Else
             Me.Title = "TheReporter > Reports > Scope Changes For " + rptID
-            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Scope_Changes] where [Title] = '" & Replace(rptID, "'", "''") & "' order by ;")
+            rptDS = SQLCompact.OpenDataSet("SELECT * FROM [Scope_Changes] where [Title] = '" & Replace(rptID, "'", "''") & "' order by Title;")
             RdlcGenerator = New RdlcRptGen.RdlcGenClass(rptDS.Tables(0))
             RdlcGenerator.AddReportHeader("Scope Changes Report For " + rptID)
         End If
