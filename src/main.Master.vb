@@ -211,9 +211,9 @@ Public Class Main
         SQLCompact.OpenConnection(strDataBasePath, strusername, strPassword, False, False)
 
         ' These settings are written only after OpenConnection returns; if it throws, none of them
-        ' is saved and the user stays signed out.
+        ' is saved and the user stays signed out. The password is not kept once it has been used.
         SaveSetting("username", strusername)
-        SaveSetting("password", strPassword)
+        SaveSetting("password", "")
         SaveSetting("blnConnected", "1")
 
         ' Dates are shown day first, e.g. the 5th of November as 05/11 followed by the four-digit
