@@ -23,6 +23,13 @@ Public Class clsDL
         HttpContext.Current.Session.Remove("setting:" & LCase(key))
     End Sub
 
+    ' A random value kept in the session. Delete confirmations carry it in their OK link, and a
+    ' page runs a confirmed delete only when the link brings it back.
+    Public Shared Function DeleteToken() As String
+        If ReadSetting("deletetoken") = "" Then SaveSetting("deletetoken", Guid.NewGuid.ToString("N"))
+        Return ReadSetting("deletetoken")
+    End Function
+
     ' The short date pattern becomes the default of every thread, so later requests keep it.
     Public Shared Sub RegionalSettingsUpdateShortDate(ByVal format As String)
         Dim culture = CType(Thread.CurrentThread.CurrentCulture.Clone, CultureInfo)

@@ -90,6 +90,7 @@ Public Class frmApprovalStatus
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         regLeft.Title = "Approval Status"
@@ -117,7 +118,7 @@ Public Class frmApprovalStatus
                 clsDL.SaveSetting("Action", "deleterecords")
                 DeleteRecords()
             Case "deletefile"
-                okScript = "window.location.href='frmApprovalStatus.aspx?action=df';"
+                okScript = "window.location.href='frmApprovalStatus.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmApprovalStatus.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & System.Web.HttpUtility.HtmlEncode(StrID) & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -125,12 +126,12 @@ Public Class frmApprovalStatus
                 clsDL.SaveSetting("Action", "deletefile")
                 DeleteRecords()
             Case "deleterecords"
-                okScript = "window.location.href='frmApprovalStatus.aspx?action=dsc';"
+                okScript = "window.location.href='frmApprovalStatus.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmApprovalStatus.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
             Case "delete"
-                okScript = "window.location.href='frmApprovalStatus.aspx?action=dc';"
+                okScript = "window.location.href='frmApprovalStatus.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmApprovalStatus.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -161,7 +162,7 @@ Public Class frmApprovalStatus
     Public Sub Delete(StrID As String)
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
-        okScript = "window.location.href='frmApprovalStatus.aspx?action=dc';"
+        okScript = "window.location.href='frmApprovalStatus.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmApprovalStatus.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

@@ -74,6 +74,7 @@ Public Class frmDecisionType
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         regLeft.Title = "Decision Type"
@@ -111,7 +112,7 @@ Public Class frmDecisionType
                 DeleteRecords()
             Case "deletefile"
 
-                okScript = "window.location.href='frmDecisionType.aspx?action=df';"
+                okScript = "window.location.href='frmDecisionType.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmDecisionType.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & StrID & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -122,14 +123,14 @@ Public Class frmDecisionType
                 DeleteRecords()
             Case "deleterecords"
 
-                okScript = "window.location.href='frmDecisionType.aspx?action=dsc';"
+                okScript = "window.location.href='frmDecisionType.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmDecisionType.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
 
             Case "delete"
 
-                okScript = "window.location.href='frmDecisionType.aspx?action=dc';"
+                okScript = "window.location.href='frmDecisionType.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmDecisionType.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -171,7 +172,7 @@ Public Class frmDecisionType
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
 
-        okScript = "window.location.href='frmDecisionType.aspx?action=dc';"
+        okScript = "window.location.href='frmDecisionType.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmDecisionType.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

@@ -60,6 +60,7 @@ Partial Public Class frmDocumentStatus
         btSave.ValidateForms = New String() {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         regLeft.Title = "Document Status"
 
@@ -93,7 +94,7 @@ Partial Public Class frmDocumentStatus
                 clsDL.SaveSetting("Action", "deleterecords")
                 DeleteRecords()
             Case "deletefile"
-                okScript = "window.location.href='frmDocumentStatus.aspx?action=df';"
+                okScript = "window.location.href='frmDocumentStatus.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmDocumentStatus.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & Server.HtmlEncode(StrID) &
@@ -102,12 +103,12 @@ Partial Public Class frmDocumentStatus
                 clsDL.SaveSetting("Action", "deletefile")
                 DeleteRecords()
             Case "deleterecords"
-                okScript = "window.location.href='frmDocumentStatus.aspx?action=dsc';"
+                okScript = "window.location.href='frmDocumentStatus.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmDocumentStatus.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
             Case "delete"
-                okScript = "window.location.href='frmDocumentStatus.aspx?action=dc';"
+                okScript = "window.location.href='frmDocumentStatus.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmDocumentStatus.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -141,7 +142,7 @@ Partial Public Class frmDocumentStatus
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
 
-        okScript = "window.location.href='frmDocumentStatus.aspx?action=dc';"
+        okScript = "window.location.href='frmDocumentStatus.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmDocumentStatus.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

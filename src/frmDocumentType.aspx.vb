@@ -55,6 +55,7 @@ Public Class frmDocumentType
         btSave.ValidateForms = New String() {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         regLeft.Title = "Document Type"
@@ -86,7 +87,7 @@ Public Class frmDocumentType
                 SaveSetting("Action", "deleterecords")
                 DeleteRecords()
             Case "deletefile"
-                okScript = "window.location.href='frmDocumentType.aspx?action=df';"
+                okScript = "window.location.href='frmDocumentType.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmDocumentType.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & StrID & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -94,12 +95,12 @@ Public Class frmDocumentType
                 SaveSetting("Action", "deletefile")
                 DeleteRecords()
             Case "deleterecords"
-                okScript = "window.location.href='frmDocumentType.aspx?action=dsc';"
+                okScript = "window.location.href='frmDocumentType.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmDocumentType.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
             Case "delete"
-                okScript = "window.location.href='frmDocumentType.aspx?action=dc';"
+                okScript = "window.location.href='frmDocumentType.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmDocumentType.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -134,7 +135,7 @@ Public Class frmDocumentType
         SaveSetting("action", "delete")
         SaveSetting("id", StrID)
 
-        okScript = "window.location.href='frmDocumentType.aspx?action=dc';"
+        okScript = "window.location.href='frmDocumentType.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmDocumentType.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

@@ -60,6 +60,7 @@ Partial Public Class frmGISFileTypes
         btSave.ValidateForms = New String() {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         regLeft.Title = "GIS FileTypes"
 
@@ -87,7 +88,7 @@ Partial Public Class frmGISFileTypes
                 Me.DeleteRecords()
             Case "deletefile"
                 'The user wants to delete a file
-                okScript = "window.location.href='frmGISFileTypes.aspx?action=df';"
+                okScript = "window.location.href='frmGISFileTypes.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISFileTypes.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & System.Web.HttpUtility.HtmlEncode(StrID) & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -97,13 +98,13 @@ Partial Public Class frmGISFileTypes
                 Me.DeleteRecords()
             Case "deleterecords"
                 'The user wants to delete the selected records
-                okScript = "window.location.href='frmGISFileTypes.aspx?action=dsc';"
+                okScript = "window.location.href='frmGISFileTypes.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISFileTypes.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
             Case "delete"
                 'The user wants to delete a record
-                okScript = "window.location.href='frmGISFileTypes.aspx?action=dc';"
+                okScript = "window.location.href='frmGISFileTypes.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISFileTypes.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -143,7 +144,7 @@ Partial Public Class frmGISFileTypes
     Public Sub Delete(StrID As String)
         clsDL.SetParameter("action", "delete")
         clsDL.SetParameter("id", StrID)
-        okScript = "window.location.href='frmGISFileTypes.aspx?action=dc';"
+        okScript = "window.location.href='frmGISFileTypes.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmGISFileTypes.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

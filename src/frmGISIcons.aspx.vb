@@ -70,6 +70,7 @@ Public Class frmGISIcons
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         regLeft.Title = "GIS Icons"
         ' Everything below runs only on the first request of a URL. Button clicks on a postback
@@ -113,7 +114,7 @@ Public Class frmGISIcons
                 clsDL.SetParameter("Action", "deleterecords")
                 DeleteRecords()
             Case "deletefile"
-                okScript = "window.location.href='frmGISIcons.aspx?action=df';"
+                okScript = "window.location.href='frmGISIcons.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISIcons.aspx?action=report';"
                 cancelScript = ""
                 ' For deletefile the id value is a file name, shown in the message and later
@@ -123,12 +124,12 @@ Public Class frmGISIcons
                 clsDL.SetParameter("Action", "deletefile")
                 DeleteRecords()
             Case "deleterecords"
-                okScript = "window.location.href='frmGISIcons.aspx?action=dsc';"
+                okScript = "window.location.href='frmGISIcons.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISIcons.aspx?action=report';"
                 cancelScript = ""
                 MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
             Case "delete"
-                okScript = "window.location.href='frmGISIcons.aspx?action=dc';"
+                okScript = "window.location.href='frmGISIcons.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISIcons.aspx?action=report';"
                 cancelScript = ""
                 MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -165,7 +166,7 @@ Public Class frmGISIcons
     Public Sub Delete(ByVal StrID As String)
         clsDL.SetParameter("action", "delete")
         clsDL.SetParameter("id", StrID)
-        okScript = "window.location.href='frmGISIcons.aspx?action=dc';"
+        okScript = "window.location.href='frmGISIcons.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmGISIcons.aspx?action=report';"
         cancelScript = ""
         MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

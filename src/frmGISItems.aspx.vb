@@ -45,6 +45,7 @@ Public Class frmGISItems
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = GetQueryValue("id")
 
         regLeft.Title = "GIS Items"
@@ -77,7 +78,7 @@ Public Class frmGISItems
             Case "deletefile"
                 ' The "df" request has no id in its URL. DeleteForFile gets the file name stored
                 ' by this "deletefile" request.
-                okScript = "window.location.href='frmGISItems.aspx?action=df';"
+                okScript = "window.location.href='frmGISItems.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISItems.aspx?action=report';"
                 cancelScript = ""
                 ' The file name comes from the query string, so it is HTML-encoded before it is
@@ -87,12 +88,12 @@ Public Class frmGISItems
                 clsDL.SetParameter("Action", "deletefile")
                 DeleteRecords()
             Case "deleterecords"
-                okScript = "window.location.href='frmGISItems.aspx?action=dsc';"
+                okScript = "window.location.href='frmGISItems.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISItems.aspx?action=report';"
                 cancelScript = ""
                 MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
             Case "delete"
-                okScript = "window.location.href='frmGISItems.aspx?action=dc';"
+                okScript = "window.location.href='frmGISItems.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISItems.aspx?action=report';"
                 cancelScript = ""
                 MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -144,7 +145,7 @@ Public Class frmGISItems
     Sub Delete(ByVal StrID As String)
         clsDL.SetParameter("action", "delete")
         clsDL.SetParameter("id", StrID)
-        okScript = "window.location.href='frmGISItems.aspx?action=dc';"
+        okScript = "window.location.href='frmGISItems.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmGISItems.aspx?action=report';"
         cancelScript = ""
         MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

@@ -34,6 +34,7 @@ Public Class frmGISLayers
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         regLeft.Title = "GIS Layers"
@@ -63,7 +64,7 @@ Public Class frmGISLayers
                     clsDL.SetParameter("Action", "deleterecords")
                     DeleteRecords()
                 Case "deletefile"
-                    okScript = "window.location.href='frmGISLayers.aspx?action=df';"
+                    okScript = "window.location.href='frmGISLayers.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmGISLayers.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & StrID & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -71,12 +72,12 @@ Public Class frmGISLayers
                     clsDL.SetParameter("Action", "deletefile")
                     DeleteRecords()
                 Case "deleterecords"
-                    okScript = "window.location.href='frmGISLayers.aspx?action=dsc';"
+                    okScript = "window.location.href='frmGISLayers.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmGISLayers.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
                 Case "delete"
-                    okScript = "window.location.href='frmGISLayers.aspx?action=dc';"
+                    okScript = "window.location.href='frmGISLayers.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmGISLayers.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -125,7 +126,7 @@ Public Class frmGISLayers
     Public Sub Delete(StrID As String)
         clsDL.SetParameter("action", "delete")
         clsDL.SetParameter("id", StrID)
-        okScript = "window.location.href='frmGISLayers.aspx?action=dc';"
+        okScript = "window.location.href='frmGISLayers.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmGISLayers.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

@@ -64,6 +64,7 @@ Public Class frmGISProjects
         cmdDefault.ValidateForms = New String() {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         regLeft.Title = "GIS Projects"
@@ -103,7 +104,7 @@ Public Class frmGISProjects
                 DeleteRecords()
 
             Case "deletefile"
-                okScript = "window.location.href='frmGISProjects.aspx?action=df';"
+                okScript = "window.location.href='frmGISProjects.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISProjects.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & StrID & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -113,13 +114,13 @@ Public Class frmGISProjects
                 DeleteRecords()
 
             Case "deleterecords"
-                okScript = "window.location.href='frmGISProjects.aspx?action=dsc';"
+                okScript = "window.location.href='frmGISProjects.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISProjects.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
 
             Case "delete"
-                okScript = "window.location.href='frmGISProjects.aspx?action=dc';"
+                okScript = "window.location.href='frmGISProjects.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISProjects.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -155,7 +156,7 @@ Public Class frmGISProjects
     Public Sub Delete(ByVal StrID As String)
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
-        okScript = "window.location.href='frmGISProjects.aspx?action=dc';"
+        okScript = "window.location.href='frmGISProjects.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmGISProjects.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

@@ -55,6 +55,7 @@ Partial Public Class frmGISPushpins
         btSave.ValidateForms = New String() {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         Me.regLeft.Title = "GIS Pushpins"
         If IsPostBack Then Exit Sub
@@ -79,7 +80,7 @@ Partial Public Class frmGISPushpins
                 clsDL.SetParameter("Action", "deleterecords")
                 DeleteRecords()
             Case "deletefile"
-                okScript = "window.location.href='frmGISPushpins.aspx?action=df';"
+                okScript = "window.location.href='frmGISPushpins.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISPushpins.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & Server.HtmlEncode(StrID) & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -88,12 +89,12 @@ Partial Public Class frmGISPushpins
                 clsDL.SetParameter("Action", "deletefile")
                 DeleteRecords()
             Case "deleterecords"
-                okScript = "window.location.href='frmGISPushpins.aspx?action=dsc';"
+                okScript = "window.location.href='frmGISPushpins.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISPushpins.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
             Case "delete"
-                okScript = "window.location.href='frmGISPushpins.aspx?action=dc';"
+                okScript = "window.location.href='frmGISPushpins.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmGISPushpins.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -141,7 +142,7 @@ Partial Public Class frmGISPushpins
     Public Sub Delete(ByVal StrID As String)
         clsDL.SetParameter("action", "delete")
         clsDL.SetParameter("id", StrID)
-        okScript = "window.location.href='frmGISPushpins.aspx?action=dc';"
+        okScript = "window.location.href='frmGISPushpins.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmGISPushpins.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

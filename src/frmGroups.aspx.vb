@@ -37,6 +37,7 @@ Partial Public Class frmGroups
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         regLeft.Title = "Groups"
@@ -71,18 +72,18 @@ Partial Public Class frmGroups
                     clsDL.SaveSetting("Action", "deleterecords")
                     DeleteRecords()
                 Case "deletefile"
-                    okScript = "window.location.href='frmGroups.aspx?action=df';"
+                    okScript = "window.location.href='frmGroups.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmGroups.aspx?action=report';"
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & StrID & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
                 Case "df" 'Delete file confirmed
                     clsDL.SaveSetting("Action", "deletefile")
                     DeleteRecords()
                 Case "deleterecords"
-                    okScript = "window.location.href='frmGroups.aspx?action=dsc';"
+                    okScript = "window.location.href='frmGroups.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmGroups.aspx?action=report';"
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
                 Case "delete"
-                    okScript = "window.location.href='frmGroups.aspx?action=dc';"
+                    okScript = "window.location.href='frmGroups.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmGroups.aspx?action=report';"
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
                 Case "exit"

@@ -80,6 +80,7 @@ Public Class frmPeople
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df" Or StrAction = "dfg") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         regLeft.Title = "People"
         If IsPostBack() Then Exit Sub
@@ -108,7 +109,7 @@ Public Class frmPeople
                 DeleteRecords()
 
             Case "deletefile"
-                okScript = "window.location.href='frmPeople.aspx?action=df';"
+                okScript = "window.location.href='frmPeople.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmPeople.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & Server.HtmlEncode(StrID) & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -118,13 +119,13 @@ Public Class frmPeople
                 DeleteRecords()
 
             Case "deleterecords"
-                okScript = "window.location.href='frmPeople.aspx?action=dsc';"
+                okScript = "window.location.href='frmPeople.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmPeople.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
 
             Case "delete"
-                okScript = "window.location.href='frmPeople.aspx?action=dc';"
+                okScript = "window.location.href='frmPeople.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmPeople.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -140,7 +141,7 @@ Public Class frmPeople
                 Call Clone()
 
             Case "deleteforgroup"
-                okScript = "window.location.href='frmPeople.aspx?action=dfg';"
+                okScript = "window.location.href='frmPeople.aspx?action=dfg&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmPeople.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for Institution '" & Server.HtmlEncode(StrID) & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -173,7 +174,7 @@ Public Class frmPeople
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
 
-        okScript = "window.location.href='frmPeople.aspx?action=dc';"
+        okScript = "window.location.href='frmPeople.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmPeople.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

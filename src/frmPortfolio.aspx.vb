@@ -51,6 +51,7 @@ Partial Public Class frmPortfolio
         btSave.ValidateForms = New String() {SimpleForm1.ID}
 
         Me.StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (Me.StrAction = "dc" Or Me.StrAction = "dsc" Or Me.StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then Me.StrAction = ""
         Me.StrID = WebSite.GetQueryValue("id")
         Me.regLeft.Title = "Portfolio"
 
@@ -81,7 +82,7 @@ Partial Public Class frmPortfolio
                     clsDL.SaveSetting("Action", "deleterecords")
                     DeleteRecords()
                 Case "deletefile"
-                    okScript = "window.location.href='frmPortfolio.aspx?action=df';"
+                    okScript = "window.location.href='frmPortfolio.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmPortfolio.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & Server.HtmlEncode(Me.StrID) & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -89,12 +90,12 @@ Partial Public Class frmPortfolio
                     clsDL.SaveSetting("Action", "deletefile")
                     DeleteRecords()
                 Case "deleterecords"
-                    okScript = "window.location.href='frmPortfolio.aspx?action=dsc';"
+                    okScript = "window.location.href='frmPortfolio.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmPortfolio.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
                 Case "delete"
-                    okScript = "window.location.href='frmPortfolio.aspx?action=dc';"
+                    okScript = "window.location.href='frmPortfolio.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmPortfolio.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -125,7 +126,7 @@ Partial Public Class frmPortfolio
     Public Sub Delete(ByVal StrID As String)
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
-        okScript = "window.location.href='frmPortfolio.aspx?action=dc';"
+        okScript = "window.location.href='frmPortfolio.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmPortfolio.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

@@ -60,6 +60,7 @@ Public Partial Class frmProjectCategory
         btSave.ValidateForms = New String() {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         regLeft.Title = "Project Category"
 
@@ -92,7 +93,7 @@ Public Partial Class frmProjectCategory
                     clsDL.SaveSetting("Action", "deleterecords")
                     DeleteRecords()
                 Case "deletefile"
-                    okScript = "window.location.href='frmProjectCategory.aspx?action=df';"
+                    okScript = "window.location.href='frmProjectCategory.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmProjectCategory.aspx?action=report';"     'Not used!
                     cancelScript = ""       ' Do not run any script!
                     clsFineUI.MyConfirmation("Confirm Delete", String.Concat("Are you sure that you want to delete all the records for file '", System.Web.HttpUtility.HtmlEncode(StrID), "'? If you choose Yes, your actions cannot be undone. Delete?"), okScript, cancelScript)
@@ -100,12 +101,12 @@ Public Partial Class frmProjectCategory
                     clsDL.SaveSetting("Action", "deletefile")
                     DeleteRecords()
                 Case "deleterecords"
-                    okScript = "window.location.href='frmProjectCategory.aspx?action=dsc';"
+                    okScript = "window.location.href='frmProjectCategory.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmProjectCategory.aspx?action=report';"     'Not used!
                     cancelScript = ""       ' Do not run any script!
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
                 Case "delete"
-                    okScript = "window.location.href='frmProjectCategory.aspx?action=dc';"
+                    okScript = "window.location.href='frmProjectCategory.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmProjectCategory.aspx?action=report';"     'Not used!
                     cancelScript = ""       ' Do not run any script!
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -140,7 +141,7 @@ Public Partial Class frmProjectCategory
     Sub Delete(ByVal StrID As String)
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
-        okScript = "window.location.href='frmProjectCategory.aspx?action=dc';"
+        okScript = "window.location.href='frmProjectCategory.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmProjectCategory.aspx?action=report';"     'Not used!
         cancelScript = ""       ' Do not run any script!
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

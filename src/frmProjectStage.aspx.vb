@@ -57,6 +57,7 @@ Partial Public Class frmProjectStage
 
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         regLeft.Title = "Project Stage"
 
@@ -90,7 +91,7 @@ Partial Public Class frmProjectStage
                     clsDL.SaveSetting("Action", "deleterecords")
                     DeleteRecords()
                 Case "deletefile"
-                    okScript = "window.location.href='frmProjectStage.aspx?action=df';"
+                    okScript = "window.location.href='frmProjectStage.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmProjectStage.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & StrID & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -100,13 +101,13 @@ Partial Public Class frmProjectStage
                     DeleteRecords()
 
                 Case "deleterecords"
-                    okScript = "window.location.href='frmProjectStage.aspx?action=dsc';"
+                    okScript = "window.location.href='frmProjectStage.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmProjectStage.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
 
                 Case "delete"
-                    okScript = "window.location.href='frmProjectStage.aspx?action=dc';"
+                    okScript = "window.location.href='frmProjectStage.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmProjectStage.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -144,7 +145,7 @@ Partial Public Class frmProjectStage
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
 
-        okScript = "window.location.href='frmProjectStage.aspx?action=dc';"
+        okScript = "window.location.href='frmProjectStage.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmProjectStage.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

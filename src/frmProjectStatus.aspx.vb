@@ -68,6 +68,7 @@ Public Class frmProjectStatus
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         regLeft.Title = "Project Status"
 
@@ -98,7 +99,7 @@ Public Class frmProjectStatus
                 clsDL.SaveSetting("Action", "deleterecords")
                 DeleteRecords()
             Case "deletefile"
-                okScript = "window.location.href='frmProjectStatus.aspx?action=df';"
+                okScript = "window.location.href='frmProjectStatus.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmProjectStatus.aspx?action=report';"
                 cancelScript = ""
                 MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & Server.HtmlEncode(StrID) & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -106,12 +107,12 @@ Public Class frmProjectStatus
                 clsDL.SaveSetting("Action", "deletefile")
                 DeleteRecords()
             Case "deleterecords"
-                okScript = "window.location.href='frmProjectStatus.aspx?action=dsc';"
+                okScript = "window.location.href='frmProjectStatus.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmProjectStatus.aspx?action=report';"
                 cancelScript = ""
                 MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
             Case "delete"
-                okScript = "window.location.href='frmProjectStatus.aspx?action=dc';"
+                okScript = "window.location.href='frmProjectStatus.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmProjectStatus.aspx?action=report';"
                 cancelScript = ""
                 MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -144,7 +145,7 @@ Public Class frmProjectStatus
     Sub Delete(ByVal StrID As String)
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
-        okScript = "window.location.href='frmProjectStatus.aspx?action=dc';"
+        okScript = "window.location.href='frmProjectStatus.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmProjectStatus.aspx?action=report';"
         cancelScript = ""
         MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

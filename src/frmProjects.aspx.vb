@@ -73,6 +73,7 @@ Partial Public Class frmProjects
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = WebSite.GetQueryValue("action")
+        If (LCase(StrAction) = "dc" Or LCase(StrAction) = "dsc" Or LCase(StrAction) = "df" Or LCase(StrAction) = "dfg") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
 
@@ -117,7 +118,7 @@ Partial Public Class frmProjects
                 clsDL.SaveSetting("Action", "deleterecords")
                 DeleteRecords()
             Case "deletefile"
-                okScript = "window.location.href='frmProjects.aspx?action=df';"
+                okScript = "window.location.href='frmProjects.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmProjects.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & System.Web.HttpUtility.HtmlEncode(StrID) & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -125,12 +126,12 @@ Partial Public Class frmProjects
                 clsDL.SaveSetting("Action", "deletefile")
                 DeleteRecords()
             Case "deleterecords"
-                okScript = "window.location.href='frmProjects.aspx?action=dsc';"
+                okScript = "window.location.href='frmProjects.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmProjects.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
             Case "delete"
-                okScript = "window.location.href='frmProjects.aspx?action=dc';"
+                okScript = "window.location.href='frmProjects.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmProjects.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -141,7 +142,7 @@ Partial Public Class frmProjects
             Case "clone"
                 Clone()
             Case "deleteforgroup"
-                okScript = "window.location.href='frmProjects.aspx?action=dfg';"
+                okScript = "window.location.href='frmProjects.aspx?action=dfg&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmProjects.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for Workstream '" & System.Web.HttpUtility.HtmlEncode(StrID) & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -175,7 +176,7 @@ Partial Public Class frmProjects
     Sub Delete(ByVal StrID As String)
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
-        okScript = "window.location.href='frmProjects.aspx?action=dc';"
+        okScript = "window.location.href='frmProjects.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmProjects.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

@@ -39,6 +39,7 @@ Partial Public Class frmRICCategory
         btSave.ValidateForms = New String() {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         regLeft.Title = "RIC Category"
 
@@ -72,7 +73,7 @@ Partial Public Class frmRICCategory
                     Call DeleteRecords()
 
                 Case "deletefile"
-                    okScript = "window.location.href='frmRICCategory.aspx?action=df';"
+                    okScript = "window.location.href='frmRICCategory.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmRICCategory.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & Server.HtmlEncode(StrID) & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -82,13 +83,13 @@ Partial Public Class frmRICCategory
                     Call DeleteRecords()
 
                 Case "deleterecords"
-                    okScript = "window.location.href='frmRICCategory.aspx?action=dsc';"
+                    okScript = "window.location.href='frmRICCategory.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmRICCategory.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
 
                 Case "delete"
-                    okScript = "window.location.href='frmRICCategory.aspx?action=dc';"
+                    okScript = "window.location.href='frmRICCategory.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmRICCategory.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -124,7 +125,7 @@ Partial Public Class frmRICCategory
     Public Sub Delete(StrID As String)
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
-        okScript = "window.location.href='frmRICCategory.aspx?action=dc';"
+        okScript = "window.location.href='frmRICCategory.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmRICCategory.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

@@ -46,6 +46,7 @@ Partial Public Class frmRICImpact
 
         'Get id, action from Query String
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         'Set page title
@@ -89,7 +90,7 @@ Partial Public Class frmRICImpact
 
             Case "deletefile"
 
-                okScript = "window.location.href='frmRICImpact.aspx?action=df';"
+                okScript = "window.location.href='frmRICImpact.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmRICImpact.aspx?action=report';"
 
                 cancelScript = ""
@@ -101,7 +102,7 @@ Partial Public Class frmRICImpact
                 DeleteRecords()
 
             Case "deleterecords"
-                okScript = "window.location.href='frmRICImpact.aspx?action=dsc';"
+                okScript = "window.location.href='frmRICImpact.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmRICImpact.aspx?action=report';"
 
                 cancelScript = ""
@@ -110,7 +111,7 @@ Partial Public Class frmRICImpact
 
 
             Case "delete"
-                okScript = "window.location.href='frmRICImpact.aspx?action=dc';"
+                okScript = "window.location.href='frmRICImpact.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                 cancelScript = "window.location.href='frmRICImpact.aspx?action=report';"
 
                 cancelScript = ""
@@ -152,7 +153,7 @@ Partial Public Class frmRICImpact
 
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
-        okScript = "window.location.href='frmRICImpact.aspx?action=dc';"
+        okScript = "window.location.href='frmRICImpact.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmRICImpact.aspx?action=report';"
 
         cancelScript = ""

@@ -68,6 +68,7 @@ Public Class frmRICPriority
         Me.btSave.ValidateForms = New String() {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         regLeft.Title = "RIC Priority"
@@ -95,7 +96,7 @@ Public Class frmRICPriority
                     clsDL.SaveSetting("Action", "deleterecords")
                     DeleteRecords()
                 Case "deletefile"
-                    okScript = "window.location.href='frmRICPriority.aspx?action=df';"
+                    okScript = "window.location.href='frmRICPriority.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmRICPriority.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" + System.Web.HttpUtility.HtmlEncode(StrID) + "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -103,12 +104,12 @@ Public Class frmRICPriority
                     clsDL.SaveSetting("Action", "deletefile")
                     DeleteRecords()
                 Case "deleterecords"
-                    okScript = "window.location.href='frmRICPriority.aspx?action=dsc';"
+                    okScript = "window.location.href='frmRICPriority.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmRICPriority.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
                 Case "delete"
-                    okScript = "window.location.href='frmRICPriority.aspx?action=dc';"
+                    okScript = "window.location.href='frmRICPriority.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmRICPriority.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -143,7 +144,7 @@ Public Class frmRICPriority
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
 
-        okScript = "window.location.href='frmRICPriority.aspx?action=dc';"
+        okScript = "window.location.href='frmRICPriority.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmRICPriority.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

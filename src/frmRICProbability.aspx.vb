@@ -63,6 +63,7 @@ Public Class frmRICProbability
         btSave.ValidateForms = New String() {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         regLeft.Title = "RIC Probability"
@@ -90,7 +91,7 @@ Public Class frmRICProbability
                 clsDL.SaveSetting("Action", "deleterecords")
                 DeleteRecords()
             Case "deletefile"
-                okScript = "window.location.href='" + "frmRICProbability.aspx?action=df';"
+                okScript = "window.location.href='" + "frmRICProbability.aspx?action=df&token=" + clsDL.DeleteToken() + "';"
                 cancelScript = "window.location.href='" + "frmRICProbability.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & Server.HtmlEncode(StrID) & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -98,12 +99,12 @@ Public Class frmRICProbability
                 clsDL.SaveSetting("Action", "deletefile")
                 DeleteRecords()
             Case "deleterecords"
-                okScript = "window.location.href='" + "frmRICProbability.aspx?action=dsc';"
+                okScript = "window.location.href='" + "frmRICProbability.aspx?action=dsc&token=" + clsDL.DeleteToken() + "';"
                 cancelScript = "window.location.href='" + "frmRICProbability.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
             Case "delete"
-                okScript = "window.location.href='" + "frmRICProbability.aspx?action=dc';"
+                okScript = "window.location.href='" + "frmRICProbability.aspx?action=dc&token=" + clsDL.DeleteToken() + "';"
                 cancelScript = "window.location.href='" + "frmRICProbability.aspx?action=report';"
                 cancelScript = ""
                 clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -135,7 +136,7 @@ Public Class frmRICProbability
     Public Sub Delete(ByVal StrID As String)
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
-        okScript = "window.location.href='" + "frmRICProbability.aspx?action=dc';"
+        okScript = "window.location.href='" + "frmRICProbability.aspx?action=dc&token=" + clsDL.DeleteToken() + "';"
         cancelScript = "window.location.href='" + "frmRICProbability.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

@@ -59,6 +59,7 @@ Public Class frmRICStatus
         btSave.ValidateForms = New String() {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         regLeft.Title = "RIC Status"
 
@@ -95,7 +96,7 @@ Public Class frmRICStatus
                     DeleteRecords()
 
                 Case "deletefile"
-                    okScript = "window.location.href='frmRICStatus.aspx?action=df';"
+                    okScript = "window.location.href='frmRICStatus.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmRICStatus.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete",
@@ -107,7 +108,7 @@ Public Class frmRICStatus
                     DeleteRecords()
 
                 Case "deleterecords"
-                    okScript = "window.location.href='frmRICStatus.aspx?action=dsc';"
+                    okScript = "window.location.href='frmRICStatus.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmRICStatus.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete",
@@ -116,7 +117,7 @@ Public Class frmRICStatus
 
 
                 Case "delete"
-                    okScript = "window.location.href='frmRICStatus.aspx?action=dc';"
+                    okScript = "window.location.href='frmRICStatus.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmRICStatus.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete",
@@ -165,7 +166,7 @@ Public Class frmRICStatus
         clsDL.SaveSetting("id", StrID)
 
 
-        okScript = "window.location.href='frmRICStatus.aspx?action=dc';"
+        okScript = "window.location.href='frmRICStatus.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmRICStatus.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete",

@@ -53,6 +53,7 @@ Partial Class frmUsers
         btSave.ValidateForms = New String(0) {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df" Or StrAction = "dfg") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         regLeft.Title = "Users"
@@ -91,18 +92,18 @@ Partial Class frmUsers
                     clsDL.SaveSetting("Action", "deleterecords")
                     DeleteRecords()
                 Case "deletefile" ' used for warning
-                    okScript = "window.location.href='frmUsers.aspx?action=df';" ' this value is used for Yes
+                    okScript = "window.location.href='frmUsers.aspx?action=df&token=" & clsDL.DeleteToken() & "';" ' this value is used for Yes
                     cancelScript = "window.location.href='frmUsers.aspx?action=report';" ' used for No
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & StrID & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
                 Case "df" ' used for delete confirm action or OK click
                     clsDL.SaveSetting("Action", "deletefile")
                     DeleteRecords()
                 Case "deleterecords" ' used for warning to delete a few of the records
-                    okScript = "window.location.href='frmUsers.aspx?action=dsc';" ' this value is used for Yes
+                    okScript = "window.location.href='frmUsers.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';" ' this value is used for Yes
                     cancelScript = "window.location.href='frmUsers.aspx?action=report';" ' used for No
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
                 Case "delete" ' used for checking if an ID is selected
-                    okScript = "window.location.href='frmUsers.aspx?action=dc';" ' this value is used for Yes
+                    okScript = "window.location.href='frmUsers.aspx?action=dc&token=" & clsDL.DeleteToken() & "';" ' this value is used for Yes
                     cancelScript = "window.location.href='frmUsers.aspx?action=report';" ' used for No
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
                 Case "exit"
@@ -114,7 +115,7 @@ Partial Class frmUsers
                 Case "clone"
                     Clone()
                 Case "deleteforgroup" ' used for warning
-                    okScript = "window.location.href='frmUsers.aspx?action=dfg';" ' this value is used for Yes
+                    okScript = "window.location.href='frmUsers.aspx?action=dfg&token=" & clsDL.DeleteToken() & "';" ' this value is used for Yes
                     cancelScript = "window.location.href='frmUsers.aspx?action=report';" ' used for No
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for Group '" & StrID & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
                 Case "dfg" ' used for delete confirm action or OK click

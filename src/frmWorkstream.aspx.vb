@@ -60,6 +60,7 @@ Partial Class frmWorkstream
 
         btSave.ValidateForms = New String() {"SimpleForm1"}
         StrAction = LCase(WebSite.GetQueryValue("action"))
+        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         regLeft.Title = "Workstream"
@@ -104,7 +105,7 @@ Partial Class frmWorkstream
                     DeleteRecords()
 
                 Case "deletefile"
-                    okScript = "window.location.href='frmWorkstream.aspx?action=df';"
+                    okScript = "window.location.href='frmWorkstream.aspx?action=df&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmWorkstream.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete all the records for file '" & System.Web.HttpUtility.HtmlEncode(StrID) & "'? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
@@ -112,12 +113,12 @@ Partial Class frmWorkstream
                     clsDL.SaveSetting("Action", "deletefile")
                     DeleteRecords()
                 Case "deleterecords"
-                    okScript = "window.location.href='frmWorkstream.aspx?action=dsc';"
+                    okScript = "window.location.href='frmWorkstream.aspx?action=dsc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmWorkstream.aspx?action=report';"
                     cancelScript = ""
                     clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete the selected records? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)
                 Case "delete"
-                    okScript = "window.location.href='frmWorkstream.aspx?action=dc';"
+                    okScript = "window.location.href='frmWorkstream.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
                     cancelScript = "window.location.href='frmWorkstream.aspx?action=report';"
                     cancelScript = ""
 
@@ -155,7 +156,7 @@ Partial Class frmWorkstream
     Public Sub Delete(ByVal StrID As String)
         clsDL.SaveSetting("action", "delete")
         clsDL.SaveSetting("id", StrID)
-        okScript = "window.location.href='frmWorkstream.aspx?action=dc';"
+        okScript = "window.location.href='frmWorkstream.aspx?action=dc&token=" & clsDL.DeleteToken() & "';"
         cancelScript = "window.location.href='frmWorkstream.aspx?action=report';"
         cancelScript = ""
         clsFineUI.MyConfirmation("Confirm Delete", "Are you sure that you want to delete this record? If you choose Yes, your actions cannot be undone. Delete?", okScript, cancelScript)

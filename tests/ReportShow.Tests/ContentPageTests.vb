@@ -58,7 +58,7 @@ Public Class ContentPageTests
         ' The Delete menu's item for an institution, then its confirmation.
         b.Get(Site.Url(WebUtility.HtmlDecode(Regex.Match(b.Html, "(frmPeople.aspx\?action=[^&]*&amp;id=Town)").Groups(1).Value)))
         Assert.Contains("confirm(", b.Html)
-        b.Get(Site.Url("frmPeople.aspx?action=dfg"))
+        b.Get(Site.Url(Regex.Match(b.Html, "frmPeople\.aspx\?action=dfg&token=\w+").Value))
         Assert.Equal({"1|Anna Smith"}, Rows(b.Html))
     End Sub
 

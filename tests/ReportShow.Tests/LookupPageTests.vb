@@ -35,7 +35,12 @@ Public Class LookupPageTests
 
         b.Post("buttDelete1", "txtBID", "2")
         Assert.Contains("confirm(", b.Html)
+        Dim confirm = b.Html
+
+        ' A link without the confirmation's token deletes nothing; the OK link does.
         b.Get(Site.Url("frmRICImpact.aspx?action=dc"))
+        Assert.Equal({"1 Severe", "2 Severe"}, Rows(b.Html))
+        b.Get(Site.Url(Regex.Match(confirm, "frmRICImpact\.aspx\?action=dc&token=\w+").Value))
         Assert.Equal({"1 Severe"}, Rows(b.Html))
     End Sub
 
