@@ -983,7 +983,7 @@ Public Class clsChallenges
             ' rows get consecutive IDs above the current maximum. If the maximum is 41, three
             ' lines become 42, 43 and 44.
             lID = Val(SQLCompact.TableMaxValue("Challenges", "ID", "") + 1)
-            strSQL = "INSERT INTO Challenges (ID,ReportDate,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,CategoryID,CategoryName,Title,Description,ImpactID,ImpactName,ImpactRAG,DateRaised,RaisedByID,RaisedByName,AssignedToID,AssignedToName,DateDue,Recommendations,PriorityID,PriorityName,StatusID,StatusName,PotentialImpact,CostImplications,TimeImplications,Trend,DateClosed,KeyChallenge,Age) VALUES (@ID,@ReportDate,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@CategoryID,@CategoryName,@Title,@Description,@ImpactID,@ImpactName,@ImpactRAG,@DateRaised,@RaisedByID,@RaisedByName,@AssignedToID,@AssignedToName,@DateDue,@Recommendations,@PriorityID,@PriorityName,@StatusID,@StatusName,@PotentialImpact,@CostImplications,@TimeImplications,@Trend,@DateClosed,@KeyChallenge,@Age)"
+            strSQL = "INSERT INTO Challenges (ID,ReportDate,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,CategoryID,CategoryName,Title,Description,ImpactID,ImpactName,ImpactRAG,DateRaised,RaisedByID,RaisedByName,AssignedToID,AssignedToName,DateDue,Recommendations,PriorityID,PriorityName,StatusID,StatusName,PotentialImpact,CostImplications,TimeImplications,Trend,DateClosed,KeyChallenge,Age,SourceFile) VALUES (@ID,@ReportDate,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@CategoryID,@CategoryName,@Title,@Description,@ImpactID,@ImpactName,@ImpactRAG,@DateRaised,@RaisedByID,@RaisedByName,@AssignedToID,@AssignedToName,@DateDue,@Recommendations,@PriorityID,@PriorityName,@StatusID,@StatusName,@PotentialImpact,@CostImplications,@TimeImplications,@Trend,@DateClosed,@KeyChallenge,@Age,@SourceFile)"
             ' A fresh command is opened for each line. The connection is closed again after every
             ' insert.
             cmd = SQLCompact.OpenCommand(strSQL)
@@ -1041,6 +1041,7 @@ Public Class clsChallenges
                 End If
                 .Parameters.AddWithValue("@KeyChallenge", strKeyChallenge)
                 .Parameters.AddWithValue("@Age", Val(strAge))
+                .Parameters.AddWithValue("@SourceFile", SourceFile)
                 .ExecuteNonQuery()
                 SQLCompact.Connection.Close()
             End With

@@ -255,7 +255,7 @@ Public Class clsComments
             ' The ID is recomputed per row, so each insert sees the one before. With a current
             ' maximum of 10, three rows get 11, 12 and 13.
             NewID = Val(SQLCompact.TableMaxValue("Comments", "ID", "") + 1)
-            SQL = "INSERT INTO Comments (ID,ParentFile,ParentID,ParentName,Comment,CommentDate,CommentByID,CommentByName,Age) VALUES (@ID,@ParentFile,@ParentID,@ParentName,@Comment,@CommentDate,@CommentByID,@CommentByName,@Age)"
+            SQL = "INSERT INTO Comments (ID,ParentFile,ParentID,ParentName,Comment,CommentDate,CommentByID,CommentByName,Age,SourceFile) VALUES (@ID,@ParentFile,@ParentID,@ParentName,@Comment,@CommentDate,@CommentByID,@CommentByName,@Age,@SourceFile)"
             cmdCe = SQLCompact.OpenCommand(SQL)
             With cmdCe
                 .Parameters.Clear()
@@ -275,6 +275,7 @@ Public Class clsComments
                 .Parameters.AddWithValue("@CommentByID", Val(c6))
                 .Parameters.AddWithValue("@CommentByName", c7)
                 .Parameters.AddWithValue("@Age", Val(c8))
+                .Parameters.AddWithValue("@SourceFile", SourceFile)
                 .ExecuteNonQuery()
                 ' The connection is closed after every row.
                 SQLCompact.Connection.Close()

@@ -298,7 +298,7 @@ Public Class clsLikes
 			' The next ID is read again for every line, so each insert sees the row added just
 			' before it. With a highest ID of 41, the first line gets 42 and the second 43.
 			sNewId = Val(TableMaxValue("Likes", "ID", "") + 1)  ''need to insert new sequence no
-			StrSql = "INSERT INTO Likes (ID,ParentFile,ParentID,ParentName,LikeDate,LikeByID,LikeByName,Age) VALUES (@ID,@ParentFile,@ParentID,@ParentName,@LikeDate,@LikeByID,@LikeByName,@Age)"
+			StrSql = "INSERT INTO Likes (ID,ParentFile,ParentID,ParentName,LikeDate,LikeByID,LikeByName,Age,SourceFile) VALUES (@ID,@ParentFile,@ParentID,@ParentName,@LikeDate,@LikeByID,@LikeByName,@Age,@SourceFile)"
 			vComm = OpenCommand(StrSql)
 			Try
 			With vComm
@@ -318,6 +318,7 @@ Public Class clsLikes
 				.Parameters.AddWithValue("@LikeByID", Val(LikeByID))
 				.Parameters.AddWithValue("@LikeByName", LikeByName)
 				.Parameters.AddWithValue("@Age", Val(Age))
+				.Parameters.AddWithValue("@SourceFile", SourceFile)
 				.ExecuteNonQuery()
 			End With
 			Finally

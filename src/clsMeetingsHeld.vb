@@ -312,7 +312,7 @@ Public Class clsMeetingsHeld
             ' raises the maximum, so the query has to be repeated per row. For example, a maximum
             ' of 40 gives the next rows 41, 42 and so on.
             NewID = Val(SQLCompact.TableMaxValue("Meetings_Held", "ID", "") + 1)
-            SQLCmd = "INSERT INTO Meetings_Held (ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,MeetingName,MeetingDate,ReportingDate,Location,MeetingHeld,PostponedTo) VALUES (@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@MeetingName,@MeetingDate,@ReportingDate,@Location,@MeetingHeld,@PostponedTo)"
+            SQLCmd = "INSERT INTO Meetings_Held (ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,MeetingName,MeetingDate,ReportingDate,Location,MeetingHeld,PostponedTo,SourceFile) VALUES (@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@MeetingName,@MeetingDate,@ReportingDate,@Location,@MeetingHeld,@PostponedTo,@SourceFile)"
             Cmd = SQLCompact.OpenCommand(SQLCmd)
             With Cmd
                 .Parameters.Clear()
@@ -344,6 +344,7 @@ Public Class clsMeetingsHeld
                 Else
                     .Parameters.AddWithValue("@PostponedTo", IIf(IsDate(vPostponedTo), CDate(vPostponedTo), DBNull.Value))
                 End If
+                .Parameters.AddWithValue("@SourceFile", SourceFile)
                 .ExecuteNonQuery()
                 ' The connection is closed after each row's insert.
                 SQLCompact.Connection.Close()

@@ -415,7 +415,7 @@ Public Class clsRecommendations
                 ' is 41, the next three lines become 42, 43 and 44.
                 ID = Val(TableMaxValue("Recommendations", "ID", "") + 1)
 
-                SQLText = "INSERT INTO Recommendations (ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,ReportingDate,Title,Recommendation,RecommendedBy,DateRecommended) VALUES (@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@ReportingDate,@Title,@Recommendation,@RecommendedBy,@DateRecommended)"
+                SQLText = "INSERT INTO Recommendations (ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,ReportingDate,Title,Recommendation,RecommendedBy,DateRecommended,SourceFile) VALUES (@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@ReportingDate,@Title,@Recommendation,@RecommendedBy,@DateRecommended,@SourceFile)"
                 cmdImporter = OpenCommand(SQLText)
                 With cmdImporter
                     .Parameters.Clear()
@@ -442,6 +442,7 @@ Public Class clsRecommendations
                     Else
                         .Parameters.AddWithValue("@DateRecommended", IIf(IsDate(DateRecommended), CDate(DateRecommended), System.DBNull.Value))
                     End If
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     ' The connection is closed after each row, so every insert opens its own
                     ' command through OpenCommand.

@@ -627,7 +627,7 @@ Public Class clsRisks
                 lngID = Val(TableMaxValue("Risks", "ID", "") + 1)
                 ' The ID is the table's maximum plus one, read again for each line after the
                 ' previous insert. Three lines on a table whose top ID is 41 get 42, 43 and 44.
-                sqlString = "INSERT INTO Risks (ID,ReportDate,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,CategoryID,CategoryName,Title,Description,ImpactID,ImpactName,ImpactRAG,DateRaised,RaisedByID,RaisedByName,AssignedToID,AssignedToName,DateDue,Recommendations,PriorityID,PriorityName,StatusID,StatusName,PotentialImpact,CostImplications,TimeImplications,Trend,DateClosed,KeyChallenge,Age) VALUES (@ID,@ReportDate,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@CategoryID,@CategoryName,@Title,@Description,@ImpactID,@ImpactName,@ImpactRAG,@DateRaised,@RaisedByID,@RaisedByName,@AssignedToID,@AssignedToName,@DateDue,@Recommendations,@PriorityID,@PriorityName,@StatusID,@StatusName,@PotentialImpact,@CostImplications,@TimeImplications,@Trend,@DateClosed,@KeyChallenge,@Age)"
+                sqlString = "INSERT INTO Risks (ID,ReportDate,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,CategoryID,CategoryName,Title,Description,ImpactID,ImpactName,ImpactRAG,DateRaised,RaisedByID,RaisedByName,AssignedToID,AssignedToName,DateDue,Recommendations,PriorityID,PriorityName,StatusID,StatusName,PotentialImpact,CostImplications,TimeImplications,Trend,DateClosed,KeyChallenge,Age,SourceFile) VALUES (@ID,@ReportDate,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@CategoryID,@CategoryName,@Title,@Description,@ImpactID,@ImpactName,@ImpactRAG,@DateRaised,@RaisedByID,@RaisedByName,@AssignedToID,@AssignedToName,@DateDue,@Recommendations,@PriorityID,@PriorityName,@StatusID,@StatusName,@PotentialImpact,@CostImplications,@TimeImplications,@Trend,@DateClosed,@KeyChallenge,@Age,@SourceFile)"
                 sqlCmd = OpenCommand(sqlString)
                 With sqlCmd
                     .Parameters.Clear()
@@ -683,6 +683,7 @@ Public Class clsRisks
                     End If
                     .Parameters.AddWithValue("@KeyChallenge", (KeyChallenge))
                     .Parameters.AddWithValue("@Age", Val(Age))
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     SQLCompact.Connection.Close()
                 End With

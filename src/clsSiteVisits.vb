@@ -519,9 +519,9 @@ Public Class clsSiteVisits
                 ' The next ID is read per line, so each insert sees the row added on the previous
                 ' line.
                 i = CInt(Val(TableMaxValue("Site_Visits", "ID", "") + 1))
-                SQL = "INSERT INTO Site_Visits (ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,ReportingDate,DateVisited,Title,Findings,UndertakenBy) " & _
+                SQL = "INSERT INTO Site_Visits (ID,PortfolioID,PortfolioName,WorkstreamID,WorkstreamName,ProjectID,ProjectName,ReportingDate,DateVisited,Title,Findings,UndertakenBy,SourceFile) " & _
                       "VALUES " & _
-                      "(@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@ReportingDate,@DateVisited,@Title,@Findings,@UndertakenBy)"
+                      "(@ID,@PortfolioID,@PortfolioName,@WorkstreamID,@WorkstreamName,@ProjectID,@ProjectName,@ReportingDate,@DateVisited,@Title,@Findings,@UndertakenBy,@SourceFile)"
 
                 myCommand = OpenCommand(SQL)
 
@@ -551,6 +551,7 @@ Public Class clsSiteVisits
                     .Parameters.AddWithValue("@Title", SQL_Title)
                     .Parameters.AddWithValue("@Findings", SQL_Findings)
                     .Parameters.AddWithValue("@UndertakenBy", SQL_UndertakenBy)
+                    .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()
                     ' The shared connection is closed after each row.
                     Connection.Close()

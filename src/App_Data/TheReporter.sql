@@ -286,7 +286,8 @@ CREATE TABLE [Challenges] (
     Trend TEXT COLLATE NOCASE,
     DateClosed DATETIME,
     KeyChallenge TEXT COLLATE NOCASE,
-    Age INTEGER
+    Age INTEGER,
+    SourceFile TEXT COLLATE NOCASE
 );
 
 CREATE TABLE [Risks] (
@@ -321,7 +322,8 @@ CREATE TABLE [Risks] (
     Trend TEXT COLLATE NOCASE,
     DateClosed DATETIME,
     KeyRisk TEXT COLLATE NOCASE,
-    Age INTEGER
+    Age INTEGER,
+    SourceFile TEXT COLLATE NOCASE
 );
 
 CREATE TABLE [Jobs] (
@@ -347,7 +349,8 @@ CREATE TABLE [Jobs] (
     Female INTEGER,
     Youth INTEGER,
     PWD INTEGER,
-    Jobs INTEGER
+    Jobs INTEGER,
+    SourceFile TEXT COLLATE NOCASE
 );
 
 CREATE TABLE [Meetings_Held] (
@@ -363,7 +366,8 @@ CREATE TABLE [Meetings_Held] (
     ReportingDate DATETIME,
     Location TEXT COLLATE NOCASE,
     MeetingHeld TEXT COLLATE NOCASE,
-    PostponedTo DATETIME
+    PostponedTo DATETIME,
+    SourceFile TEXT COLLATE NOCASE
 );
 
 CREATE TABLE [Objectives] (
@@ -379,7 +383,8 @@ CREATE TABLE [Objectives] (
     Description TEXT COLLATE NOCASE,
     WBS TEXT COLLATE NOCASE,
     DueDate DATETIME,
-    Responsibility TEXT COLLATE NOCASE
+    Responsibility TEXT COLLATE NOCASE,
+    SourceFile TEXT COLLATE NOCASE
 );
 
 CREATE TABLE [Photographs] (
@@ -396,7 +401,8 @@ CREATE TABLE [Photographs] (
     Latitude TEXT COLLATE NOCASE,
     Longitude TEXT COLLATE NOCASE,
     Notes TEXT COLLATE NOCASE,
-    IsCurrent TEXT COLLATE NOCASE
+    IsCurrent TEXT COLLATE NOCASE,
+    SourceFile TEXT COLLATE NOCASE
 );
 
 CREATE TABLE [Recommendations] (
@@ -411,7 +417,8 @@ CREATE TABLE [Recommendations] (
     Title TEXT COLLATE NOCASE,
     Recommendation TEXT COLLATE NOCASE,
     RecommendedBy TEXT COLLATE NOCASE,
-    DateRecommended DATETIME
+    DateRecommended DATETIME,
+    SourceFile TEXT COLLATE NOCASE
 );
 
 CREATE TABLE [Scope_Changes] (
@@ -435,7 +442,8 @@ CREATE TABLE [Scope_Changes] (
     ApprovalStageName TEXT COLLATE NOCASE,
     ApprovalStageID INTEGER,
     ApprovalDate DATETIME,
-    Implemented TEXT COLLATE NOCASE
+    Implemented TEXT COLLATE NOCASE,
+    SourceFile TEXT COLLATE NOCASE
 );
 
 CREATE TABLE [Site_Visits] (
@@ -450,7 +458,8 @@ CREATE TABLE [Site_Visits] (
     DateVisited DATETIME,
     Title TEXT COLLATE NOCASE,
     Findings TEXT COLLATE NOCASE,
-    UndertakenBy TEXT COLLATE NOCASE
+    UndertakenBy TEXT COLLATE NOCASE,
+    SourceFile TEXT COLLATE NOCASE
 );
 
 CREATE TABLE [Comments] (
