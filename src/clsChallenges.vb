@@ -994,7 +994,7 @@ Public Class clsChallenges
                 If Len(strReportDate) = 0 Then
                     .Parameters.AddWithValue("@ReportDate", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@ReportDate", IIf(IsDate(strReportDate), CDate(strReportDate), DBNull.Value))
+                    .Parameters.AddWithValue("@ReportDate", If(IsDate(strReportDate), CObj(CDate(strReportDate)), DBNull.Value))
                 End If
                 ' Val reads only leading digits, so an empty or non-numeric ID field is stored as
                 ' 0.
@@ -1014,7 +1014,7 @@ Public Class clsChallenges
                 If Len(strDateRaised) = 0 Then
                     .Parameters.AddWithValue("@DateRaised", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@DateRaised", IIf(IsDate(strDateRaised), CDate(strDateRaised), DBNull.Value))
+                    .Parameters.AddWithValue("@DateRaised", If(IsDate(strDateRaised), CObj(CDate(strDateRaised)), DBNull.Value))
                 End If
                 .Parameters.AddWithValue("@RaisedByID", Val(strRaisedByID))
                 .Parameters.AddWithValue("@RaisedByName", strRaisedByName)
@@ -1023,7 +1023,7 @@ Public Class clsChallenges
                 If Len(strDateDue) = 0 Then
                     .Parameters.AddWithValue("@DateDue", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@DateDue", IIf(IsDate(strDateDue), CDate(strDateDue), DBNull.Value))
+                    .Parameters.AddWithValue("@DateDue", If(IsDate(strDateDue), CObj(CDate(strDateDue)), DBNull.Value))
                 End If
                 .Parameters.AddWithValue("@Recommendations", strRecommendations)
                 .Parameters.AddWithValue("@PriorityID", Val(strPriorityID))
@@ -1037,7 +1037,7 @@ Public Class clsChallenges
                 If Len(strDateClosed) = 0 Then
                     .Parameters.AddWithValue("@DateClosed", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@DateClosed", IIf(IsDate(strDateClosed), CDate(strDateClosed), DBNull.Value))
+                    .Parameters.AddWithValue("@DateClosed", If(IsDate(strDateClosed), CObj(CDate(strDateClosed)), DBNull.Value))
                 End If
                 .Parameters.AddWithValue("@KeyChallenge", strKeyChallenge)
                 .Parameters.AddWithValue("@Age", Val(strAge))

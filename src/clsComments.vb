@@ -268,7 +268,7 @@ Public Class clsComments
                 If Len(c5) = 0 Then
                     .Parameters.AddWithValue("@CommentDate", System.DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@CommentDate", IIf(IsDate(c5), CDate(c5), System.DBNull.Value))
+                    .Parameters.AddWithValue("@CommentDate", If(IsDate(c5), CObj(CDate(c5)), System.DBNull.Value))
                 End If
                 ' Val gives 0 for non-numeric text, so bad numbers import as 0 rather than failing
                 ' the row.

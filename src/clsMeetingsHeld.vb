@@ -330,19 +330,19 @@ Public Class clsMeetingsHeld
                 If Len(vMeetingDate) = 0 Then
                     .Parameters.AddWithValue("@MeetingDate", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@MeetingDate", IIf(IsDate(vMeetingDate), CDate(vMeetingDate), DBNull.Value))
+                    .Parameters.AddWithValue("@MeetingDate", If(IsDate(vMeetingDate), CObj(CDate(vMeetingDate)), DBNull.Value))
                 End If
                 If Len(vReportingDate) = 0 Then
                     .Parameters.AddWithValue("@ReportingDate", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@ReportingDate", IIf(IsDate(vReportingDate), CDate(vReportingDate), DBNull.Value))
+                    .Parameters.AddWithValue("@ReportingDate", If(IsDate(vReportingDate), CObj(CDate(vReportingDate)), DBNull.Value))
                 End If
                 .Parameters.AddWithValue("@Location", vLocation)
                 .Parameters.AddWithValue("@MeetingHeld", vMeetingHeld)
                 If Len(vPostponedTo) = 0 Then
                     .Parameters.AddWithValue("@PostponedTo", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@PostponedTo", IIf(IsDate(vPostponedTo), CDate(vPostponedTo), DBNull.Value))
+                    .Parameters.AddWithValue("@PostponedTo", If(IsDate(vPostponedTo), CObj(CDate(vPostponedTo)), DBNull.Value))
                 End If
                 .Parameters.AddWithValue("@SourceFile", SourceFile)
                 .ExecuteNonQuery()

@@ -432,7 +432,7 @@ Public Class clsRecommendations
                     If Len(ReportingDate) = 0 Then
                         .Parameters.AddWithValue("@ReportingDate", System.DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@ReportingDate", IIf(IsDate(ReportingDate), CDate(ReportingDate), System.DBNull.Value))
+                        .Parameters.AddWithValue("@ReportingDate", If(IsDate(ReportingDate), CObj(CDate(ReportingDate)), System.DBNull.Value))
                     End If
                     .Parameters.AddWithValue("@Title", Title)
                     .Parameters.AddWithValue("@Recommendation", Recommendation)
@@ -440,7 +440,7 @@ Public Class clsRecommendations
                     If Len(DateRecommended) = 0 Then
                         .Parameters.AddWithValue("@DateRecommended", System.DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@DateRecommended", IIf(IsDate(DateRecommended), CDate(DateRecommended), System.DBNull.Value))
+                        .Parameters.AddWithValue("@DateRecommended", If(IsDate(DateRecommended), CObj(CDate(DateRecommended)), System.DBNull.Value))
                     End If
                     .Parameters.AddWithValue("@SourceFile", SourceFile)
                     .ExecuteNonQuery()

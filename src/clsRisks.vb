@@ -636,7 +636,7 @@ Public Class clsRisks
                     If Len(ReportDate) = 0 Then
                         .Parameters.AddWithValue("@ReportDate", DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@ReportDate", IIf(IsDate(ReportDate), CDate(ReportDate), DBNull.Value))
+                        .Parameters.AddWithValue("@ReportDate", If(IsDate(ReportDate), CObj(CDate(ReportDate)), DBNull.Value))
                     End If
                     ' Val reads leading digits only, so "12A" stores 12. An empty or non-numeric
                     ' ID field stores 0.
@@ -656,7 +656,7 @@ Public Class clsRisks
                     If Len(DateRaised) = 0 Then
                         .Parameters.AddWithValue("@DateRaised", DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@DateRaised", IIf(IsDate(DateRaised), CDate(DateRaised), DBNull.Value))
+                        .Parameters.AddWithValue("@DateRaised", If(IsDate(DateRaised), CObj(CDate(DateRaised)), DBNull.Value))
                     End If
                     .Parameters.AddWithValue("@RaisedByID", Val(RaisedByID))
                     .Parameters.AddWithValue("@RaisedByName", (RaisedByName))
@@ -665,7 +665,7 @@ Public Class clsRisks
                     If Len(DateDue) = 0 Then
                         .Parameters.AddWithValue("@DateDue", DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@DateDue", IIf(IsDate(DateDue), CDate(DateDue), DBNull.Value))
+                        .Parameters.AddWithValue("@DateDue", If(IsDate(DateDue), CObj(CDate(DateDue)), DBNull.Value))
                     End If
                     .Parameters.AddWithValue("@Recommendations", (Recommendations))
                     .Parameters.AddWithValue("@PriorityID", Val(PriorityID))
@@ -679,7 +679,7 @@ Public Class clsRisks
                     If Len(DateClosed) = 0 Then
                         .Parameters.AddWithValue("@DateClosed", DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@DateClosed", IIf(IsDate(DateClosed), CDate(DateClosed), DBNull.Value))
+                        .Parameters.AddWithValue("@DateClosed", If(IsDate(DateClosed), CObj(CDate(DateClosed)), DBNull.Value))
                     End If
                     .Parameters.AddWithValue("@KeyChallenge", (KeyChallenge))
                     .Parameters.AddWithValue("@Age", Val(Age))

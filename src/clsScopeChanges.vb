@@ -434,7 +434,7 @@ Public Class clsScopeChanges
                 If Len(ReportingDate) = 0 Then
                     .Parameters.AddWithValue("@ReportingDate", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@ReportingDate", IIf(IsDate(ReportingDate), CDate(ReportingDate), DBNull.Value))
+                    .Parameters.AddWithValue("@ReportingDate", If(IsDate(ReportingDate), CObj(CDate(ReportingDate)), DBNull.Value))
                 End If
                 .Parameters.AddWithValue("@Title", Title)
                 .Parameters.AddWithValue("@Description", Description)
@@ -444,7 +444,7 @@ Public Class clsScopeChanges
                 If Len(DateRequested) = 0 Then
                     .Parameters.AddWithValue("@DateRequested", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@DateRequested", IIf(IsDate(DateRequested), CDate(DateRequested), DBNull.Value))
+                    .Parameters.AddWithValue("@DateRequested", If(IsDate(DateRequested), CObj(CDate(DateRequested)), DBNull.Value))
                 End If
                 .Parameters.AddWithValue("@CostImplications", CostImplications)
                 .Parameters.AddWithValue("@TimeImplications", TimeImplications)
@@ -454,7 +454,7 @@ Public Class clsScopeChanges
                 If Len(ApprovalDate) = 0 Then
                     .Parameters.AddWithValue("@ApprovalDate", DBNull.Value)
                 Else
-                    .Parameters.AddWithValue("@ApprovalDate", IIf(IsDate(ApprovalDate), CDate(ApprovalDate), DBNull.Value))
+                    .Parameters.AddWithValue("@ApprovalDate", If(IsDate(ApprovalDate), CObj(CDate(ApprovalDate)), DBNull.Value))
                 End If
                 .Parameters.AddWithValue("@Implemented", Implemented)
                 .Parameters.AddWithValue("@SourceFile", FileSource)

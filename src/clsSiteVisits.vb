@@ -541,12 +541,12 @@ Public Class clsSiteVisits
                     If Len(SQL_ReportingDate) = 0 Then
                         .Parameters.AddWithValue("@ReportingDate", DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@ReportingDate", IIf(IsDate(SQL_ReportingDate), CDate(SQL_ReportingDate), DBNull.Value))
+                        .Parameters.AddWithValue("@ReportingDate", If(IsDate(SQL_ReportingDate), CObj(CDate(SQL_ReportingDate)), DBNull.Value))
                     End If
                     If Len(SQL_DateVisited) = 0 Then
                         .Parameters.AddWithValue("@DateVisited", DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@DateVisited", IIf(IsDate(SQL_DateVisited), CDate(SQL_DateVisited), DBNull.Value))
+                        .Parameters.AddWithValue("@DateVisited", If(IsDate(SQL_DateVisited), CObj(CDate(SQL_DateVisited)), DBNull.Value))
                     End If
                     .Parameters.AddWithValue("@Title", SQL_Title)
                     .Parameters.AddWithValue("@Findings", SQL_Findings)
