@@ -245,13 +245,13 @@ Public Class clsComments
             c0 = celldata(-1).Trim()
             ' The file's first field is ParentFile. IDs are never read from the file.
             c1 = celldata(0).Trim()
-            c2 = celldata(1).Trim()
-            c3 = celldata(2).Trim()
-            c4 = celldata(3).Trim()
-            c5 = celldata(4).Trim()
-            c6 = celldata(5).Trim()
-            c7 = celldata(6).Trim()
-            c8 = celldata(7).Trim()
+            c2 = (celldata(1) & "").Trim()
+            c3 = (celldata(2) & "").Trim()
+            c4 = (celldata(3) & "").Trim()
+            c5 = (celldata(4) & "").Trim()
+            c6 = (celldata(5) & "").Trim()
+            c7 = (celldata(6) & "").Trim()
+            c8 = (celldata(7) & "").Trim()
             ' The ID is recomputed per row, so each insert sees the one before. With a current
             ' maximum of 10, three rows get 11, 12 and 13.
             NewID = Val(SQLCompact.TableMaxValue("Comments", "ID", "") + 1)

@@ -288,13 +288,13 @@ Public Class clsLikes
 			' after the eighth comma is dropped.
 			ReDim Preserve sArray(7)
 			Dim ID As String = sArray(0).Trim
-			Dim ParentFile As String = sArray(1).Trim
-			Dim ParentID As String = sArray(2).Trim
-			Dim ParentName As String = sArray(3).Trim
-			Dim LikeDate As String = sArray(4).Trim
-			Dim LikeByID As String = sArray(5).Trim
-			Dim LikeByName As String = sArray(6).Trim
-			Dim Age As String = sArray(7).Trim
+			Dim ParentFile As String = (sArray(1) & "").Trim
+			Dim ParentID As String = (sArray(2) & "").Trim
+			Dim ParentName As String = (sArray(3) & "").Trim
+			Dim LikeDate As String = (sArray(4) & "").Trim
+			Dim LikeByID As String = (sArray(5) & "").Trim
+			Dim LikeByName As String = (sArray(6) & "").Trim
+			Dim Age As String = (sArray(7) & "").Trim
 			' The next ID is read again for every line, so each insert sees the row added just
 			' before it. With a highest ID of 41, the first line gets 42 and the second 43.
 			sNewId = Val(TableMaxValue("Likes", "ID", "") + 1)  ''need to insert new sequence no

@@ -297,17 +297,17 @@ Public Class clsMeetingsHeld
             ' All text values are trimmed and upper-cased before storing, so imported names are
             ' kept in capitals.
             vPortfolioID = sSplit(0).Trim.ToUpper
-            vPortfolioName = sSplit(1).Trim.ToUpper
-            vWorkstreamID = sSplit(2).Trim.ToUpper
-            vWorkstreamName = sSplit(3).Trim.ToUpper
-            vProjectID = sSplit(4).Trim.ToUpper
-            vProjectName = sSplit(5).Trim.ToUpper
-            vMeetingName = sSplit(6).Trim.ToUpper
-            vMeetingDate = sSplit(7).Trim.ToUpper
-            vReportingDate = sSplit(8).Trim.ToUpper
-            vLocation = sSplit(9).Trim.ToUpper
-            vMeetingHeld = sSplit(10).Trim.ToUpper
-            vPostponedTo = sSplit(11).Trim.ToUpper
+            vPortfolioName = (sSplit(1) & "").Trim.ToUpper
+            vWorkstreamID = (sSplit(2) & "").Trim.ToUpper
+            vWorkstreamName = (sSplit(3) & "").Trim.ToUpper
+            vProjectID = (sSplit(4) & "").Trim.ToUpper
+            vProjectName = (sSplit(5) & "").Trim.ToUpper
+            vMeetingName = (sSplit(6) & "").Trim.ToUpper
+            vMeetingDate = (sSplit(7) & "").Trim.ToUpper
+            vReportingDate = (sSplit(8) & "").Trim.ToUpper
+            vLocation = (sSplit(9) & "").Trim.ToUpper
+            vMeetingHeld = (sSplit(10) & "").Trim.ToUpper
+            vPostponedTo = (sSplit(11) & "").Trim.ToUpper
             ' The next ID is taken as the current maximum plus one for every row. Each insert
             ' raises the maximum, so the query has to be repeated per row. For example, a maximum
             ' of 40 gives the next rows 41, 42 and so on.

@@ -384,17 +384,17 @@ Public Class clsObjectives
             ' Fields are split on every comma with no quoting, so a value that contains a comma
             ' moves every later field one place to the right. Each value is trimmed and stored in
             ' upper case, so names read back from imported rows come out upper-cased.
-            Dim PortfolioName As String = RowArray(1).Trim.ToUpper
-            Dim WorkstreamID As String = RowArray(2).Trim.ToUpper
-            Dim WorkstreamName As String = RowArray(3).Trim.ToUpper
-            Dim ProjectID As String = RowArray(4).Trim.ToUpper
-            Dim ProjectName As String = RowArray(5).Trim.ToUpper
-            Dim ReportingDate As String = RowArray(6).Trim.ToUpper
-            Dim Objective As String = RowArray(7).Trim.ToUpper
-            Dim Description As String = RowArray(8).Trim.ToUpper
-            Dim WBS As String = RowArray(9).Trim.ToUpper
-            Dim DueDate As String = RowArray(10).Trim.ToUpper
-            Dim Responsibility As String = RowArray(11).Trim.ToUpper
+            Dim PortfolioName As String = (RowArray(1) & "").Trim.ToUpper
+            Dim WorkstreamID As String = (RowArray(2) & "").Trim.ToUpper
+            Dim WorkstreamName As String = (RowArray(3) & "").Trim.ToUpper
+            Dim ProjectID As String = (RowArray(4) & "").Trim.ToUpper
+            Dim ProjectName As String = (RowArray(5) & "").Trim.ToUpper
+            Dim ReportingDate As String = (RowArray(6) & "").Trim.ToUpper
+            Dim Objective As String = (RowArray(7) & "").Trim.ToUpper
+            Dim Description As String = (RowArray(8) & "").Trim.ToUpper
+            Dim WBS As String = (RowArray(9) & "").Trim.ToUpper
+            Dim DueDate As String = (RowArray(10) & "").Trim.ToUpper
+            Dim Responsibility As String = (RowArray(11) & "").Trim.ToUpper
 
 
             '- Get the next ID

@@ -400,16 +400,16 @@ Public Class clsRecommendations
                 ' fields 0 to 10 are read below. A comma inside a value splits it into two fields.
                 ReDim Preserve Flds(11)
                 PortfolioID = Flds(0).Trim.ToUpper
-                PortfolioName = Flds(1).Trim.ToUpper
-                WorkstreamID = Flds(2).Trim.ToUpper
-                WorkstreamName = Flds(3).Trim.ToUpper
-                ProjectID = Flds(4).Trim.ToUpper
-                ProjectName = Flds(5).Trim.ToUpper
-                ReportingDate = Flds(6).Trim.ToUpper
-                Title = Flds(7).Trim.ToUpper
-                Recommendation = Flds(8).Trim.ToUpper
-                RecommendedBy = Flds(9).Trim.ToUpper
-                DateRecommended = Flds(10).Trim.ToUpper
+                PortfolioName = (Flds(1) & "").Trim.ToUpper
+                WorkstreamID = (Flds(2) & "").Trim.ToUpper
+                WorkstreamName = (Flds(3) & "").Trim.ToUpper
+                ProjectID = (Flds(4) & "").Trim.ToUpper
+                ProjectName = (Flds(5) & "").Trim.ToUpper
+                ReportingDate = (Flds(6) & "").Trim.ToUpper
+                Title = (Flds(7) & "").Trim.ToUpper
+                Recommendation = (Flds(8) & "").Trim.ToUpper
+                RecommendedBy = (Flds(9) & "").Trim.ToUpper
+                DateRecommended = (Flds(10) & "").Trim.ToUpper
 
                 ' The key is re-read for every row, so rows get consecutive IDs: if the largest ID
                 ' is 41, the next three lines become 42, 43 and 44.

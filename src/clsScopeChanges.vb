@@ -389,25 +389,25 @@ Public Class clsScopeChanges
             ' therefore stored in capitals, unlike values written by Save, and the String lookups
             ' below compare against that stored text.
             Dim PortfolioID = Arr(0).Trim.ToUpper
-            Dim PortfolioName = Arr(1).Trim.ToUpper
-            Dim WorkstreamID = Arr(2).Trim.ToUpper
-            Dim WorkstreamName = Arr(3).Trim.ToUpper
-            Dim ProjectID = Arr(4).Trim.ToUpper
-            Dim ProjectName = Arr(5).Trim.ToUpper
-            Dim ReportingDate = Arr(6).Trim.ToUpper
-            Dim Title = Arr(7).Trim.ToUpper
-            Dim Description = Arr(8).Trim.ToUpper
-            Dim ReasonsForScope = Arr(9).Trim.ToUpper
-            Dim RequestedByName = Arr(10).Trim.ToUpper
-            Dim RequestedByID = Arr(11).Trim.ToUpper
-            Dim DateRequested = Arr(12).Trim.ToUpper
-            Dim CostImplications = Arr(13).Trim.ToUpper
-            Dim TimeImplications = Arr(14).Trim.ToUpper
-            Dim Implications = Arr(15).Trim.ToUpper
-            Dim ApprovalStageName = Arr(16).Trim.ToUpper
-            Dim ApprovalStageID = Arr(17).Trim.ToUpper
-            Dim ApprovalDate = Arr(18).Trim.ToUpper
-            Dim Implemented = Arr(19).Trim.ToUpper
+            Dim PortfolioName = (Arr(1) & "").Trim.ToUpper
+            Dim WorkstreamID = (Arr(2) & "").Trim.ToUpper
+            Dim WorkstreamName = (Arr(3) & "").Trim.ToUpper
+            Dim ProjectID = (Arr(4) & "").Trim.ToUpper
+            Dim ProjectName = (Arr(5) & "").Trim.ToUpper
+            Dim ReportingDate = (Arr(6) & "").Trim.ToUpper
+            Dim Title = (Arr(7) & "").Trim.ToUpper
+            Dim Description = (Arr(8) & "").Trim.ToUpper
+            Dim ReasonsForScope = (Arr(9) & "").Trim.ToUpper
+            Dim RequestedByName = (Arr(10) & "").Trim.ToUpper
+            Dim RequestedByID = (Arr(11) & "").Trim.ToUpper
+            Dim DateRequested = (Arr(12) & "").Trim.ToUpper
+            Dim CostImplications = (Arr(13) & "").Trim.ToUpper
+            Dim TimeImplications = (Arr(14) & "").Trim.ToUpper
+            Dim Implications = (Arr(15) & "").Trim.ToUpper
+            Dim ApprovalStageName = (Arr(16) & "").Trim.ToUpper
+            Dim ApprovalStageID = (Arr(17) & "").Trim.ToUpper
+            Dim ApprovalDate = (Arr(18) & "").Trim.ToUpper
+            Dim Implemented = (Arr(19) & "").Trim.ToUpper
 
             ' The ID is taken as the current maximum plus one for every row. Each insert must be
             ' committed before the next row reads the maximum. With a maximum of 41, the first row

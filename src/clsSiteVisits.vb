@@ -505,16 +505,16 @@ Public Class clsSiteVisits
                 ReDim Preserve Flds(0 To 11)
                 ' Every field is trimmed and upper-cased, so text columns are stored in capitals.
                 Dim SQL_PortfolioID As String = Flds(0).Trim().ToUpper()
-                Dim SQL_PortfolioName As String = Flds(1).Trim().ToUpper()
-                Dim SQL_WorkstreamID As String = Flds(2).Trim().ToUpper()
-                Dim SQL_WorkstreamName As String = Flds(3).Trim().ToUpper()
-                Dim SQL_ProjectID As String = Flds(4).Trim().ToUpper()
-                Dim SQL_ProjectName As String = Flds(5).Trim().ToUpper()
-                Dim SQL_ReportingDate As String = Flds(6).Trim().ToUpper()
-                Dim SQL_DateVisited As String = Flds(7).Trim().ToUpper()
-                Dim SQL_Title As String = Flds(8).Trim().ToUpper()
-                Dim SQL_Findings As String = Flds(9).Trim().ToUpper()
-                Dim SQL_UndertakenBy As String = Flds(10).Trim().ToUpper()
+                Dim SQL_PortfolioName As String = (Flds(1) & "").Trim().ToUpper()
+                Dim SQL_WorkstreamID As String = (Flds(2) & "").Trim().ToUpper()
+                Dim SQL_WorkstreamName As String = (Flds(3) & "").Trim().ToUpper()
+                Dim SQL_ProjectID As String = (Flds(4) & "").Trim().ToUpper()
+                Dim SQL_ProjectName As String = (Flds(5) & "").Trim().ToUpper()
+                Dim SQL_ReportingDate As String = (Flds(6) & "").Trim().ToUpper()
+                Dim SQL_DateVisited As String = (Flds(7) & "").Trim().ToUpper()
+                Dim SQL_Title As String = (Flds(8) & "").Trim().ToUpper()
+                Dim SQL_Findings As String = (Flds(9) & "").Trim().ToUpper()
+                Dim SQL_UndertakenBy As String = (Flds(10) & "").Trim().ToUpper()
 
                 ' The next ID is read per line, so each insert sees the row added on the previous
                 ' line.
