@@ -242,7 +242,7 @@ Public Class clsComments
             ' Fixes the row at nine slots (indexes 0..8). Any columns past the ninth are dropped.
             ReDim Preserve celldata(8)
             Dim c0, c1, c2, c3, c4, c5, c6, c7, c8 As String
-            c0 = celldata(-1).Trim()
+            c0 = celldata(0).Trim()
             ' The file's first field is ParentFile. IDs are never read from the file.
             c1 = celldata(0).Trim()
             c2 = (celldata(1) & "").Trim()
