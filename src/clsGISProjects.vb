@@ -929,7 +929,7 @@ Public Class clsGISProjects
             IsNew = True
         End If
         If IsNew Then
-            strSQL = "INSERT INTO GIS_Projects (ID,ProjectName,MapType,DisableClear,DisableDefaultUI,DisableDoubleClickZoom,DisableKeyboardShortCuts,Draggable,EnableMapTypeControl,MapTypeControlPosition,MapTypeControlStyle,EnableOverviewMapControl,OverviewMapControlOpen,EnablePanControl,PanControlPosition,EnableReverseGeocoding,EnableRotateControl,RotateControlPosition,EnableScaleControl,ScaleControlPosition,ScaleControlStype,EnableScrollWheelZoom,EnableStreetViewControl,StreetViewPosition,EnableZoomControl,ZoomControlPosition,ZoomControlStyle,NavigationControlPosition,NavigationControlStyle,IsSensor,Key,Zoom,Latitude,Longitude,APIVersion) " &
+            strSQL = "INSERT INTO GIS_Projects (ID,ProjectName,MapType,DisableClear,DisableDefaultUI,DisableDoubleClickZoom,DisableKeyboardShortCuts,Draggable,EnableMapTypeControl,MapTypeControlPosition,MapTypeControlStyle,EnableOverviewMapControl,OverviewMapControlOpen,EnablePanControl,PanControlPosition,EnableReverseGeocoding,EnableRotateControl,RotateControlPosition,EnableScaleControl,ScaleControlPosition,ScaleControlStype,EnableScrollWheelZoom,EnableStreetViewControl,StreetViewPosition,EnableZoomControl,ZoomControlPosition,ZoomControlStyle,NavigationControlPosition,NavigationControlStyle,IsSensor,GoogleKey,Zoom,Latitude,Longitude,APIVersion) " &
                      "VALUES (@ID,@ProjectName,@MapType,@DisableClear,@DisableDefaultUI,@DisableDoubleClickZoom,@DisableKeyboardShortCuts,@Draggable,@EnableMapTypeControl,@MapTypeControlPosition,@MapTypeControlStyle,@EnableOverviewMapControl,@OverviewMapControlOpen,@EnablePanControl,@PanControlPosition,@EnableReverseGeocoding,@EnableRotateControl,@RotateControlPosition,@EnableScaleControl,@ScaleControlPosition,@ScaleControlStype,@EnableScrollWheelZoom,@EnableStreetViewControl,@StreetViewPosition,@EnableZoomControl,@ZoomControlPosition,@ZoomControlStyle,@NavigationControlPosition,@NavigationControlStyle,@IsSensor,@Key,@Zoom,@Latitude,@Longitude,@APIVersion)"
         Else
             strSQL = "UPDATE GIS_Projects SET " &
@@ -963,7 +963,7 @@ Public Class clsGISProjects
                      "NavigationControlPosition = @NavigationControlPosition, " &
                      "NavigationControlStyle = @NavigationControlStyle, " &
                      "IsSensor = @IsSensor, " &
-                     "Key = @Key, " &
+                     "GoogleKey = @Key, " &
                      "Zoom = @Zoom, " &
                      "Latitude = @Latitude, " &
                      "Longitude = @Longitude, " &
