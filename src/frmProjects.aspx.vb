@@ -776,7 +776,7 @@ Partial Public Class frmProjects
 
         strFile = ""
         strPortfolio = cboImportPortfolioName.SelectedValue
-        If Len(strPortfolio) = 0 Then
+        If Len(strPortfolio) = 0 Or strPortfolio = "---Select---" Then
             clsFineUI.MyAlert("Workstream Name Error", "The Workstream Name has not been specified. Please select one from the list.", "")
             Exit Sub
         End If

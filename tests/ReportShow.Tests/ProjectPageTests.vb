@@ -74,6 +74,8 @@ Public Class ProjectPageTests
         Const Header = "Id;Wbs;Name;Project Sponsor;Work Stream;Category;Reporting Date;Planned Start;Planned End;Budget;Expenditure;% Complete;Black;White;Coloured;Indian;Male;Female;Youth;Disabled;Jobs"
         Dim b = Open("frmProjects.aspx")
         b.Post(P & "btUpload")
+        b.PostFile(P & "cmdApplyUpload", P & "fuFile", "dams.csv", Header, P & "cboImportPortfolioName", "---Select---")
+        Assert.Contains("Please select one from the list", b.Html)
         b.PostFile(P & "cmdApplyUpload", P & "fuFile", "dams.csv", Header & vbCrLf & "1;1.1;Old Dam;S;Roads;;01/03/2026;;;100;10;5;0;0;0;0;0;0;0;0;0", P & "cboImportPortfolioName", "Portfolio 1")
         b.Post(P & "btUpload")
         Try
