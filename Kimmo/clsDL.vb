@@ -30,6 +30,12 @@ Public Class clsDL
         Return ReadSetting("deletetoken")
     End Function
 
+    ' True for a confirmed-delete action (dc, dsc, df, dfg) whose link lacks the session's delete
+    ' token; the page then runs no action.
+    Public Shared Function DeleteUnconfirmed(ByVal action As String) As Boolean
+        Return InStr(";dc;dsc;df;dfg;", ";" & LCase(action) & ";") > 0 And WebSite.GetQueryValue("token") <> DeleteToken()
+    End Function
+
     ' The short date pattern becomes the default of every thread, so later requests keep it.
     Public Shared Sub RegionalSettingsUpdateShortDate(ByVal format As String)
         Dim culture = CType(Thread.CurrentThread.CurrentCulture.Clone, CultureInfo)

@@ -74,7 +74,7 @@ Public Class frmDecisionType
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
-        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
+        If clsDL.DeleteUnconfirmed(StrAction) Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         regLeft.Title = "Decision Type"

@@ -70,7 +70,7 @@ Public Class frmGISIcons
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
-        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
+        If clsDL.DeleteUnconfirmed(StrAction) Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         regLeft.Title = "GIS Icons"
         ' Everything below runs only on the first request of a URL. Button clicks on a postback

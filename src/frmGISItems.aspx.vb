@@ -45,7 +45,7 @@ Public Class frmGISItems
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(GetQueryValue("action"))
-        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
+        If clsDL.DeleteUnconfirmed(StrAction) Then StrAction = ""
         StrID = GetQueryValue("id")
 
         regLeft.Title = "GIS Items"

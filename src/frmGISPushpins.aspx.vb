@@ -55,7 +55,7 @@ Partial Public Class frmGISPushpins
         btSave.ValidateForms = New String() {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
-        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
+        If clsDL.DeleteUnconfirmed(StrAction) Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         Me.regLeft.Title = "GIS Pushpins"
         If IsPostBack Then Exit Sub

@@ -37,7 +37,7 @@ Partial Public Class frmGroups
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
-        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
+        If clsDL.DeleteUnconfirmed(StrAction) Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
         regLeft.Title = "Groups"

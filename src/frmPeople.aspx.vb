@@ -80,7 +80,7 @@ Public Class frmPeople
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = LCase(WebSite.GetQueryValue("action"))
-        If (StrAction = "dc" Or StrAction = "dsc" Or StrAction = "df" Or StrAction = "dfg") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
+        If clsDL.DeleteUnconfirmed(StrAction) Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
         regLeft.Title = "People"
         If IsPostBack() Then Exit Sub

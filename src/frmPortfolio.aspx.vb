@@ -51,7 +51,7 @@ Partial Public Class frmPortfolio
         btSave.ValidateForms = New String() {SimpleForm1.ID}
 
         Me.StrAction = LCase(WebSite.GetQueryValue("action"))
-        If (Me.StrAction = "dc" Or Me.StrAction = "dsc" Or Me.StrAction = "df") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then Me.StrAction = ""
+        If clsDL.DeleteUnconfirmed(Me.StrAction) Then Me.StrAction = ""
         Me.StrID = WebSite.GetQueryValue("id")
         Me.regLeft.Title = "Portfolio"
 

@@ -73,7 +73,7 @@ Partial Public Class frmProjects
         btSave.ValidateForms = {"SimpleForm1"}
 
         StrAction = WebSite.GetQueryValue("action")
-        If (LCase(StrAction) = "dc" Or LCase(StrAction) = "dsc" Or LCase(StrAction) = "df" Or LCase(StrAction) = "dfg") And WebSite.GetQueryValue("token") <> clsDL.DeleteToken() Then StrAction = ""
+        If clsDL.DeleteUnconfirmed(StrAction) Then StrAction = ""
         StrID = WebSite.GetQueryValue("id")
 
 
