@@ -226,7 +226,7 @@ Public Class clsGISFileTypes
                     Else
                         ' Values that are not dates are stored as NULL.
                         .Parameters.AddWithValue("@" & sField,
-                                                 IIf(IsDate(clsDL.PropertyGet(Me, sField)), CDate(clsDL.PropertyGet(Me, sField)), DBNull.Value))
+                                                 If(IsDate(clsDL.PropertyGet(Me, sField)), CObj(CDate(clsDL.PropertyGet(Me, sField))), DBNull.Value))
 
                     End If
 

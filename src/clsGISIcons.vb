@@ -250,7 +250,7 @@ Public Class clsGISIcons
                     If Len(sMvField) = 0 Then
                         .Parameters.AddWithValue("@" & sMvField, DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@" & sMvField, IIf(IsDate(clsDL.PropertyGet(Me, sMvField)), CDate(clsDL.PropertyGet(Me, sMvField)), DBNull.Value))
+                        .Parameters.AddWithValue("@" & sMvField, If(IsDate(clsDL.PropertyGet(Me, sMvField)), CObj(CDate(clsDL.PropertyGet(Me, sMvField))), DBNull.Value))
                     End If
                 Else
                     .Parameters.AddWithValue("@" & sMvField, clsDL.PropertyGet(Me, sMvField))

@@ -603,7 +603,7 @@ Public Class clsGISLayers
                     Else
                         ' A date field whose property value does not parse as a date is written as
                         ' NULL instead of raising a conversion error.
-                        .Parameters.AddWithValue("@" & sField, IIf(IsDate(clsDL.PropertyGet(Me, sField)), CDate(clsDL.PropertyGet(Me, sField)), DBNull.Value))
+                        .Parameters.AddWithValue("@" & sField, If(IsDate(clsDL.PropertyGet(Me, sField)), CObj(CDate(clsDL.PropertyGet(Me, sField))), DBNull.Value))
                     End If
                 Else
                     ' Every other field is read from the property of the same name, so every

@@ -902,8 +902,8 @@ Public Class clsGISProjects
                         .Parameters.AddWithValue("@" & strField, DBNull.Value)
                     Else
                         .Parameters.AddWithValue("@" & strField,
-                                                 IIf(IsDate(clsDL.PropertyGet(Me, strField)),
-                                                     CDate(clsDL.PropertyGet(Me, strField)), DBNull.Value))
+                                                 If(IsDate(clsDL.PropertyGet(Me, strField)),
+                                                     CObj(CDate(clsDL.PropertyGet(Me, strField))), DBNull.Value))
                     End If
                 Else
                     .Parameters.AddWithValue("@" & strField, clsDL.PropertyGet(Me, strField))

@@ -682,7 +682,7 @@ Public Class clsGISPushpins
                     If Len(FldName) = 0 Then
                         .Parameters.AddWithValue("@" & FldName, DBNull.Value)
                     Else
-                        .Parameters.AddWithValue("@" & FldName, IIf(IsDate(clsDL.PropertyGet(Me, FldName)), CDate(clsDL.PropertyGet(Me, FldName)), DBNull.Value))
+                        .Parameters.AddWithValue("@" & FldName, If(IsDate(clsDL.PropertyGet(Me, FldName)), CObj(CDate(clsDL.PropertyGet(Me, FldName))), DBNull.Value))
                     End If
                 Else
                     .Parameters.AddWithValue("@" & FldName, clsDL.PropertyGet(Me, FldName))

@@ -640,6 +640,7 @@ Public Class clsPeople
             .Parameters.AddWithValue("@SendNotifications", Me.SendNotifications)
             .Parameters.AddWithValue("@FullName", Me.FullName)
             .ExecuteNonQuery()
+            Me.IsNew = False
             Connection.Close()
         End With
         Cmd.Dispose()

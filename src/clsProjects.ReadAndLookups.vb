@@ -203,9 +203,9 @@ Partial Public Class clsProjects
                                 ' The month name in "yyyy-MMM" follows the current culture, so a
                                 ' March report shows as the year followed by "Mar" under English
                                 ' settings. Two reports in the same month give the same Text and
-                                ' the same NodeID. A ReportingDate that CDate cannot parse throws
-                                ' and stops the whole tree load.
-                                strProjectReportDate = Format(CDate(strProjectReportDate), "yyyy-MMM")
+                                ' the same NodeID. A ReportingDate that is not a date, such as
+                                ' NULL, keeps its text.
+                                If IsDate(strProjectReportDate) Then strProjectReportDate = Format(CDate(strProjectReportDate), "yyyy-MMM")
 
                                 treeNodeHistory = New FineUI.TreeNode
                                 treeNodeHistory.NodeID = "h" & clsDL.FM & strPortfolioName & clsDL.FM & strWorkstreamName & clsDL.FM & strProjectName & clsDL.FM & strProjectReportDate

@@ -712,7 +712,7 @@ Public Class frmProjectsHistory
         With project
             .IsNew = False
             .ID = Val(txtProjectID.Text)
-            .ReportingDate = IIf(IsDate(txtReportingDate.Text), CDate(txtReportingDate.Text), Nothing)
+            .ReportingDate = If(IsDate(txtReportingDate.Text), CObj(CDate(txtReportingDate.Text)), Nothing)
             .ReportingYear = Val(Format(.ReportingDate, "yyyy"))
             strFields = "ID,ReportingDate,ReportingYear,"
             Select Case cboItem.SelectedValue

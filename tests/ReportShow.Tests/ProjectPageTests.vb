@@ -65,6 +65,8 @@ Public Class ProjectPageTests
         b.Get(Site.Url("frmProjects.aspx"))
         b.Post(P & "buttNew1")
         b.Post(P & "buttSave", P & "txtBProjectName", "weir c", P & "cboPortfolioName", "Portfolio 1", P & "cboWorkstreamName", "Roads", P & "dpkReportingDate", "01/05/2026")
+        b.Post(P & "buttNew1")
+        b.Post(P & "buttSave", P & "txtBProjectName", "weir e", P & "cboPortfolioName", "Portfolio 1", P & "cboWorkstreamName", "Roads", P & "dpkReportingDate", "") ' no date: its history entry has none
         b.Get(Site.Url("frmProjectsHistory.aspx"))
         Assert.Matches("(?s)>Weir C</a>(?:(?!</ul>).)*>2026-May<", b.Html)
     End Sub
