@@ -509,9 +509,9 @@ Public Class frmProjectsHistory
                 .IsNew = False
             End If
             .ID = GetParameter("ProjectID")
-            ' CDate fails on empty text, so ReportingDate must already hold a date here. Clear
-            ' empties it and only Read fills it again.
-            .ReportingDate = CDate(GetParameter("ReportingDate"))
+            ' A ReportingDate that is not a date, such as the empty text that Clear leaves, is
+            ' saved as no date.
+            .ReportingDate = If(IsDate(GetParameter("ReportingDate")), CObj(CDate(GetParameter("ReportingDate"))), Nothing)
             ' ReportingYear is the four-digit year of ReportingDate, turned into a number.
             .ReportingYear = Val(Format(.ReportingDate, "yyyy"))
             .PerMonthBudget = MvBudget()
@@ -621,7 +621,7 @@ Public Class frmProjectsHistory
 
         txtProjectID.Text = GetParameter("ProjectID")
         txtProjectName.Text = GetParameter("Project")
-        txtReportingDate.Text = Format(CDate(GetParameter("ReportingDate")), "dd/MM/yyyy")
+        txtReportingDate.Text = Format(If(IsDate(GetParameter("ReportingDate")), CObj(CDate(GetParameter("ReportingDate"))), Nothing), "dd/MM/yyyy")
         txtValues.Text = ""
         ' The list is rebuilt on each opening. "---Select---" matches no case in the handlers, so
         ' choosing it loads nothing.

@@ -69,6 +69,8 @@ Public Class ProjectPageTests
         b.Post(P & "buttSave", P & "txtBProjectName", "weir e", P & "cboPortfolioName", "Portfolio 1", P & "cboWorkstreamName", "Roads", P & "dpkReportingDate", "") ' no date: its history entry has none
         b.Get(Site.Url("frmProjectsHistory.aspx"))
         Assert.Matches("(?s)>Weir C</a>(?:(?!</ul>).)*>2026-May<", b.Html)
+        b.Post(P & "treeProjects", "__EVENTARGUMENT", Regex.Match(b.Html, "(?s)>Weir E</a>.*?(cmd\$[0-9_]+)&#39;\);return false;""></a>").Groups(1).Value)
+        b.Post(P & "buttSave") ' the undated entry saves without a date
     End Sub
 
     <Fact>
