@@ -33,7 +33,7 @@ Public Class clsDL
     ' True for a confirmed-delete action (dc, dsc, df, dfg) whose link lacks the session's delete
     ' token; the page then runs no action.
     Public Shared Function DeleteUnconfirmed(ByVal action As String) As Boolean
-        Return InStr(";dc;dsc;df;dfg;", ";" & LCase(action) & ";") > 0 And WebSite.GetQueryValue("token") <> DeleteToken()
+        Return InStr(";dc;dsc;df;dfg;", ";" & LCase(action) & ";") > 0 AndAlso WebSite.GetQueryValue("token") <> DeleteToken()
     End Function
 
     ' The short date pattern becomes the default of every thread, so later requests keep it.
